@@ -1,0 +1,984 @@
+Imports System.Timers
+Imports System.Threading
+Imports System.IO.Ports
+Imports PELLEVO.AcousticCheck.ProgramMonitoring
+Imports System.Data.OleDb
+Imports System.IO
+Imports System.Xml.Serialization
+Imports System.Runtime.InteropServices
+Imports System.Threading.Thread
+
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+
+
+#Region "CMW Settings"
+
+    ''' <summary>
+    ''' Lists the CMW instruments found over GPIB, LAN and USB in their combo boxes. It enables the
+    ''' matching radio buttons and reselects the stored addresses where found.
+    ''' </summary>
+    Private Sub CMWSettings()
+        Dim GPIBAddresses As String() = New String() {}
+        Dim TCPIPAddresses As String() = New String() {}
+        Dim USBAddresses As String() = New String() {}
+        Dim IDNSList As String() = New String() {}
+        Dim IDNSListLAN As String() = New String() {}
+        Dim IDNSListUSB As String() = New String() {}
+        Dim SelectedNumber As Boolean = False
+        Dim SelectedStringLAN As Boolean = False
+        Dim SelectedStringUSB As Boolean = False
+        Dim i, j As Integer
+        Dim ModifiedGPIBAddresses As String()
+        Dim ModifiedIdNList As String()
+
+        ' The search always leaves the interface closed. A connection is made again through the
+        ' radio buttons or combo boxes.
+        CMWInterface.Close()
+
+        'Find available CMW instruments
+        If CMWInterface.FindVISADevices(GPIBAddresses, TCPIPAddresses, USBAddresses, IDNSList, IDNSListLAN, IDNSListUSB) Then
+
+            'Write lists with detected GPIB and TCPIP/LAN codes of CMWs to comboboxes
+            CMWGPIBComboBox.Items.Clear()
+            ' The LAN combo is not cleared here, so addresses entered by hand survive a new
+            ' search.
+            CMWUSBComboBox.Items.Clear()
+
+
+            ' Filtering runs only when every GPIB address has a matching identity string.
+            ' Otherwise both arrays are used as returned.
+            If GPIBAddresses.Length > 0 And IDNSList.Length = GPIBAddresses.Length Then
+                'First clear Addresses from non-CMW devices
+
+                i = 0
+                ' Removes every non-CMW entry from both arrays in step. i advances only when the
+                ' entry is kept, because after a removal the next entry has shifted into position
+                ' i. If every entry is removed the arrays end up empty and the loop stops.
+                Do
+                    ' Contains is case-sensitive, so only identity strings with upper-case "CMW"
+                    ' count as CMW instruments.
+                    If IDNSList(i).Contains("CMW") = False Then
+                        ' ReDim to Length - 2 gives an array one element shorter. For Length 1
+                        ' this is ReDim x(-1), which is a valid empty array.
+                        ReDim ModifiedGPIBAddresses(GPIBAddresses.Length - 1 - 1)
+                        ReDim ModifiedIdNList(IDNSList.Length - 1 - 1)
+                        'Remove specific array position
+
+                        'assign all the data in range [0, locationToRemove-1] to the new array:
+                        If i > 0 Then
+                            For j = 0 To i - 1
+                                ModifiedGPIBAddresses(j) = GPIBAddresses(j)
+                                ModifiedIdNList(j) = IDNSList(j)
+                            Next
+                        End If
+
+                        'assign all the data in range [locationToRemove+1, arr.Length-1] to the new array:
+                        If i < GPIBAddresses.Length - 1 Then
+                            ' Copies the tail one place to the left. With Length 4 and i 1,
+                            ' elements 2 and 3 go to slots 1 and 2.
+                            For j = i To GPIBAddresses.Length - 1 - 1
+                                ModifiedGPIBAddresses(j) = GPIBAddresses(j + 1)
+                                ModifiedIdNList(j) = IDNSList(j + 1)
+                            Next
+                        End If
+                        GPIBAddresses = ModifiedGPIBAddresses
+                        IDNSList = ModifiedIdNList
+
+                    Else
+                        i = i + 1
+                    End If
+                Loop While i < GPIBAddresses.Length
+
+            End If
+
+            'First handle GPIB addresses
+            For i = 0 To IDNSList.Length - 1
+                If GPIBAddresses(i) <> Nothing And IDNSList(i) <> Nothing Then
+                    If IDNSList(i).Contains("CMW") Then
+                        ' Items are added in array order, so after filtering a combo index equals
+                        ' the GPIB array index. The selection search below uses that index.
+                        CMWGPIBComboBox.Items.Add("GPIB0" & "::" & GPIBAddresses(i).ToString & "| " & IDNSList(i).ToString)
+                        CMWGPIBRadioButton.Enabled = True
+                    Else
+                        CMWGPIBRadioButton.Enabled = False
+                        If CMWGPIBRadioButton.Checked Then
+                            CMWOffRadioButton.Checked = True
+                        End If
+                    End If
+                End If
+            Next
+
+            If CMWGPIBComboBox.Items.Count <> 0 Then
+                CMWGPIBComboBox.Enabled = True
+            End If
+
+
+            'Next handle TCPIP/LAN addresses
+            For i = 0 To IDNSListLAN.Length - 1
+                If IDNSListLAN(i) <> Nothing And TCPIPAddresses(i) <> Nothing Then
+                    If IDNSListLAN(i).Contains("CMW") Then
+                        CMWLANComboBox.Items.Add("TCPIP0" & "::" & TCPIPAddresses(i) & "| " & IDNSListLAN(i))
+                        CMWLANRadioButton.Enabled = True
+                    Else
+                        CMWLANRadioButton.Enabled = False
+                        If CMWLANRadioButton.Checked Then
+                            CMWOffRadioButton.Checked = True
+                        End If
+                    End If
+                End If
+            Next
+
+            If CMWLANComboBox.Items.Count <> 0 Then
+                CMWLANComboBox.Enabled = True
+            End If
+
+
+            'Next handle USB addresses
+            For i = 0 To IDNSListUSB.Length - 1
+                If IDNSListUSB(i) <> Nothing And USBAddresses(i) <> Nothing Then
+                    If IDNSListUSB(i).Contains("CMW") Then
+                        CMWUSBComboBox.Items.Add(USBAddresses(i) & "| " & IDNSListUSB(i))
+                        CMWUSBRadioButton.Enabled = True
+                    Else
+                        CMWUSBRadioButton.Enabled = False
+                        If CMWUSBRadioButton.Checked Then
+                            CMWOffRadioButton.Checked = True
+                        End If
+                    End If
+                End If
+            Next
+
+            If CMWUSBComboBox.Items.Count <> 0 Then
+                CMWUSBComboBox.Enabled = True
+            End If
+
+
+            'Find current CMW GPIB Address in available Addresses
+            If CMWGPIBAddress > -1 Then
+                ' If an address appears more than once, the last match wins.
+                For i = 0 To GPIBAddresses.Length - 1
+                    If GPIBAddresses(i) = CMWGPIBAddress Then
+                        CMWGPIBComboBox.SelectedIndex = i
+                        SelectedNumber = True
+                    End If
+                Next
+
+                'If number is not recognized, select first available address
+                If SelectedNumber = False And GPIBAddresses.Length = 1 Then
+                    CMWGPIBComboBox.SelectedIndex = 0
+                End If
+            End If
+
+
+            'Find current CMW TCPIP Address in available Addresses
+            If CMWTCPIPAddress.Length > 0 Then
+                ' The array index is used as the combo index. These agree only while every LAN
+                ' entry was added to the combo.
+                For i = 0 To TCPIPAddresses.Length - 1
+                    If TCPIPAddresses(i) = CMWTCPIPAddress Then
+                        CMWLANComboBox.SelectedIndex = i
+                        SelectedStringLAN = True
+                    End If
+                Next
+
+                'If TCPIP Address is not found, choose first available address
+                If SelectedStringLAN = False And TCPIPAddresses.Length = 1 Then
+                    CMWLANComboBox.SelectedIndex = 0
+                End If
+            End If
+
+
+            'Find current CMW USB Address in available Addresses
+            If CMWUSBAddress.Length > 0 Then
+                For i = 0 To USBAddresses.Length - 1
+                    If USBAddresses(i) = CMWUSBAddress Then
+                        CMWUSBComboBox.SelectedIndex = i
+                        SelectedStringUSB = True
+                    End If
+                Next
+
+                'If USB Address is not found, choose first available address
+                If SelectedStringUSB = False And USBAddresses.Length = 1 Then
+                    CMWUSBComboBox.SelectedIndex = 0
+                End If
+            End If
+        Else
+            ' With no instruments found, remote control is switched off and the status shows not
+            ' connected.
+            MessageBox.Show("No CMW devices found.", "CMW remote control", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ConnectCMW = False
+            CMWOffRadioButton.Checked = True
+            CMWToolStripStatusLabel.Text = "CMW: NC"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Closes the connection and clears the status and ID shown for it.
+    ''' </summary>
+    Private Sub CloseCMWInterface()
+        CMWInterface.Close()
+        CMWToolStripStatusLabel.Text = "CMW: NC"
+        CMWIDTextBox.Text = String.Empty
+    End Sub
+
+    ''' <summary>
+    ''' Opens the connection for "GPIB", "TCPIP" or "USB" with the stored address. On failure it
+    ''' warns and switches remote control off.
+    ''' </summary>
+    Private Sub OpenCMWInterface(ByVal ConnectionType As String)
+        Dim e As Exception
+
+        Try
+            Select Case ConnectionType
+                Case "GPIB"
+                    If CMWInterface.Open(CMWGPIBAddress) = True Then
+                        CMWToolStripStatusLabel.Text = "CMW: GPIB"
+                    End If
+                Case "TCPIP"
+                    If CMWInterface.Open(CMWTCPIPAddress, False) = True Then
+                        CMWToolStripStatusLabel.Text = "CMW: LAN"
+                    End If
+                Case "USB"
+                    If CMWInterface.Open(CMWUSBAddress, True) = True Then
+                        CMWToolStripStatusLabel.Text = "CMW: USB"
+                    End If
+
+            End Select
+
+            ' IsOpen is checked after the Select, so an unrecognised ConnectionType also ends in
+            ' the failure branch and resets the UI to "off".
+            If Not CMWInterface.IsOpen Then
+                MessageBox.Show("Specified CMW connection could not be established." & vbNewLine &
+                                "In case of TCP/IP (LAN) connection," & vbNewLine &
+                                "please check the current IP address on the CMW!",
+                                Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+
+                CMWOffRadioButton.Checked = True
+                ConnectCMW = False
+                CMWToolStripStatusLabel.Text = "CMW: NC"
+            Else
+                ' *IDN? is the IEEE 488.2 identification query; its reply is shown as the
+                ' instrument ID.
+                CMWIDTextBox.Text = CMWInterface.Query("*IDN?")
+
+            End If
+
+        Catch ex As Exception
+            e = ex
+            Throw e
+
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads the identity of the registered mobile from the CMW into MEIDTextBox.
+    ''' </summary>
+    Private Sub GetMobileIdFromCMW()
+        Dim MobileId As String = String.Empty
+
+        If CMWInterface.IsOpen = True AndAlso CMWRemote.IsPresent Then
+            ' The timeout is set before the registration and identity queries below.
+            CMWInterface.Timeout = 1000
+            Dim Ran As RANDescription = CMWRemote.GetRAN
+
+            If CMWRemote.MobileIsRegistered(Ran) = True Then
+                MobileId = CMWRemote.GetMobileID(Ran)
+                ' Strips the surrounding quotes from the reply. For example, "123456" in quotes
+                ' becomes 123456.
+                If MobileId.StartsWith("""") Then
+                    MobileId = MobileId.Substring(1)
+                End If
+                MobileId = MobileId.Remove(MobileId.LastIndexOf(""""c))
+
+            End If
+        End If
+
+        ' The box is cleared when the instrument is closed, absent or the mobile is not
+        ' registered.
+        MEIDTextBox.Text = MobileId
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Resets the position of the summary page at the end of the printing of a report
+    ''' </summary>
+    Private Sub RPT_EndPrint() Handles RPT.EndPrint
+        ' Resets the page position and row index, so the next print starts at the first row.
+        CurrentPosition = 0
+        CurrentRowIndex = 0
+    End Sub
+
+
+#Region "Calibration handling"
+
+    ''' <summary>
+    ''' Starts microphone calibration
+    ''' </summary>
+    Private Sub MicCalibrationButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MicCalibrationButton.Click
+        Call ResetErrorLabel()
+        Call MicCalibration()
+        Call ResetProgressBar()
+        ' Mouth calibration becomes available once a microphone calibration has run; loading a
+        ' microphone file does the same.
+        MouthCalibrationButton.Enabled = True
+
+    End Sub
+
+    ''' <summary>
+    ''' Starts mouth calibration
+    ''' </summary>
+    Private Sub MouthCalibrationButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MouthCalibrationButton.Click
+        Call ResetErrorLabel()
+        Call MouthCalibration()
+        Call ResetProgressBar()
+    End Sub
+
+    ''' <summary>
+    ''' Starts ear calibration
+    ''' </summary>
+    Private Sub EarCalibrationButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EarCalibrationButton.Click
+        Call ResetErrorLabel()
+        Call EarCalibration()
+        Call ResetProgressBar()
+    End Sub
+
+    ''' <summary>
+    ''' Loads microphone calibration file
+    ''' </summary>
+    Private Sub OpenMicFileButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenMicFileButton.Click
+        With OpenFileDialog1
+            .Title = "Microphone calibration file"
+            .Filter = "Microphone calibration files (*.icl)|*.icl"
+            .InitialDirectory = CalibDir
+            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                MicCalFileTextBox.Text = .FileName
+                Call ReadCalibration(MicCalFileTextBox.Text, ProcessID.MIC)
+                ' 93.98 dB is the ratio of 1 Pa to 20 µPa, so CalValue is read as dBV for 20 µPa.
+                ' For example, -120 gives -26.02 dBV/Pa, which is 50.00 mV/Pa.
+                MicCalValueTextBox.Text = (1000 * 10 ^ ((_CalibrationDevice(ProcessID.MIC).CalValue + 93.98) / 20)).ToString("0.00") & " mV/Pa"
+                MouthCalibrationButton.Enabled = True
+                ' Remembers the folder of the chosen file, so the next calibration dialog opens
+                ' there.
+                CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"c))
+            End If
+        End With
+
+    End Sub
+
+    ''' <summary>
+    ''' Loads ear calibration file
+    ''' </summary>
+    Private Sub OpenEarFileButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenEarFileButton.Click
+        With OpenFileDialog1
+            .Title = "Art. ear calibration file"
+            .Filter = "Ear calibration files (*.icl)|*.icl"
+            .InitialDirectory = CalibDir
+            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                EarCalFileTextBox.Text = .FileName
+                Call ReadCalibration(EarCalFileTextBox.Text, ProcessID.EAR)
+                ' Same conversion as the microphone. For example, CalValue -110 gives -16.02
+                ' dBV/Pa, about 158.30 mV/Pa.
+                EarCalValueTextBox.Text = (1000 * 10 ^ ((_CalibrationDevice(ProcessID.EAR).CalValue + 93.98) / 20)).ToString("0.00") & " mV/Pa"
+                CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"c))
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Loads mouth calibration file
+    ''' </summary>
+    Private Sub OpenMouthFileButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenMouthFileButton1.Click
+        With OpenFileDialog1
+            .Title = "Mouth calibration file"
+            .Filter = "Mouth calibration files (*.ocl)|*.ocl"
+            .InitialDirectory = CalibDir
+            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                MouthCalFileTextBox.Text = .FileName
+                Call ReadCalibration(MouthCalFileTextBox.Text, ProcessID.MOUTH)
+                ' The mouth value is shown unconverted, in dBV for 20 µPa.
+                MouthCalValueTextBox.Text = _CalibrationDevice(ProcessID.MOUTH).CalValue.ToString("#.##") & " dBV for 20 uPa"
+                CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"c))
+            End If
+        End With
+    End Sub
+
+#End Region
+
+
+#Region "Diagnostic reference signal data handling"
+
+    ''' <summary>
+    ''' Send and spectrum calibrate decoder reference signal
+    ''' </summary>
+    Private Sub DecoderCalEnterButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DecoderCalEnterButton2.Click
+        DecoderCalEnter()
+    End Sub
+
+
+    ''' <summary>
+    ''' Browse and send decoder reference signal
+    ''' </summary>
+    Private Sub DecoderCalBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DecoderCalBrowseButton.Click
+        DecoderCalBrowse()
+
+    End Sub
+
+    ''' <summary>
+    ''' Play back and record encoder reference signal
+    ''' </summary>
+    Private Sub EncoderCalEnterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EncoderCalEnterButton.Click
+        EncoderCalEnter()
+
+    End Sub
+
+    ''' <summary>
+    ''' Browse and play back encoder reference signal
+    ''' </summary>
+    Private Sub EncoderCalBrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EncoderCalBrowseButton.Click
+        EncoderCalBrowse()
+
+    End Sub
+
+    Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
+        AddSignal()
+
+        ' Both ignore counts can reach at most one less than the number of signals, so at least
+        ' one signal remains.
+        IgnoreHighestNumericUpDown.Maximum = SignalList.Rows.Count - 1
+        IgnoreLowestNumericUpDown.Maximum = SignalList.Rows.Count - 1
+
+        CheckIgnoreSettings()
+
+    End Sub
+
+    Private Sub EditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditButton.Click
+        EditSignal(SignalDataGrid.CurrentRowIndex)
+
+    End Sub
+
+    Private Sub RemoveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
+        DeleteSignal(SignalDataGrid.CurrentRowIndex)
+
+        If SignalList.Rows.Count > 0 Then
+            ' Values are lowered to the new limit before Maximum shrinks, so both controls stay
+            ' within Count - 1. With an empty list the limits are left as they were.
+            If IgnoreHighestNumericUpDown.Value > SignalList.Rows.Count - 1 Then
+                IgnoreHighestNumericUpDown.Value = SignalList.Rows.Count - 1
+            End If
+
+            If IgnoreLowestNumericUpDown.Value > SignalList.Rows.Count - 1 Then
+                IgnoreLowestNumericUpDown.Value = SignalList.Rows.Count - 1
+            End If
+
+            IgnoreHighestNumericUpDown.Maximum = SignalList.Rows.Count - 1
+            IgnoreLowestNumericUpDown.Maximum = SignalList.Rows.Count - 1
+        End If
+
+        CheckIgnoreSettings()
+
+    End Sub
+
+    Private Sub UpButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpButton.Click
+        Dim i As Integer
+
+        'Get the current position in the DataGrid
+        i = SignalDataGrid.CurrentRowIndex
+
+        'Move up the signal
+        MoveUp(SignalDataGrid.Item(SignalDataGrid.CurrentRowIndex, 0))
+
+        'Set the current position to the position above
+        SignalDataGrid.CurrentRowIndex = i - 1
+    End Sub
+
+    Private Sub DownButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownButton.Click
+        Dim i As Integer
+
+        'Get the current position in the DataGrid
+        i = SignalDataGrid.CurrentRowIndex
+
+        'Move down the signal
+        MoveDown(SignalDataGrid.Item(SignalDataGrid.CurrentRowIndex, 0))
+
+        'Set the current position to the position below
+        SignalDataGrid.CurrentRowIndex = i + 1
+    End Sub
+
+
+    Private Sub SignalDataGrid_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SignalDataGrid.CurrentCellChanged
+        'Protect against not enabling the Up and Down buttons when necessary
+
+        UpButton.Enabled = SignalDataGrid.CurrentRowIndex > 0
+        DownButton.Enabled = SignalDataGrid.CurrentRowIndex < SignalList.Rows.Count - 1
+    End Sub
+
+
+#End Region
+
+
+#Region "Control handlers"
+
+
+    Private Sub EarComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EarComboBox.SelectedIndexChanged
+        ' SelectedIndex is -1 when nothing is chosen. The buttons are enabled on a selection and
+        ' never disabled here.
+        If EarComboBox.SelectedIndex >= 0 Then
+            EarCalibrationButton.Enabled = True
+            OpenEarFileButton.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Changes error label color back to default green
+    ''' </summary>
+    Private Sub ResetErrorLabel()
+        ErrorToolStripStatusLabel.Text = "No error"
+        ErrorToolStripStatusLabel.BackColor = Color.LightGreen
+    End Sub
+
+    ''' <summary>
+    ''' Changes error label color to red and writes error message
+    ''' </summary>
+    ''' <param name="ErrorString">Error message</param>
+    Private Sub ProgMonitor_ErrorChanged(ByVal ErrorString As String) Handles ProgMonitor.ErrorChanged
+        ErrorToolStripStatusLabel.Text = ErrorString
+        ErrorToolStripStatusLabel.BackColor = Color.LightCoral
+    End Sub
+
+    ''' <summary>
+    ''' Changes progress bar value based on program monitoring class property
+    ''' </summary>
+    ''' <param name="State">Progress bar value</param>
+    Private Sub ProgMonitor_ProgressBarStateChanged(ByVal State As Double) Handles ProgMonitor.ProgressBarStateChanged
+        If State <= 100 Then
+            ' Values above 100 are ignored, not clamped, so the bar keeps its last value.
+            ToolStripProgressBar1.Value = Math.Round(State)
+        End If
+    End Sub
+
+
+    ''' <summary>
+    ''' Reset progress bar value in program monitoring class and main window
+    ''' </summary>
+    Private Sub ResetProgressBar()
+        ' Resets both the bar and the monitoring counter, so the next run starts from 0.
+        ToolStripProgressBar1.Value = 0
+        ProgramMonitoring.Progress = 0
+    End Sub
+
+    ''' <summary>
+    ''' Change status label text based on program monitoring class property
+    ''' </summary>
+    ''' <param name="StatusString">Text string to write</param>
+    Private Sub ProgMonitor_StatusChanged(ByVal StatusString As String) Handles ProgMonitor.StatusChanged
+        StatusToolStripStatusLabel.Text = StatusString
+    End Sub
+
+    ''' <summary>
+    ''' Appends the latest trace to the dropdown menu, removes oldest command if dropdown has more than 10 entries
+    ''' </summary>
+    ''' <param name="TraceString">Trace string</param>
+    Private Sub ProgMonitor_TraceAppended(ByVal TraceString As String) Handles ProgMonitor.TraceAppended
+        TraceToolStripDropDownButton.DropDownItems.Add(TraceString)
+        ' Keeps only the 10 most recent traces; the oldest is dropped first.
+        If TraceToolStripDropDownButton.DropDownItems.Count > 10 Then
+            TraceToolStripDropDownButton.DropDownItems.RemoveAt(0)
+        End If
+    End Sub
+#End Region
+
+    Private Sub CMWLANEnterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim ResForm1 As Form2
+
+        Try
+            CloseCMWInterface()
+
+            'Open Form2 to enter the IP address
+            ResForm1 = New Form2()
+            ResForm1.Text = "enter IP address"
+            ResForm1.Textstring = ""
+
+            ' Only an OK result adds the typed address, selects it and tries to connect.
+            If ResForm1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                CMWLANComboBox.Items.Add(ResForm1.Textstring)
+                CMWLANRadioButton.Enabled = True
+                CMWLANComboBox.Enabled = True
+                ' Selects the new entry, which is always the last item.
+                CMWLANComboBox.SelectedIndex = CMWLANComboBox.Items.Count - 1
+
+
+                ' The typed address becomes current before opening, so OpenCMWInterface uses it.
+                CMWTCPIPAddress = ResForm1.Textstring
+                Call OpenCMWInterface("TCPIP")
+
+                If CMWInterface.IsOpen Then
+                    ' The handler flag is cleared so that checking the LAN button does not run its
+                    ' CheckedChanged handler. That handler would close and reopen the connection
+                    ' just opened.
+                    CMWRadioButtonEventHandling = False
+                    CMWLANRadioButton.Checked = True
+                    CMWRadioButtonEventHandling = True
+                End If
+
+            End If
+
+            ResForm1.Close()
+            ResForm1.Dispose()
+            ResForm1 = Nothing
+
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub CMWGPIBRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' The radio handlers do nothing while CMWRadioButtonEventHandling is False. Code that sets
+        ' Checked programmatically relies on this.
+        If CMWRadioButtonEventHandling = True Then
+
+            CloseCMWInterface()
+
+            If CMWGPIBRadioButton.Checked Then
+                OpenCMWInterface("GPIB")
+            End If
+        End If
+    End Sub
+
+    Private Sub CMWLANRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If CMWRadioButtonEventHandling Then
+
+            CloseCMWInterface()
+
+            If CMWLANRadioButton.Checked Then
+                ' A LAN connection needs a selected combo entry; otherwise the user is warned and
+                ' nothing opens.
+                If Not CMWLANComboBox.SelectedItem Is Nothing Then
+                    CMWTCPIPAddress = CMWLANComboBox.SelectedItem
+                    Call OpenCMWInterface("TCPIP")
+                Else
+                    MessageBox.Show("No CMW selected!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub CMWUSBRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        If CMWRadioButtonEventHandling Then
+
+            CloseCMWInterface()
+
+            If CMWUSBRadioButton.Checked Then
+                OpenCMWInterface("USB")
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Calibrates the downlink reference spectrum for each distinct signal in the signal list.
+    ''' </summary>
+    Private Sub DownlinkReferenceListButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownlinkReferenceListButton.Click
+        Dim CurSignal As String
+        Dim ProcessedSignals As String() = New String() {}
+        Dim i As Integer
+
+        Call ResetErrorLabel()
+
+        ProgramMonitoring.Progress = 0
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        If XMLData.Tables("Signal").Rows.Count > 0 Then
+            ' Six progress units per list row; 4 rows give 24. Duplicate rows count toward the
+            ' maximum but are calibrated once.
+            ProgramMonitoring.MaxProgress = 6 * XMLData.Tables("Signal").Rows.Count
+
+            For i = 0 To XMLData.Tables("Signal").Rows.Count - 1
+
+                CurSignal = XMLData.Tables("Signal").Rows(i)("FolderPath") & "\" & XMLData.Tables("Signal").Rows(i)("Name")
+
+                ' Each path is checked against the paths already calibrated in this run, so a
+                ' signal listed twice is processed once.
+                If Not IsContained(CurSignal, ProcessedSignals) Then
+                    Call DownlinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                    ' ReDim Preserve x(Length) grows the array by one element and keeps its
+                    ' contents; the new last slot is filled next.
+                    ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                    ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                End If
+            Next
+        Else
+            MessageBox.Show("Signal list is empty.", "DL Ref. Spec. Cal.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+    End Sub
+
+    Private Sub DownlinkReferenceSelectButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownlinkReferenceSelectButton.Click
+        Dim StrArray As String()
+        Dim CurSignal As String
+        Dim ProcessedSignals As String() = New String() {}
+
+        Call ResetErrorLabel()
+
+        ProgramMonitoring.Progress = 0
+
+        ProgramMonitoring.MaxProgress = 6
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        With OpenFileDialog1
+            .Title = "Speech signal"
+            .Filter = "Wave files (*.wav)|*.wav"
+            .InitialDirectory = SignalDir
+            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                StrArray = .FileNames
+
+                For Each CurSignal In StrArray
+                    If Not IsContained(CurSignal, ProcessedSignals) Then
+                        Call DownlinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                        ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                        ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                    End If
+                Next
+
+                ' Remembers the folder of the first selected file for the next dialog.
+                SignalDir = StrArray(0).Remove(StrArray(0).LastIndexOf("\"))
+            End If
+        End With
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+
+    End Sub
+
+    ''' <summary>
+    ''' Calibrates the downlink reference spectrum for every source wav file in the working
+    ''' directory.
+    ''' </summary>
+    Private Sub DownlinkReferenceAllButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownlinkReferenceAllButton.Click
+        Dim SignalsToCal As String() = New String() {}
+        Dim CurSignal As String
+        Dim StrArray As String()
+        Dim ProcessedSignals As String() = New String() {}
+
+        Call ResetErrorLabel()
+
+        ProgramMonitoring.Progress = 0
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        'Get all file in the working directory
+        StrArray = System.IO.Directory.GetFiles(ProgramMonitoring.WorkingDir, "*.wav")
+
+        'Only add original wav files to the array, not those generated during the enchancement process
+        For Each CurSignal In StrArray
+
+            ' Files whose base name ends in "_eq" are skipped. For example, "speech_eq.wav" is
+            ' skipped and "speech.wav" is kept. GetFiles with "*.wav" guarantees a dot for
+            ' LastIndexOf.
+            If Not CurSignal.Remove(CurSignal.LastIndexOf("."c)).EndsWith("_eq") Then
+                ReDim Preserve SignalsToCal(SignalsToCal.Length)
+                SignalsToCal(SignalsToCal.Length - 1) = CurSignal
+            End If
+        Next
+
+        ' Six progress units per file found; 3 files give 18.
+        ProgramMonitoring.MaxProgress = 6 * SignalsToCal.Length
+
+        For Each CurSignal In SignalsToCal
+            If Not IsContained(CurSignal, ProcessedSignals) Then
+                Call DownlinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+            End If
+        Next
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+    End Sub
+
+    Private Sub UplinkReferenceListButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UplinkReferenceListButton.Click
+        Dim CurSignal As String
+        Dim ProcessedSignals As String() = New String() {}
+        Dim i As Integer
+
+        Call ResetErrorLabel()
+
+        ProgramMonitoring.Progress = 0
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        If XMLData.Tables("Signal").Rows.Count > 0 Then
+            ProgramMonitoring.MaxProgress = 6 * XMLData.Tables("Signal").Rows.Count
+
+            ' Prompts before playback so the reference microphone is in place for every signal in
+            ' the loop.
+            MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+
+            For i = 0 To XMLData.Tables("Signal").Rows.Count - 1
+
+                CurSignal = XMLData.Tables("Signal").Rows(i)("FolderPath") & "\" & XMLData.Tables("Signal").Rows(i)("Name")
+
+                If Not IsContained(CurSignal, ProcessedSignals) Then
+                    Call UplinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                    ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                    ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                End If
+            Next
+        Else
+            MessageBox.Show("Signal list is empty.", "DL Ref. Spec. Cal.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+    End Sub
+
+    Private Sub UplinkReferenceSelectButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim StrArray As String()
+        Dim CurSignal As String
+        Dim ProcessedSignals As String() = New String() {}
+
+        Call ResetErrorLabel()
+
+        ProgramMonitoring.Progress = 0
+
+        ProgramMonitoring.MaxProgress = 6
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        With OpenFileDialog1
+            .Title = "Speech signal"
+            .Filter = "Wave files (*.wav)|*.wav"
+            .InitialDirectory = SignalDir
+            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+
+                MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+
+                StrArray = .FileNames
+                For Each CurSignal In StrArray
+                    If Not IsContained(CurSignal, ProcessedSignals) Then
+                        Call UplinkReferenceSpectrumCalibration(CurSignal)
+                        ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                        ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                    End If
+                Next
+                SignalDir = StrArray(0).Remove(StrArray(0).LastIndexOf("\"))
+            End If
+        End With
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+    End Sub
+
+    ''' <summary>
+    ''' Calibrates the uplink reference spectrum for every source wav file in the working directory.
+    ''' </summary>
+    Private Sub UplinkReferenceAllButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim SignalsToCal As String() = New String() {}
+        Dim CurSignal As String
+        Dim StrArray As String()
+        Dim ProcessedSignals As String() = New String() {}
+
+        Call ResetErrorLabel()
+
+        ProgramMonitoring.Progress = 0
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        'Get all file in the working directory
+        StrArray = System.IO.Directory.GetFiles(ProgramMonitoring.WorkingDir, "*.wav")
+
+        'Only add original wav files to the array, not those generated during the enchancement process
+        For Each CurSignal In StrArray
+            If Not CurSignal.Remove(CurSignal.LastIndexOf("."c)).EndsWith("_eq") Then
+                ReDim Preserve SignalsToCal(SignalsToCal.Length)
+                SignalsToCal(SignalsToCal.Length - 1) = CurSignal
+            End If
+        Next
+
+        ' With no source files, the user is warned and no calibration runs.
+        If SignalsToCal.Length > 0 Then
+            ProgramMonitoring.MaxProgress = 6 * SignalsToCal.Length
+
+            MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+
+            For Each CurSignal In SignalsToCal
+                If Not IsContained(CurSignal, ProcessedSignals) Then
+                    Call UplinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                    ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                    ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                End If
+            Next
+        Else
+            MessageBox.Show("No wav files found in directory '" & ProgramMonitoring.WorkingDir & "'.", "UL Ref. Spec. Cal.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End If
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+    End Sub
+
+
+    Private Sub CMWGPIBComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim SelectedGPIBString As String
+        SelectedGPIBString = CMWGPIBComboBox.SelectedItem
+        ' Substring(7) skips the seven characters of "GPIB0::" added when the item was built. Val
+        ' then reads digits up to the "|". For example, "GPIB0::20| ..." gives 20.
+        CMWGPIBAddress = Val(SelectedGPIBString.Substring(7))
+        If ConnectCMW = True Then
+
+            ' Reconnects only when the active connection type is GPIB; otherwise the address is
+            ' just stored.
+            If CMWConnectionType = "GPIB" Then
+                CloseCMWInterface()
+                Call OpenCMWInterface("GPIB")
+            End If
+        End If
+    End Sub
+
+    Private Sub CMWLANComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        CMWTCPIPAddress = CMWLANComboBox.SelectedItem
+        If ConnectCMW = True Then
+
+            ' Reconnects only when the active connection type is TCPIP.
+            If CMWConnectionType = "TCPIP" Then
+                CloseCMWInterface()
+                Call OpenCMWInterface("TCPIP")
+            End If
+        End If
+    End Sub
+
+    Private Sub CMWUSBComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim strString As String = CMWUSBComboBox.SelectedItem.ToString
+        ' The USB address is everything before the last "|". For example, "USB0::X| ID" gives
+        ' "USB0::X".
+        CMWUSBAddress = strString.Remove(strString.LastIndexOf("|"c))
+        If ConnectCMW = True Then
+
+            If CMWConnectionType = "USB" Then
+                CloseCMWInterface()
+                Call OpenCMWInterface("USB")
+            End If
+        End If
+    End Sub
+
+
+    Private Sub CMWSearchButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Call CMWSettings()
+
+    End Sub
+End Class
