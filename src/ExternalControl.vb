@@ -32,7 +32,7 @@ Public Class ExternalControl
     Private _TCPIPIsOpen As Boolean = False
     Private _USBIsOpen As Boolean = False
 
-    Private AnnouncementBox As New Announcement()
+    Private AnnouncementBox As New Measuring()
 #End Region
 
 #Region "GPIB Helper Functions"

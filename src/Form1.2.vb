@@ -192,7 +192,7 @@ Partial Public Class Form1
                             ' once and ends the check.
                             If RepairForm.ApplyToAll Then
                                 For Each FilePath In Directory.GetFiles(ProgramDir & "\Files")
-                                    NewFilePath = ProgramMonitoring.WorkingDir & "\" & FilePath.Substring(FilePath.LastIndexOf("\"c) + 1)
+                                    NewFilePath = ProgramMonitoring.WorkingDir & "\" & Path.GetFileName(FilePath)
                                     File.Copy(FilePath, NewFilePath, True)
                                 Next
                                 Exit Sub
@@ -212,6 +212,27 @@ Partial Public Class Form1
 #End Region
 
 #Region "CalibrationData"
+
+    ''' <summary>
+    ''' Slot of a device in _CalibrationDevice; also the channel number of ReadCalibration.
+    ''' </summary>
+    Public Enum ProcessID As Byte
+        MOUTH = 0
+        MIC = 1
+        EAR = 2
+    End Enum
+
+    ''' <summary>
+    ''' One device's calibration, in the field order of the binary .icl/.ocl records.
+    ''' </summary>
+    Public Structure CalibrationData
+        Public Usage As Byte
+        Public CalValue As Double
+        Public TargetLevel As Double
+        Public CalLowerFrequency As Decimal
+        Public CalUpperFrequency As Decimal
+        Public EqualizationFileName As String
+    End Structure
 
 #End Region
 

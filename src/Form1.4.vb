@@ -309,7 +309,7 @@ Partial Public Class Form1
             If Directory.Exists(ProgramDir & "\Files") Then
                 For Each FileName In Directory.GetFiles(ProgramDir & "\Files")
                     TargetPath = WorkingDir & "\" & _
-                                 FileName.Substring(FileName.LastIndexOf("\"c) + 1)
+                                 Path.GetFileName(FileName)
                     ' The folder was just created and is empty, so no overwrite is needed. The
                     ' update path below does overwrite.
                     File.Copy(FileName, TargetPath)
@@ -335,7 +335,7 @@ Partial Public Class Form1
                     If Directory.Exists(ProgramDir & "\Files") Then
                         For Each FileName In Directory.GetFiles(ProgramDir & "\Files")
                             TargetPath = WorkingDir & "\" & _
-                                         FileName.Substring(FileName.LastIndexOf("\"c) + 1)
+                                         Path.GetFileName(FileName)
                             File.Copy(FileName, TargetPath, True)
                         Next
                         WriteVersionFile()
@@ -410,7 +410,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CloseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitButton1.Click, CloseButton1.Click, CloseButton2.Click, CloseButton3.Click, CloseButton4.Click, CloseButton5.Click
         Me.Close()
     End Sub
 

@@ -16,6 +16,15 @@ Partial Public Class Form1
 
 #Region "Data Structures"
 
+    Private Enum ReportMode
+        All
+        Selected
+    End Enum
+
+    Private Enum SourceMode
+        Quality
+    End Enum
+
     Private ChosenMode As ReportMode
     Private ReportDataSource As SourceMode
 

@@ -51,7 +51,7 @@ Partial Public Class Form1
             ' Initializations
             Call InitiateUpx("localhost")
 
-            If Not UplinkDelay(_CalibrationDevice(0), DecoderCalValue, Dly) Then
+            If Not Measurements.UplinkDelay(_CalibrationDevice(0), DecoderCalValue, Dly) Then
                 MeasureBox.Hide()
                 ProcessErrorMessage("Uplink test", "Delay measurement not successful", String.Empty, "Dly Fail")
                 FileSystem.FileClose()
@@ -130,7 +130,7 @@ Partial Public Class Form1
                 ' Recording always uses Fullband, and BW is applied only later in UplinkResponse
                 ' and the diagram. The gain term is 10^((CalValue + 94) / 20); for example,
                 ' CalValue −54 gives 100.
-                If Not PlayAndRecord(VoiceSetFile, CStr(ResultFile), WorkingDir & "\snd" & Input.ToString & ".wav", 10 ^ ((_CalibrationDevice(0).CalValue + 94) / 20), CalLevel, 1, ProgramMonitoring.Channels.Channel2, True, DecoderCalValue, 1, String.Empty, String.Empty, Dly, CodecBandwidth.Fullband, MinLevel) Then
+                If Not Measurements.PlayAndRecord(VoiceSetFile, CStr(ResultFile), WorkingDir & "\snd" & Input.ToString & ".wav", 10 ^ ((_CalibrationDevice(0).CalValue + 94) / 20), CalLevel, 1, ProgramMonitoring.Channels.Channel2, True, DecoderCalValue, 1, String.Empty, String.Empty, Dly, CodecBandwidth.Fullband, MinLevel) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Recording not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -170,7 +170,7 @@ Partial Public Class Form1
                 Delay(10)
 
                 ' Calculating MOS
-                If Not StartOfflinePOLQA(VoiceSetFile, SignalFile & ".wav", WorkingDir & "\snd" & Input.ToString & ".wav") Then
+                If Not Measurements.StartOfflinePOLQA(VoiceSetFile, SignalFile & ".wav", WorkingDir & "\snd" & Input.ToString & ".wav") Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Evaluation not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -185,7 +185,7 @@ Partial Public Class Form1
                 ' Calculate sending response
                 If (LRSingleRadioButton.Checked And LRSignalNumericUpDown.Value = Input) Or LRAllRadioButton.Checked Then
                     SLR = New Curve()
-                    If Not UplinkResponse(XMLData.Tables("Signal").Rows(Input - 1).Item("Name"), WorkingDir & "\snd" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), DecoderCalValue, SLR, MeanSLR) Then
+                    If Not Measurements.UplinkResponse(XMLData.Tables("Signal").Rows(Input - 1).Item("Name"), WorkingDir & "\snd" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), DecoderCalValue, SLR, MeanSLR) Then
                         MeasureBox.Hide()
                         ProcessErrorMessage("Uplink test", "Sending response calculation not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                         FileClose()
@@ -204,7 +204,7 @@ Partial Public Class Form1
                 End If
 
                 ' Receiving MOS
-                If Not GetOfflineMOS(CalibCoeff(Input - 1)) Then
+                If Not Measurements.GetOfflineMOS(CalibCoeff(Input - 1)) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Evaluation not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -246,7 +246,7 @@ Partial Public Class Form1
             End If
 
             SLRAverageTextBox.Text = MeanSLR.ToString("0.00 dB")
-            UplinkPictureBox.Image = CurveDiagram(SLR.XArray, SLR.YArray, 320, 145, BW)
+            UplinkPictureBox.Image = Measurements.CurveDiagram(SLR.XArray, SLR.YArray, 320, 145, BW)
 
 
             ' The verdict starts True and is only narrowed by enabled checks. With no check
@@ -456,7 +456,7 @@ Partial Public Class Form1
 
                 ' The gain term is 10^((CalValue + 93.98 + 25) / 20); for example, CalValue −58.98
                 ' gives 1000.
-                If Not PlayAndRecord(VoiceSetFile, CStr(ResultFile), WorkingDir & "\rcv" & Input.ToString & ".wav", EncoderCalValue, CalLevel, 2, ProgramMonitoring.Channels.Channel1, True, 10 ^ ((_CalibrationDevice(2).CalValue + 93.98 + 25) / 20), 1, String.Empty, WorkingDir & "\33_DIFF.npz", Delay, CodecBandwidth.Fullband, MinLevel) Then
+                If Not Measurements.PlayAndRecord(VoiceSetFile, CStr(ResultFile), WorkingDir & "\rcv" & Input.ToString & ".wav", EncoderCalValue, CalLevel, 2, ProgramMonitoring.Channels.Channel1, True, 10 ^ ((_CalibrationDevice(2).CalValue + 93.98 + 25) / 20), 1, String.Empty, WorkingDir & "\33_DIFF.npz", Delay, CodecBandwidth.Fullband, MinLevel) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Recording not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -487,7 +487,7 @@ Partial Public Class Form1
                 ProgramMonitoring.Delay(10)
 
                 ' Calculating MOS
-                If Not StartOfflinePOLQA(VoiceSetFile, SignalFile & ".wav", WorkingDir & "\rcv" & Input.ToString & ".wav") Then
+                If Not Measurements.StartOfflinePOLQA(VoiceSetFile, SignalFile & ".wav", WorkingDir & "\rcv" & Input.ToString & ".wav") Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Evaluation not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -503,7 +503,7 @@ Partial Public Class Form1
                     RLR = New Curve()
                     ' Downlink passes the device calibration value, whereas uplink passes
                     ' DecoderCalValue.
-                    If Not DownlinkResponse(XMLData.Tables("Signal").Rows(Input - 1).Item("Name"), WorkingDir & "\rcv" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), _CalibrationDevice(2).CalValue, RLR, MeanRLR) Then
+                    If Not Measurements.DownlinkResponse(XMLData.Tables("Signal").Rows(Input - 1).Item("Name"), WorkingDir & "\rcv" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), _CalibrationDevice(2).CalValue, RLR, MeanRLR) Then
                         MeasureBox.Hide()
                         ProcessErrorMessage("Downlink test", "Receiving response calculation not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                         FileClose()
@@ -520,7 +520,7 @@ Partial Public Class Form1
                 End If
 
                 ' Receiving MOS
-                If Not GetOfflineMOS(CalibCoeff(Input - 1)) Then
+                If Not Measurements.GetOfflineMOS(CalibCoeff(Input - 1)) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Evaluation not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -554,7 +554,7 @@ Partial Public Class Form1
             End If
 
             RLRAverageTextBox.Text = MeanRLR.ToString("0.00 dB")
-            DownlinkPictureBox.Image = CurveDiagram(RLR.XArray, RLR.YArray, 320, 145, BW)
+            DownlinkPictureBox.Image = Measurements.CurveDiagram(RLR.XArray, RLR.YArray, 320, 145, BW)
 
             DownlinkVerdict = True
 

@@ -38,12 +38,13 @@ Partial Public Class Form1
     ' Acoustic check.
     Private WithEvents ProgMonitor As New ProgramMonitoring
     Private AcousticCal As New AcousticCalFunctions
+    Private OldClipboardProfile As String = String.Empty
     '******************************************************************************************************
 
     Private ProgramDir As String = "C:\Program Files\Bellefen&Prisator\1GA69 AcousticCheck"
 
     ' Directories
-    Private WorkingDirectory As String = "D:\UPV\AcousticCheck"
+    Private WorkingDirectory As String = My.Settings.WorkingDirectory
     Private SetupDir As String = "D:\UPV\AcousticCheck"
     Private SignalDir As String = "D:\UPV\AcousticCheck"
     Private CalibDir As String = "D:\UPV\AcousticCheck"
@@ -77,6 +78,7 @@ Partial Public Class Form1
     Private CMWTCPIPAddress As String = String.Empty
     Private CMWUSBAddress As String = String.Empty
     Private CMWGPIBAddress As Integer = -1
+    Private CMWConnectionType As String = String.Empty
     Private CloseImmediately As Boolean = False
 
     ' Measure and Calculation

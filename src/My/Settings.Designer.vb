@@ -42,6 +42,15 @@ Namespace My
 				Return defaultInstance
 			End Get
 		End Property
+		
+		<Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+		 Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+		 Global.System.Configuration.DefaultSettingValueAttribute("D:\UPV\AcousticCheck")>  _
+		Public ReadOnly Property WorkingDirectory() As String
+			Get
+				Return CType(Me("WorkingDirectory"),String)
+			End Get
+		End Property
 	End Class
 End Namespace
 
