@@ -360,6 +360,8 @@ Partial Public Class Form1
         ' Gives a valid default before LoadSettings may replace it.
         DelaySignalComboBox.SelectedIndex = 0
         LoadSettings()
+        ' LoadSettings chooses the delay signal before it reads that signal's settings.
+        DelaySignalComboBox_SelectedIndexChanged(DelaySignalComboBox, EventArgs.Empty)
         If File.Exists(XMLFileName) Then XMLData.ReadXml(XMLFileName)
 
         CheckIgnoreSettings()

@@ -523,6 +523,74 @@ Partial Public Class Form1
 
 #Region "Control handlers"
 
+    ''' <summary>
+    ''' Asks for a text with Form2; Text gets the entry only on OK
+    ''' </summary>
+    Private Function EnterText(ByVal Caption As String, ByRef Text As String) As Boolean
+        Using Entry As New Form2
+            Entry.Text = Caption
+            Entry.Textstring = Text
+            EnterText = (Entry.ShowDialog() = Windows.Forms.DialogResult.OK)
+            If EnterText Then Text = Entry.Textstring
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Changes the operator name
+    ''' </summary>
+    Private Sub OperatorEditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OperatorEditButton.Click
+        Dim Name As String = OperatorTextBox.Text
+        If EnterText("Operator", Name) Then OperatorTextBox.Text = Name
+    End Sub
+
+    ''' <summary>
+    ''' Changes manufacturer, model and MEID of the device under test; a Cancel keeps all three
+    ''' </summary>
+    Private Sub DeviceEditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeviceEditButton.Click
+        Dim Boxes() As TextBox = {ManufacturerTextBox, ModelTextBox, MEIDTextBox}
+        Dim Values() As String = {ManufacturerTextBox.Text, ModelTextBox.Text, MEIDTextBox.Text}
+        Dim Captions() As String = {"Manufacturer", "Model", "MEID"}
+        For Index As Integer = 0 To 2
+            If Not EnterText(Captions(Index), Values(Index)) Then Exit Sub
+        Next
+        For Index As Integer = 0 To 2
+            Boxes(Index).Text = Values(Index)
+        Next
+    End Sub
+
+    Private Sub DUTClearButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DUTClearButton.Click
+        ManufacturerTextBox.Text = String.Empty
+        ModelTextBox.Text = String.Empty
+        MEIDTextBox.Text = String.Empty
+    End Sub
+
+    ''' <summary>
+    ''' Shows the settings of the chosen delay test signal
+    ''' </summary>
+    Private Sub DelaySignalComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelaySignalComboBox.SelectedIndexChanged
+        Dim Index As Integer = DelaySignalComboBox.SelectedIndex
+        If Index < 0 Then Exit Sub
+        ' Each box writes its own value back to the same slot, so the others stay as they are.
+        CCUplinkLevelUpDown.Value = SignalLevel1(Index)
+        CCDownlinkLevelUpDown.Value = SignalLevel2(Index)
+        SpeedFactorUpDown.Value = SpeedFactor(Index)
+        LengthUpDown.Value = CalculationLength(Index)
+        MinSNUpDown.Value = MinSN(Index)
+    End Sub
+
+    ''' <summary>
+    ''' Keeps a changed delay setting for the chosen delay test signal
+    ''' </summary>
+    Private Sub DelaySetting_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CCUplinkLevelUpDown.ValueChanged, CCDownlinkLevelUpDown.ValueChanged, SpeedFactorUpDown.ValueChanged, LengthUpDown.ValueChanged, MinSNUpDown.ValueChanged
+        Dim Index As Integer = DelaySignalComboBox.SelectedIndex
+        If Index < 0 Then Exit Sub
+        If sender Is CCUplinkLevelUpDown Then SignalLevel1(Index) = CCUplinkLevelUpDown.Value
+        If sender Is CCDownlinkLevelUpDown Then SignalLevel2(Index) = CCDownlinkLevelUpDown.Value
+        If sender Is SpeedFactorUpDown Then SpeedFactor(Index) = SpeedFactorUpDown.Value
+        If sender Is LengthUpDown Then CalculationLength(Index) = LengthUpDown.Value
+        If sender Is MinSNUpDown Then MinSN(Index) = MinSNUpDown.Value
+    End Sub
+
 
     Private Sub EarComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EarComboBox.SelectedIndexChanged
         ' SelectedIndex is -1 when nothing is chosen. The buttons are enabled on a selection and

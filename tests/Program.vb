@@ -55,13 +55,18 @@ Public Class Program
     End Function
 
     ''' <summary>
-    ''' Clicks a button or menu item of the main window.
+    ''' Clicks a button (on its tab, which is chosen first) or a menu item of the main window.
     ''' </summary>
     Public Sub Click(ByVal Name As String)
         Dim Item As Object = Control(Of Object)(Name)
         If TypeOf Item Is ToolStripItem Then
             CType(Item, ToolStripItem).PerformClick()
         Else
+            Dim Page As Control = CType(Item, Control).Parent
+            Do Until Page Is Nothing OrElse TypeOf Page Is TabPage
+                Page = Page.Parent
+            Loop
+            If Page IsNot Nothing Then Control(Of TabControl)("TabControl1").SelectedTab = CType(Page, TabPage)
             CType(Item, Button).PerformClick()
         End If
         Application.DoEvents()
