@@ -370,6 +370,21 @@ Partial Public Class Form1
         SignalDataGrid.DataSource = SignalDataView
 
         ResultsDataGrid.SetDataBinding(XMLData, "Result")
+        SetSignalCountLimits()
+
+        UPVRemote.InitiateUpx("localhost")
+        FirmwareVersionNumber = Measurements.FirmwareVersion() ' only to check if resource manager is working correctly
+        ' The current clipboard profile is stored here so that Closing can restore it on exit.
+        OldClipboardProfile = UPVRemote.UPVQuery2("SYSTem:PROFile:CLIPboard?")
+        UPVRemote.CloseUpx()
+
+        AcousticCal.WorkingDirectory = WorkingDir
+    End Sub
+
+    ''' <summary>
+    ''' Fits the Up/Down buttons, the signal selector and the ignore counts to the number of signals
+    ''' </summary>
+    Private Sub SetSignalCountLimits()
         UpButton.Enabled = SignalDataGrid.CurrentRowIndex > 0
         DownButton.Enabled = SignalDataGrid.CurrentRowIndex < SignalList.Rows.Count - 1
 
@@ -392,14 +407,6 @@ Partial Public Class Form1
             IgnoreHighestNumericUpDown.Maximum = 0
             IgnoreLowestNumericUpDown.Maximum = 0
         End If
-
-        UPVRemote.InitiateUpx("localhost")
-        FirmwareVersionNumber = Measurements.FirmwareVersion() ' only to check if resource manager is working correctly
-        ' The current clipboard profile is stored here so that Closing can restore it on exit.
-        OldClipboardProfile = UPVRemote.UPVQuery2("SYSTem:PROFile:CLIPboard?")
-        UPVRemote.CloseUpx()
-
-        AcousticCal.WorkingDirectory = WorkingDir
     End Sub
 
     Private Sub Form1_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing

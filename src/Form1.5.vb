@@ -394,7 +394,7 @@ Partial Public Class Form1
                     SignalTable.Tables("Signal").Rows.Add(TempRow)
                 Next
                 SignalTable.WriteXml(.FileName)
-                SignalListDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                SignalListDir = Path.GetDirectoryName(.FileName)
             End If
         End With
     End Sub
@@ -423,7 +423,7 @@ Partial Public Class Form1
                         Next
                         XMLData.Tables("Signal").Rows.Add(TempRow)
                     Next
-                    SignalListDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    SignalListDir = Path.GetDirectoryName(.FileName)
                 End If
             End With
         End If

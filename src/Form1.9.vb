@@ -444,7 +444,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click
+    Private Sub AddButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButton.Click, AddSignalToolStripMenuItem.Click
         AddSignal()
 
         ' Both ignore counts can reach at most one less than the number of signals, so at least
@@ -456,12 +456,14 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub EditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditButton.Click
+    Private Sub EditButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditButton.Click, EditMarkedSignalToolStripMenuItem.Click
+        If SignalList.Rows.Count = 0 Then Exit Sub
         EditSignal(SignalDataGrid.CurrentRowIndex)
 
     End Sub
 
-    Private Sub RemoveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveButton.Click
+    Private Sub RemoveButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveButton.Click, RemoveMarkedSignalToolStripMenuItem.Click
+        If SignalList.Rows.Count = 0 Then Exit Sub
         DeleteSignal(SignalDataGrid.CurrentRowIndex)
 
         If SignalList.Rows.Count > 0 Then
@@ -483,8 +485,9 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub UpButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpButton.Click
+    Private Sub UpButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UpButton.Click, MoveMarkedSignalUpToolStripMenuItem.Click
         Dim i As Integer
+        If SignalDataGrid.CurrentRowIndex < 1 Then Exit Sub
 
         'Get the current position in the DataGrid
         i = SignalDataGrid.CurrentRowIndex
@@ -496,8 +499,9 @@ Partial Public Class Form1
         SignalDataGrid.CurrentRowIndex = i - 1
     End Sub
 
-    Private Sub DownButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownButton.Click
+    Private Sub DownButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownButton.Click, MoveMarkedSignalDownToolStripMenuItem.Click
         Dim i As Integer
+        If SignalDataGrid.CurrentRowIndex < 0 Or SignalDataGrid.CurrentRowIndex >= SignalList.Rows.Count - 1 Then Exit Sub
 
         'Get the current position in the DataGrid
         i = SignalDataGrid.CurrentRowIndex
@@ -509,6 +513,32 @@ Partial Public Class Form1
         SignalDataGrid.CurrentRowIndex = i + 1
     End Sub
 
+
+    ''' <summary>
+    ''' Removes selected or all signals, or loads a signal list, then fits the limits to the new count
+    ''' </summary>
+    Private Sub SignalListMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RemoveSelectedSignalsToolStripMenuItem.Click, RemoveAllSignalsToolStripMenuItem.Click, LoadSignalListToolStripMenuItem.Click
+        If sender Is RemoveSelectedSignalsToolStripMenuItem Then ClearSelectedSignals()
+        If sender Is RemoveAllSignalsToolStripMenuItem Then ClearAllSignals()
+        If sender Is LoadSignalListToolStripMenuItem Then LoadSignalList()
+        SetSignalCountLimits()
+        CheckIgnoreSettings()
+    End Sub
+
+    Private Sub SaveSignalListToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveSignalListToolStripMenuItem.Click
+        SaveSignalList()
+    End Sub
+
+    ''' <summary>
+    ''' Sets or clears "Select" of every signal or every result
+    ''' </summary>
+    Private Sub SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllToolStripMenuItem.Click, DeselectAllToolStripMenuItem.Click, SelectAllToolStripMenuItem1.Click, DeselectAllToolStripMenuItem1.Click
+        Dim Table As DataTable = ResultList
+        If sender Is SelectAllToolStripMenuItem Or sender Is DeselectAllToolStripMenuItem Then Table = SignalList
+        For Each Row As DataRow In Table.Rows
+            Row("Select") = (sender Is SelectAllToolStripMenuItem Or sender Is SelectAllToolStripMenuItem1)
+        Next
+    End Sub
 
     Private Sub SignalDataGrid_CurrentCellChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SignalDataGrid.CurrentCellChanged
         'Protect against not enabling the Up and Down buttons when necessary

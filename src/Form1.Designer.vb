@@ -2193,6 +2193,7 @@ Partial Class Form1
         'DataGridBoolColumn1
         '
         Me.DataGridBoolColumn1.HeaderText = "Sel."
+        Me.DataGridBoolColumn1.MappingName = "Select"
         Me.DataGridBoolColumn1.Width = 15
         '
         'DataGridTextBoxColumn2

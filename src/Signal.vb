@@ -132,34 +132,26 @@ Public Class Signal
     End Function
 
     ''' <summary>
-    ''' Cuts from the last backslash to the end, so "C:\sig\a.wav" gives "C:\sig" with no trailing
-    ''' backslash; a path without a backslash throws.
+    ''' The folder without a trailing separator, so "C:\sig\a.wav" gives "C:\sig".
     ''' </summary>
     Private Function FolderPath(ByVal TotalPath As String) As String
 
-        Dim LastIndexOfSlash As Integer
         Dim Folder As String
 
-        LastIndexOfSlash = TotalPath.LastIndexOf("\"c)
-        Folder = TotalPath.Remove(LastIndexOfSlash, TotalPath.Length - LastIndexOfSlash)
+        Folder = Path.GetDirectoryName(TotalPath)
 
         Return Folder
 
     End Function
 
     ''' <summary>
-    ''' Takes the text between the last backslash and the last dot, so in "C:\sig\a.wav" the slash
-    ''' is at 6 and the dot at 8, giving Substring(7, 1) = "a".
+    ''' The file name without folder and extension, so "C:\sig\a.wav" gives "a".
     ''' </summary>
     Private Function FileName(ByVal TotalPath As String) As String
 
-        Dim LastIndexOfSlash As Integer
-        Dim LastIndexOfDot As Integer
         Dim NameOnly As String
 
-        LastIndexOfSlash = TotalPath.LastIndexOf("\"c)
-        LastIndexOfDot = TotalPath.LastIndexOf("."c)
-        NameOnly = TotalPath.Substring(LastIndexOfSlash + 1, LastIndexOfDot - LastIndexOfSlash - 1)
+        NameOnly = Path.GetFileNameWithoutExtension(TotalPath)
 
         Return NameOnly
 

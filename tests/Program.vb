@@ -46,12 +46,35 @@ Public Class Program
         Next
     End Sub
 
+    ''' <summary>
+    ''' Copies a file of the tests' Data folder to Folder and returns its path there.
+    ''' </summary>
+    Public Shared Function Data(ByVal Name As String, ByVal Folder As String) As String
+        Directory.CreateDirectory(Folder)
+        File.Copy(Path.Combine(Bin, "Data", Name), Path.Combine(Folder, Name), True)
+        Return Path.Combine(Folder, Name)
+    End Function
+
     Public Function Control(Of T)(ByVal Name As String) As T
         Return CType(GetType(Form1).GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), T)
     End Function
 
     Public Function Field(Of T)(ByVal Name As String) As T
         Return CType(GetType(Form1).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), T)
+    End Function
+
+    ''' <summary>
+    ''' Chooses the tab that holds a control of the main window and returns the control.
+    ''' </summary>
+    Public Function ShowTab(ByVal Name As String) As Control
+        Dim Item As Control = Control(Of Control)(Name)
+        Dim Page As Control = Item.Parent
+        Do Until Page Is Nothing OrElse TypeOf Page Is TabPage
+            Page = Page.Parent
+        Loop
+        If Page IsNot Nothing Then Control(Of TabControl)("TabControl1").SelectedTab = CType(Page, TabPage)
+        Application.DoEvents()
+        Return Item
     End Function
 
     ''' <summary>
@@ -62,11 +85,7 @@ Public Class Program
         If TypeOf Item Is ToolStripItem Then
             CType(Item, ToolStripItem).PerformClick()
         Else
-            Dim Page As Control = CType(Item, Control).Parent
-            Do Until Page Is Nothing OrElse TypeOf Page Is TabPage
-                Page = Page.Parent
-            Loop
-            If Page IsNot Nothing Then Control(Of TabControl)("TabControl1").SelectedTab = CType(Page, TabPage)
+            ShowTab(Name)
             CType(Item, Button).PerformClick()
         End If
         Application.DoEvents()
@@ -121,7 +140,9 @@ Public Class DialogAnswers
                 Unexpected.Add(Describe(Dialog))
                 Dialog.DialogResult = DialogResult.Cancel
             Else
-                Answers.Dequeue()(Dialog)
+                ' Run after this tick, so that a dialog the answer opens is answered by a later tick.
+                Dim Action As Action(Of Form) = Answers.Dequeue()
+                Dialog.BeginInvoke(New MethodInvoker(Sub() Action(Dialog)))
             End If
             Return
         Next
@@ -133,10 +154,15 @@ Public Class DialogAnswers
     End Function
 
     ''' <summary>
-    ''' Clicks the button of that text (message boxes and the program's own dialogs).
+    ''' Clicks buttons of the dialog one after the other (a button may open a dialog of its own, which the
+    ''' next answer takes).
     ''' </summary>
-    Public Function Press(ByVal Text As String) As DialogAnswers
-        Return Add(Sub(Dialog) Buttons(Dialog).First(Function(B) B.Text.Replace("&", "") = Text).PerformClick())
+    Public Function Press(ByVal ParamArray Texts() As String) As DialogAnswers
+        Return Add(Sub(Dialog)
+                       For Each Text As String In Texts
+                           Buttons(Dialog).First(Function(B) B.Text.Replace("&", "") = Text).PerformClick()
+                       Next
+                   End Sub)
     End Function
 
     ''' <summary>
