@@ -478,7 +478,7 @@ Partial Public Class Form1
         Dim DefaultView As DataView = XMLData.DefaultViewManager.CreateDataView(XMLData.Tables("Result"))
 
         Try
-            DefaultView.Sort = "AverageIdentifier"
+            DefaultView.Sort = "No"
             For ResultIndex = 0 To XMLData.Tables("Result").Rows.Count - 1
                 If Not IsDBNull(XMLData.Tables("Result").Rows(ResultIndex)("Select")) Then
                     If XMLData.Tables("Result").Rows(ResultIndex)("Select") Then
@@ -532,7 +532,7 @@ Partial Public Class Form1
                     ResultTable.Tables("Result").Rows.Add(TempRow)
                 Next
                 ResultTable.WriteXml(.FileName)
-                ResultDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                ResultDir = Path.GetDirectoryName(.FileName)
             End If
         End With
     End Sub
@@ -549,9 +549,6 @@ Partial Public Class Form1
                 .Filter = "Results files (*.rlt)|*.rlt"
                 If .ShowDialog = DialogResult.OK Then
                     XMLData.Tables("Result").Clear()
-                    ' Statistics are cleared along with the results, so none stay from the
-                    ' replaced list.
-                    XMLData.Tables("Statistics").Clear()
                     ResultTable.ReadXml(.FileName)
                     For Each NewRow In ResultTable.Tables("Result").Rows
                         TempRow = XMLData.Tables("Result").NewRow
@@ -562,7 +559,7 @@ Partial Public Class Form1
                         Next
                         XMLData.Tables("Result").Rows.Add(TempRow)
                     Next
-                    ResultDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    ResultDir = Path.GetDirectoryName(.FileName)
                 End If
             End With
         End If

@@ -381,7 +381,7 @@ Partial Public Class Form1
                     FileClose(1)
                     ' Keeps only the folder of the chosen file, so the dialog opens there next
                     ' time. For example, "D:\Data\Curve.txt" becomes "D:\Data".
-                    ExportDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    ExportDir = System.IO.Path.GetDirectoryName(.FileName)
                 End If
             End With
         Catch ez As Exception

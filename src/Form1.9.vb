@@ -530,6 +530,19 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
+    ''' Runs the result list's menu items and the export buttons
+    ''' </summary>
+    Private Sub ResultsMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearMarkedResultToolStripMenuItem.Click, ClearSelectedResultsToolStripMenuItem.Click, ClearAllResultsToolStripMenuItem.Click, SaveResultsToolStripMenuItem.Click, LoadResultsToolStripMenuItem.Click, ExportAllButton.Click, ExportAllResultsToolStripMenuItem.Click, ExportSelectedButton.Click, ExportSelectedResultsToolStripMenuItem.Click
+        If sender Is ClearMarkedResultToolStripMenuItem And ResultList.Rows.Count > 0 Then ClearMarkedResult()
+        If sender Is ClearSelectedResultsToolStripMenuItem Then ClearSelectedResults()
+        If sender Is ClearAllResultsToolStripMenuItem Then ClearAllResults()
+        If sender Is SaveResultsToolStripMenuItem Then SaveResults()
+        If sender Is LoadResultsToolStripMenuItem Then LoadResults()
+        If sender Is ExportAllButton Or sender Is ExportAllResultsToolStripMenuItem Then ExportResults(True)
+        If sender Is ExportSelectedButton Or sender Is ExportSelectedResultsToolStripMenuItem Then ExportResults(False)
+    End Sub
+
+    ''' <summary>
     ''' Sets or clears "Select" of every signal or every result
     ''' </summary>
     Private Sub SelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllToolStripMenuItem.Click, DeselectAllToolStripMenuItem.Click, SelectAllToolStripMenuItem1.Click, DeselectAllToolStripMenuItem1.Click

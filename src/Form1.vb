@@ -115,7 +115,7 @@ Partial Public Class Form1
 
     'Details
     Private AllDataHeadline() As String = {"No.", "MEID", "Model", "Manufacturer", "Operator", "Date Time", "Verdict", "UL MOS Verdict", "SLR Verdict", "DL MOS Verdict", "RLR Verdict", "Count", "Mean SLR", "Mean RLR", "Mean UL MOS", "Mean DL MOS", "Median UL MOS", "Median DL MOS", _
-                                        "UL Std. Dev.", "DL Std. Dev.", "SLR", "RLR", "UL MOS", "DL MOS", "Max. UL MOS", "Max. DL MOS"}
+                                        "UL Std. Dev.", "DL Std. Dev.", "SLR", "RLR", "UL MOS", "DL MOS", "Max. DL MOS", "Max. UL MOS"}
 
     Private WithEvents RPT As New UPVReport
     Private CurrentPosition As Integer = 0

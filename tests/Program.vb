@@ -114,6 +114,7 @@ Public Class DialogAnswers
     Implements IDisposable
 
     Private ReadOnly Answers As New Queue(Of Action(Of Form))
+    Private ReadOnly Handled As New List(Of Form)
     Private ReadOnly Clock As New Timer With {.Interval = 100}
     Public ReadOnly Shown As New List(Of String)
     Public ReadOnly Unexpected As New List(Of String)
@@ -133,8 +134,12 @@ Public Class DialogAnswers
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not Dialog.Modal OrElse Not Dialog.Visible OrElse Dialog.Tag Is Me Then Continue For
-            Dialog.Tag = Me
+            If Not Dialog.Modal OrElse Not Dialog.Visible OrElse Handled.Contains(Dialog) Then Continue For
+            ' A dialog object may be shown again (the program's file dialogs are), so it counts as
+            ' answered only until it closes.
+            Handled.Add(Dialog)
+            Dim Open As Form = Dialog
+            AddHandler Dialog.VisibleChanged, Sub() If Not Open.Visible Then Handled.Remove(Open)
             Shown.Add(Describe(Dialog))
             If Answers.Count = 0 Then
                 Unexpected.Add(Describe(Dialog))
