@@ -7,6 +7,7 @@ set -e
 cd "$(dirname "$0")"
 WORKDIR="${ACOUSTICCHECK_WORKDIR:-$HOME/AcousticCheck}"
 INSTALL="/Bellefen&Prisator/1GA69 AcousticCheck"
+stubs/printer.sh
 dotnet build -nologo -v q src/PELLEVOAcousticCheck.vbproj
 mkdir -p "$INSTALL"
 cp -a src/bin/Debug/. "$INSTALL/"

@@ -2,6 +2,7 @@
 # Builds the program, its stand-ins and the tests, and runs the tests under Xvfb.
 set -e
 cd "$(dirname "$0")"
+stubs/printer.sh
 dotnet build -nologo -v q tests/Tests.vbproj
 PACKAGES="$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')"
 export MONO_IOMAP=all LC_ALL=C

@@ -242,6 +242,66 @@ Partial Public Class Form1
 
 #Region "Report"
 
+    ''' <summary>
+    ''' Draws one page of the report: a block per result of the chosen mode, from CurrentRowIndex on,
+    ''' as many as fit; CurrentPosition counts the pages and RowCount the results drawn.
+    ''' </summary>
+    Private Sub RPT_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles RPT.PrintPage
+        Dim Area As Rectangle = e.MarginBounds
+        Dim Y As Single = Area.Top
+        Using TextFont As New Font(FontFamily.GenericSansSerif, 9), HeadFont As New Font(FontFamily.GenericSansSerif, 12, FontStyle.Bold)
+            Dim LineHeight As Single = TextFont.GetHeight(e.Graphics)
+            Dim Bottom As Single = Area.Bottom - If(RPT.HasFooter, 2 * LineHeight, 0)
+            CurrentPosition += 1
+            If CurrentPosition = 1 Then RowCount = 0
+            e.Graphics.DrawString("Acoustic Check Report - " & If(ChosenMode = ReportMode.All, "all results", "selected results"), HeadFont, Brushes.Black, Area.Left, Y)
+            Y += 2 * HeadFont.GetHeight(e.Graphics)
+            Dim PageTop As Single = Y
+            Do While CurrentRowIndex < ResultList.Rows.Count
+                Dim Row As DataRow = ResultList.Rows(CurrentRowIndex)
+                If ChosenMode = ReportMode.Selected AndAlso (IsDBNull(Row("Select")) OrElse Not CBool(Row("Select"))) Then
+                    CurrentRowIndex += 1
+                    Continue Do
+                End If
+                Dim Lines() As String = {"No. " & ReportValue(Row, "No") & "    " & ReportValue(Row, "TestDateTime") & "    Operator: " & ReportValue(Row, "TestOperator"),
+                    "Manufacturer: " & ReportValue(Row, "Manufacturer") & "    Model: " & ReportValue(Row, "Model") & "    MEID: " & ReportValue(Row, "MEID"),
+                    "Verdict: " & ReportVerdict(Row, "TotalVerdict") & "    UL MOS: " & ReportVerdict(Row, "UplinkMOSVerdict") & "    SLR: " & ReportVerdict(Row, "SLRVerdict") &
+                        "    DL MOS: " & ReportVerdict(Row, "DownlinkMOSVerdict") & "    RLR: " & ReportVerdict(Row, "RLRVerdict"),
+                    "Uplink: " & ReportValue(Row, "UplinkCount") & " signals    Mean SLR: " & ReportValue(Row, "MeanSLR", "0.00 dB") & "    Mean MOS: " & ReportValue(Row, "MeanUplinkMOS", "0.00") &
+                        "    Median MOS: " & ReportValue(Row, "MedianUplinkMOS", "0.00") & "    Std. Dev.: " & ReportValue(Row, "UplinkMOSStdDev", "0.00"),
+                    "    SLR: " & ReportValue(Row, "SLR") & "    MOS: " & ReportValue(Row, "UplinkMOS"),
+                    "Downlink: " & ReportValue(Row, "DownlinkCount") & " signals    Mean RLR: " & ReportValue(Row, "MeanRLR", "0.00 dB") & "    Mean MOS: " & ReportValue(Row, "MeanDownlinkMOS", "0.00") &
+                        "    Median MOS: " & ReportValue(Row, "MedianDownlinkMOS", "0.00") & "    Std. Dev.: " & ReportValue(Row, "DownlinkMOSStdDev", "0.00"),
+                    "    RLR: " & ReportValue(Row, "RLR") & "    MOS: " & ReportValue(Row, "DownlinkMOS")}
+                ' A result that does not fit goes to the next page (unless the page holds none yet).
+                If Y > PageTop And Y + (Lines.Length + 1) * LineHeight > Bottom Then Exit Do
+                For Each Line As String In Lines
+                    e.Graphics.DrawString(Line, TextFont, Brushes.Black, Area.Left, Y)
+                    Y += LineHeight
+                Next
+                e.Graphics.DrawLine(Pens.Gray, Area.Left, Y + LineHeight / 2, Area.Right, Y + LineHeight / 2)
+                Y += LineHeight
+                RowCount += 1
+                CurrentRowIndex += 1
+            Loop
+            If RPT.HasFooter Then
+                e.Graphics.DrawString("Acoustic Check " & Version & "    " & Date.Now.ToString("g") & "    Page " & CurrentPosition.ToString, TextFont, Brushes.Gray, Area.Left, Area.Bottom - LineHeight)
+            End If
+        End Using
+        e.HasMorePages = CurrentRowIndex < ResultList.Rows.Count
+    End Sub
+
+    Private Shared Function ReportValue(ByVal Row As DataRow, ByVal Column As String, Optional ByVal Format As String = "") As String
+        If IsDBNull(Row(Column)) Then Return String.Empty
+        If Format <> String.Empty Then Return CDbl(Row(Column)).ToString(Format)
+        Return Row(Column).ToString
+    End Function
+
+    Private Shared Function ReportVerdict(ByVal Row As DataRow, ByVal Column As String) As String
+        If IsDBNull(Row(Column)) Then Return String.Empty
+        Return If(CBool(Row(Column)), "PASS", "FAIL")
+    End Function
+
 #End Region
 
 End Class

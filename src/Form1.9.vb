@@ -532,7 +532,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Runs the result list's menu items and the export buttons
     ''' </summary>
-    Private Sub ResultsMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearMarkedResultToolStripMenuItem.Click, ClearSelectedResultsToolStripMenuItem.Click, ClearAllResultsToolStripMenuItem.Click, SaveResultsToolStripMenuItem.Click, LoadResultsToolStripMenuItem.Click, ExportAllButton.Click, ExportAllResultsToolStripMenuItem.Click, ExportSelectedButton.Click, ExportSelectedResultsToolStripMenuItem.Click
+    Private Sub ResultsMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearMarkedResultToolStripMenuItem.Click, ClearSelectedResultsToolStripMenuItem.Click, ClearAllResultsToolStripMenuItem.Click, SaveResultsToolStripMenuItem.Click, LoadResultsToolStripMenuItem.Click, ExportAllButton.Click, ExportAllResultsToolStripMenuItem.Click, ExportSelectedButton.Click, ExportSelectedResultsToolStripMenuItem.Click, ReportAllResultsToolStripMenuItem.Click, ReportSelectedResultsToolStripMenuItem.Click
         If sender Is ClearMarkedResultToolStripMenuItem And ResultList.Rows.Count > 0 Then ClearMarkedResult()
         If sender Is ClearSelectedResultsToolStripMenuItem Then ClearSelectedResults()
         If sender Is ClearAllResultsToolStripMenuItem Then ClearAllResults()
@@ -540,6 +540,8 @@ Partial Public Class Form1
         If sender Is LoadResultsToolStripMenuItem Then LoadResults()
         If sender Is ExportAllButton Or sender Is ExportAllResultsToolStripMenuItem Then ExportResults(True)
         If sender Is ExportSelectedButton Or sender Is ExportSelectedResultsToolStripMenuItem Then ExportResults(False)
+        If sender Is ReportAllResultsToolStripMenuItem Then ReportAll()
+        If sender Is ReportSelectedResultsToolStripMenuItem Then ReportSelected()
     End Sub
 
     ''' <summary>

@@ -15,6 +15,7 @@ Public Class UPVReport
     Public Sub PrintPreview()
         Using Preview As New PrintPreviewDialog
             Preview.Document = Me
+            Preview.Size = New Size(800, 650)
             Preview.ShowDialog()
         End Using
     End Sub
