@@ -501,7 +501,7 @@ Partial Public Class Form1
                         FileClose(4)
                         ' Keeps the folder without its trailing backslash, e.g. C:\Cal\MicCal.icl
                         ' gives C:\Cal.
-                        CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                        CalibDir = Path.GetDirectoryName(.FileName)
                         ReadCalibration(.FileName, 1)
                     End If
                 End With

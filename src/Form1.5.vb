@@ -67,10 +67,10 @@ Partial Public Class Form1
                     If .ShowDialog = DialogResult.OK Then
                         EarCalFileTextBox.Text = .FileName
                         CalFileName = .FileName
-                        ' Index 1 holds the ear and index 0 the mouth. The ear value is stored
-                        ' only when the file is saved. Cancelling the dialog leaves the previous
-                        ' value in place even though the text box shows the new one.
-                        _CalibrationDevice(1).CalValue = MicCalValue
+                        ' Index 2 holds the ear, 1 the microphone and 0 the mouth. The ear value is
+                        ' stored only when the file is saved. Cancelling the dialog leaves the
+                        ' previous value in place even though the text box shows the new one.
+                        _CalibrationDevice(2).CalValue = MicCalValue
                         ' The ear file holds the card name, type byte 0 and the calibration value
                         ' as a Double, in that order. File number 4 must not already be open
                         ' elsewhere.
@@ -83,7 +83,7 @@ Partial Public Class Form1
                         FileClose(4)
                         ' Keeps only the folder for the next dialog. For example,
                         ' "C:\Cal\EarCal.icl" gives "C:\Cal".
-                        CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                        CalibDir = Path.GetDirectoryName(.FileName)
                         ReadCalibration(.FileName, 2)
                     End If
                 End With
@@ -104,8 +104,8 @@ Partial Public Class Form1
             UPVRemote.ResetUPVErrorInfo()
             UPVRemote.InitiateUpx("localhost")
 
-            ' The source calibration uses the ear value held in _CalibrationDevice(1), so the ear
-            ' must be calibrated and saved before the mouth.
+            ' The source calibration uses the microphone value held in _CalibrationDevice(1), so the
+            ' microphone must be calibrated and saved before the mouth.
             SourceCalValue = AcousticCal.SourceCal(ProgramMonitoring.WorkingDir & "\SourceCal.SET", 1, MouthSelectiveCheckBox.Checked, _
                                                    _CalibrationDevice(1).CalValue, 89.3, LowerFreqUpDown.Value, UpperFreqUpDown.Value, PointCountUpDown.Value)
             ' A result at or above 2.0E+38 counts as no valid calibration. Nothing is shown or
@@ -152,7 +152,7 @@ Partial Public Class Form1
                         FilePut(4, UpperFreqUpDown.Value) 'Store maximum calibration frequency 
                         StringPut(4, EqFileName) 'Store equalization filename as stringzero
                         FileClose(4)
-                        CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                        CalibDir = Path.GetDirectoryName(.FileName)
                     End If
                 End With
             End If
@@ -190,7 +190,7 @@ Partial Public Class Form1
                         ' Stored in volts and shown in mV. For example, 0.5 is shown as "500 mV".
                         DecoderCalValueTextBox.Text = (1000 * DecoderCalValue).ToString("#.## mV")
                     End If
-                    CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    CalibDir = Path.GetDirectoryName(.FileName)
                 End If
             End With
         Catch ex As Exception
@@ -212,7 +212,7 @@ Partial Public Class Form1
                 If .ShowDialog = DialogResult.OK Then
                     StoreCalFile(.FileName, DecoderCalValue, "decoder")
                     DecoderCalFileTextBox.Text = .FileName
-                    CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    CalibDir = Path.GetDirectoryName(.FileName)
                 Else
                     ' The file box is cleared so it does not name a file that lacks the entered
                     ' value.
@@ -246,7 +246,7 @@ Partial Public Class Form1
                         EncoderCalFileTextBox.Text = .FileName
                         EncoderCalValueTextBox.Text = (1000 * EncoderCalValue).ToString("#.## mV")
                     End If
-                    CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    CalibDir = Path.GetDirectoryName(.FileName)
                 End If
             End With
         Catch ex As Exception
@@ -267,7 +267,7 @@ Partial Public Class Form1
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
                     StoreCalFile(.FileName, EncoderCalValue, "encoder")
                     EncoderCalFileTextBox.Text = .FileName
-                    CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"), .FileName.Length - .FileName.LastIndexOf("\"))
+                    CalibDir = Path.GetDirectoryName(.FileName)
                 Else
                     ' The file box is cleared so it does not name a file that lacks the entered
                     ' value.

@@ -364,7 +364,7 @@ Partial Public Class Form1
                 MouthCalibrationButton.Enabled = True
                 ' Remembers the folder of the chosen file, so the next calibration dialog opens
                 ' there.
-                CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"c))
+                CalibDir = Path.GetDirectoryName(.FileName)
             End If
         End With
 
@@ -384,7 +384,7 @@ Partial Public Class Form1
                 ' Same conversion as the microphone. For example, CalValue -110 gives -16.02
                 ' dBV/Pa, about 158.30 mV/Pa.
                 EarCalValueTextBox.Text = (1000 * 10 ^ ((_CalibrationDevice(ProcessID.EAR).CalValue + 93.98) / 20)).ToString("0.00") & " mV/Pa"
-                CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"c))
+                CalibDir = Path.GetDirectoryName(.FileName)
             End If
         End With
     End Sub
@@ -402,7 +402,7 @@ Partial Public Class Form1
                 Call ReadCalibration(MouthCalFileTextBox.Text, ProcessID.MOUTH)
                 ' The mouth value is shown unconverted, in dBV for 20 µPa.
                 MouthCalValueTextBox.Text = _CalibrationDevice(ProcessID.MOUTH).CalValue.ToString("#.##") & " dBV for 20 uPa"
-                CalibDir = .FileName.Remove(.FileName.LastIndexOf("\"c))
+                CalibDir = Path.GetDirectoryName(.FileName)
             End If
         End With
     End Sub

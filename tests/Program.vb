@@ -23,7 +23,18 @@ Public Class Program
     ''' Starts the program; Fresh removes the working folder first, as on a first start, and Answers
     ''' queues the answers to the dialogs of the start.
     ''' </summary>
+    Private Shared ReadOnly AnalyzerDefaults As String = File.ReadAllText(Path.Combine(Bin, "Upx.ini"))
+
+    ''' <summary>
+    ''' Changes settings of the analyzer stand-in ("Key=Value"); it reads them when the program next
+    ''' connects. Each start of the program begins from the shipped settings.
+    ''' </summary>
+    Public Shared Sub Analyzer(ByVal ParamArray Settings() As String)
+        File.WriteAllText(Path.Combine(Bin, "Upx.ini"), AnalyzerDefaults & vbLf & String.Join(vbLf, Settings) & vbLf)
+    End Sub
+
     Public Sub New(Optional ByVal Fresh As Boolean = True, Optional ByVal Answers As Action(Of DialogAnswers) = Nothing)
+        Analyzer()
         Install()
         If Fresh AndAlso Directory.Exists(WorkingFolder) Then Directory.Delete(WorkingFolder, True)
         If Answers IsNot Nothing Then Answers(Dialogs)
@@ -114,7 +125,7 @@ Public Class DialogAnswers
     Implements IDisposable
 
     Private ReadOnly Answers As New Queue(Of Action(Of Form))
-    Private ReadOnly Handled As New List(Of Form)
+    Private ReadOnly Handled As New Dictionary(Of Form, Date)
     Private ReadOnly Clock As New Timer With {.Interval = 100}
     Public ReadOnly Shown As New List(Of String)
     Public ReadOnly Unexpected As New List(Of String)
@@ -134,10 +145,18 @@ Public Class DialogAnswers
 
     Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
         For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not Dialog.Modal OrElse Not Dialog.Visible OrElse Handled.Contains(Dialog) Then Continue For
+            If Not Dialog.Modal OrElse Not Dialog.Visible Then Continue For
+            If Handled.ContainsKey(Dialog) Then
+                ' An answered dialog that stays open would hold the test: it is noted and cancelled.
+                If (Date.Now - Handled(Dialog)).TotalSeconds > 10 Then
+                    Unexpected.Add("still open: " & Describe(Dialog))
+                    Dialog.DialogResult = DialogResult.Cancel
+                End If
+                Continue For
+            End If
             ' A dialog object may be shown again (the program's file dialogs are), so it counts as
             ' answered only until it closes.
-            Handled.Add(Dialog)
+            Handled(Dialog) = Date.Now
             Dim Open As Form = Dialog
             AddHandler Dialog.VisibleChanged, Sub() If Not Open.Visible Then Handled.Remove(Open)
             Shown.Add(Describe(Dialog))
