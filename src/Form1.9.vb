@@ -856,14 +856,14 @@ Partial Public Class Form1
 
                 For Each CurSignal In StrArray
                     If Not IsContained(CurSignal, ProcessedSignals) Then
-                        Call DownlinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                        Call DownlinkReferenceSpectrumCalibration(CurSignal)
                         ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
                         ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
                     End If
                 Next
 
                 ' Remembers the folder of the first selected file for the next dialog.
-                SignalDir = StrArray(0).Remove(StrArray(0).LastIndexOf("\"))
+                SignalDir = Path.GetDirectoryName(StrArray(0))
             End If
         End With
 
@@ -909,7 +909,7 @@ Partial Public Class Form1
 
         For Each CurSignal In SignalsToCal
             If Not IsContained(CurSignal, ProcessedSignals) Then
-                Call DownlinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                Call DownlinkReferenceSpectrumCalibration(CurSignal)
                 ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
                 ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
             End If
@@ -935,19 +935,20 @@ Partial Public Class Form1
             ProgramMonitoring.MaxProgress = 6 * XMLData.Tables("Signal").Rows.Count
 
             ' Prompts before playback so the reference microphone is in place for every signal in
-            ' the loop.
-            MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+            ' the loop; Cancel calibrates nothing.
+            If MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
 
-            For i = 0 To XMLData.Tables("Signal").Rows.Count - 1
+                For i = 0 To XMLData.Tables("Signal").Rows.Count - 1
 
-                CurSignal = XMLData.Tables("Signal").Rows(i)("FolderPath") & "\" & XMLData.Tables("Signal").Rows(i)("Name")
+                    CurSignal = XMLData.Tables("Signal").Rows(i)("FolderPath") & "\" & XMLData.Tables("Signal").Rows(i)("Name")
 
-                If Not IsContained(CurSignal, ProcessedSignals) Then
-                    Call UplinkReferenceSpectrumCalibration(CurSignal & ".wav")
-                    ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
-                    ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
-                End If
-            Next
+                    If Not IsContained(CurSignal, ProcessedSignals) Then
+                        Call UplinkReferenceSpectrumCalibration(CurSignal & ".wav")
+                        ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                        ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                    End If
+                Next
+            End If
         Else
             MessageBox.Show("Signal list is empty.", "DL Ref. Spec. Cal.", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -959,7 +960,7 @@ Partial Public Class Form1
         ProgramMonitoring.WriteStatus(CompletionCode.Idle)
     End Sub
 
-    Private Sub UplinkReferenceSelectButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UplinkReferenceSelectButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UplinkReferenceSelectButton.Click
         Dim StrArray As String()
         Dim CurSignal As String
         Dim ProcessedSignals As String() = New String() {}
@@ -978,17 +979,18 @@ Partial Public Class Form1
             .InitialDirectory = SignalDir
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+                If MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
 
-                StrArray = .FileNames
-                For Each CurSignal In StrArray
-                    If Not IsContained(CurSignal, ProcessedSignals) Then
-                        Call UplinkReferenceSpectrumCalibration(CurSignal)
-                        ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
-                        ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
-                    End If
-                Next
-                SignalDir = StrArray(0).Remove(StrArray(0).LastIndexOf("\"))
+                    StrArray = .FileNames
+                    For Each CurSignal In StrArray
+                        If Not IsContained(CurSignal, ProcessedSignals) Then
+                            Call UplinkReferenceSpectrumCalibration(CurSignal)
+                            ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                            ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                        End If
+                    Next
+                    SignalDir = Path.GetDirectoryName(StrArray(0))
+                End If
             End If
         End With
 
@@ -1000,7 +1002,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Calibrates the uplink reference spectrum for every source wav file in the working directory.
     ''' </summary>
-    Private Sub UplinkReferenceAllButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub UplinkReferenceAllButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UplinkReferenceAllButton.Click
         Dim SignalsToCal As String() = New String() {}
         Dim CurSignal As String
         Dim StrArray As String()
@@ -1027,15 +1029,16 @@ Partial Public Class Form1
         If SignalsToCal.Length > 0 Then
             ProgramMonitoring.MaxProgress = 6 * SignalsToCal.Length
 
-            MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+            If MessageBox.Show("Place calibrated reference microphone at MRP", "UL Ref. Spec. Cal.", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) = Windows.Forms.DialogResult.OK Then
 
-            For Each CurSignal In SignalsToCal
-                If Not IsContained(CurSignal, ProcessedSignals) Then
-                    Call UplinkReferenceSpectrumCalibration(CurSignal & ".wav")
-                    ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
-                    ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
-                End If
-            Next
+                For Each CurSignal In SignalsToCal
+                    If Not IsContained(CurSignal, ProcessedSignals) Then
+                        Call UplinkReferenceSpectrumCalibration(CurSignal)
+                        ReDim Preserve ProcessedSignals(ProcessedSignals.Length)
+                        ProcessedSignals(ProcessedSignals.Length - 1) = CurSignal
+                    End If
+                Next
+            End If
         Else
             MessageBox.Show("No wav files found in directory '" & ProgramMonitoring.WorkingDir & "'.", "UL Ref. Spec. Cal.", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If

@@ -206,11 +206,8 @@ Public Class MeasurementFunctions
     'Wrests Filename from FilePath.
     Private Function FolderPath(ByVal FilePath As String) As String
 
-        ' Chr(92) is the backslash, and the result is everything before the last one:
-        ' "C:\data\deg.wav" gives "C:\data". A path with no backslash makes Remove throw, since
-        ' LastIndexOf returns −1.
-        Dim Slash As Integer = FilePath.LastIndexOf(Chr(92))
-        FolderPath = FilePath.Remove(Slash, FilePath.Length - Slash)
+        ' The result is everything before the last separator: "C:\data\deg.wav" gives "C:\data".
+        FolderPath = System.IO.Path.GetDirectoryName(FilePath)
     End Function ' Filename
 
 
@@ -2438,11 +2435,11 @@ Public Class MeasurementFunctions
 
         Try
             ' Break out of for loop if analysis failed.
-            FilePath = SignalFileName.Remove(SignalFileName.LastIndexOf("\") + 1)
+            FileName = System.IO.Path.GetFileName(SignalFileName)
+            FilePath = SignalFileName.Remove(SignalFileName.Length - FileName.Length)
             ' "C:\sig\five.wav" gives FilePath "C:\sig\", FileName "five", CalFile
             ' "C:\sig\five.cal" and NewCalFile "C:\sig\DLCal_five.cal". A name without a dot
             ' throws at Remove and ends in the catch.
-            FileName = SignalFileName.Substring(SignalFileName.LastIndexOf("\") + 1)
             FileName = FileName.Remove(FileName.LastIndexOf("."))
             CalFile = FilePath & FileName & ".cal"
             NewCalFile = FilePath & "DLCal_" & FileName & ".cal"
@@ -3253,8 +3250,8 @@ Public Class MeasurementFunctions
             AL = 20.0 * Math.Log10(RangeFactor(1) * (2.0 ^ 31.0)) - 3.0
 
             ' Break out of for loop if analysis failed.
-            FilePath = SignalFileName.Remove(SignalFileName.LastIndexOf("\") + 1)
-            FileName = SignalFileName.Substring(SignalFileName.LastIndexOf("\") + 1)
+            FileName = System.IO.Path.GetFileName(SignalFileName)
+            FilePath = SignalFileName.Remove(SignalFileName.Length - FileName.Length)
             FileName = FileName.Remove(FileName.LastIndexOf("."))
             CalFile = FilePath & "ULCal_" & FileName & ".cal"
 

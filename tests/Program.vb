@@ -23,7 +23,7 @@ Public Class Program
     ''' Starts the program; Fresh removes the working folder first, as on a first start, and Answers
     ''' queues the answers to the dialogs of the start.
     ''' </summary>
-    Private Shared ReadOnly AnalyzerDefaults As String = File.ReadAllText(Path.Combine(Bin, "Upx.ini"))
+    Private Shared ReadOnly AnalyzerDefaults As String = File.ReadAllText(Path.Combine(Bin, "Upx.shipped.ini"))
 
     ''' <summary>
     ''' Changes settings of the analyzer stand-in ("Key=Value"); it reads them when the program next
