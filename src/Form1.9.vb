@@ -120,7 +120,7 @@ Partial Public Class Form1
             For i = 0 To IDNSListLAN.Length - 1
                 If IDNSListLAN(i) <> Nothing And TCPIPAddresses(i) <> Nothing Then
                     If IDNSListLAN(i).Contains("CMW") Then
-                        CMWLANComboBox.Items.Add("TCPIP0" & "::" & TCPIPAddresses(i) & "| " & IDNSListLAN(i))
+                        CMWLANComboBox.Items.Add(TCPIPAddresses(i).Split(":"c)(2))
                         CMWLANRadioButton.Enabled = True
                     Else
                         CMWLANRadioButton.Enabled = False
@@ -263,6 +263,8 @@ Partial Public Class Form1
                 ' *IDN? is the IEEE 488.2 identification query; its reply is shown as the
                 ' instrument ID.
                 CMWIDTextBox.Text = CMWInterface.Query("*IDN?")
+                ConnectCMW = True
+                CMWConnectionType = ConnectionType
 
             End If
 
@@ -705,7 +707,7 @@ Partial Public Class Form1
     End Sub
 #End Region
 
-    Private Sub CMWLANEnterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWLANEnterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWLANEnterButton.Click
         Dim ResForm1 As Form2
 
         Try
@@ -749,7 +751,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub CMWGPIBRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWGPIBRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWGPIBRadioButton.CheckedChanged
         ' The radio handlers do nothing while CMWRadioButtonEventHandling is False. Code that sets
         ' Checked programmatically relies on this.
         If CMWRadioButtonEventHandling = True Then
@@ -762,7 +764,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub CMWLANRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWLANRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWLANRadioButton.CheckedChanged
         If CMWRadioButtonEventHandling Then
 
             CloseCMWInterface()
@@ -780,7 +782,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub CMWUSBRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWUSBRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWUSBRadioButton.CheckedChanged
         If CMWRadioButtonEventHandling Then
 
             CloseCMWInterface()
@@ -1049,7 +1051,75 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub CMWGPIBComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Tests uplink, downlink or both
+    ''' </summary>
+    Private Sub TestButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestAllButton.Click, TestUplinkButton.Click, TestDownlinkButton.Click
+        Call FullRun(sender IsNot TestDownlinkButton, sender IsNot TestUplinkButton)
+    End Sub
+
+    ''' <summary>
+    ''' Runs a whole test of the device under test in the chosen directions with every signal of the list
+    ''' and adds its result row; a failure or Cancel adds none.
+    ''' </summary>
+    Private Sub FullRun(ByVal Uplink As Boolean, ByVal Downlink As Boolean)
+        Dim NewResult As TableCollection.ResultRow
+        Dim Completed As Boolean = True
+        Dim TotalVerdict As Boolean
+
+        Call ResetErrorLabel()
+        Call ClearResultDisplays()
+
+        If SignalList.Rows.Count = 0 Then
+            MessageBox.Show("Signal list is empty.", "Test", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+
+        If ImportMEIDCheckBox.Checked Then Call GetMobileIdFromCMW()
+        Call SetAuxDelayParameters()
+
+        ProgramMonitoring.Progress = 0
+
+        ' Per direction: 2 units for the delay, then 2 per recording, 1 per evaluation and 2 per
+        ' response, as the test functions count them.
+        ProgramMonitoring.MaxProgress = (If(Uplink, 1, 0) + If(Downlink, 1, 0)) * (2 + 5 * SignalList.Rows.Count)
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Running)
+
+        NewResult = ResultList.NewResultRow()
+        NewResult.Item("No") = ResultList.Rows.Count + 1
+        NewResult.Item("Select") = True
+        NewResult.Item("TestDateTime") = Date.UtcNow
+        NewResult.Item("TestOperator") = OperatorTextBox.Text
+        NewResult.Item("Manufacturer") = ManufacturerTextBox.Text
+        NewResult.Item("Model") = ModelTextBox.Text
+        NewResult.Item("MEID") = MEIDTextBox.Text
+
+        If Uplink Then Completed = TestUplink(NewResult)
+        If Downlink And Completed Then Completed = TestDownlink(NewResult)
+
+        If Completed Then
+            TotalVerdict = (UplinkVerdict Or Not Uplink) And (DownlinkVerdict Or Not Downlink)
+            NewResult.Item("TotalVerdict") = TotalVerdict
+            If LRLimitCheckBox.Checked Or MOSLimitCheckBox.Checked Then
+                If TotalVerdict Then
+                    TotalVerdictTextBox.Text = "PASS"
+                    TotalVerdictTextBox.BackColor = Color.LightGreen
+                Else
+                    TotalVerdictTextBox.Text = "FAIL"
+                    TotalVerdictTextBox.BackColor = Color.LightCoral
+                End If
+            End If
+            ResultList.Rows.Add(NewResult)
+            If AutoExportCheckBox.Checked Then Call AppendExport(NewResult)
+        End If
+
+        ResetProgressBar()
+
+        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
+    End Sub
+
+    Private Sub CMWGPIBComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWGPIBComboBox.SelectedIndexChanged
         Dim SelectedGPIBString As String
         SelectedGPIBString = CMWGPIBComboBox.SelectedItem
         ' Substring(7) skips the seven characters of "GPIB0::" added when the item was built. Val
@@ -1066,7 +1136,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub CMWLANComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWLANComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWLANComboBox.SelectedIndexChanged
         CMWTCPIPAddress = CMWLANComboBox.SelectedItem
         If ConnectCMW = True Then
 
@@ -1078,7 +1148,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub CMWUSBComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWUSBComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWUSBComboBox.SelectedIndexChanged
         Dim strString As String = CMWUSBComboBox.SelectedItem.ToString
         ' The USB address is everything before the last "|". For example, "USB0::X| ID" gives
         ' "USB0::X".
@@ -1093,7 +1163,7 @@ Partial Public Class Form1
     End Sub
 
 
-    Private Sub CMWSearchButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CMWSearchButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWSearchButton.Click
         Call CMWSettings()
 
     End Sub

@@ -3435,6 +3435,8 @@ Public Class MeasurementFunctions
             PreFilterProcess.WaitForExit()
 
             ProgramMonitoring.MeasureBox.Hide()
+            ' The break button is hidden for the filter run only.
+            ProgramMonitoring.MeasureBox.BreakButtonVisible = True
 
             If Not System.IO.File.Exists(FilteredFile) Then
                 ' Filtered file not present.
@@ -3557,6 +3559,8 @@ Public Class MeasurementFunctions
             PreFilterProcess.WaitForExit()
 
             ProgramMonitoring.MeasureBox.Hide()
+            ' The break button is hidden for the filter run only.
+            ProgramMonitoring.MeasureBox.BreakButtonVisible = True
 
             If Not System.IO.File.Exists(FilteredFile) Then
                 ' Filtered file not present.

@@ -55,6 +55,11 @@ Public Class Program
         For Each Source As String In Directory.GetFiles(Path.Combine(Bin, "Files"))
             File.Copy(Source, InstallFolder & "/Files/" & Path.GetFileName(Source), True)
         Next
+        ' A signal's level file is newer than the signal, whatever order the checkout wrote them in.
+        For Each Level As String In Directory.GetFiles(InstallFolder & "/Files", "*.cal")
+            Dim Signal As String = Path.ChangeExtension(Level, ".wav")
+            If File.Exists(Signal) Then File.SetLastWriteTimeUtc(Level, File.GetLastWriteTimeUtc(Signal).AddSeconds(1))
+        Next
     End Sub
 
     ''' <summary>

@@ -7,7 +7,6 @@
 ' exactly one reply for Read ("" when none is pending); an unknown header or a bad file name goes
 ' to the error queue, which SYST:ERR? empties ('0,"No error"' when empty).
 Imports System.IO
-Imports System.Text.RegularExpressions
 
 Public Class Application
 
@@ -57,21 +56,7 @@ Public Class Application
         "DISPlay:WAVeform:A:LIMUpper:SOURce:VALue", "DISPlay:WAVeform:DLISt:FILTer",
         "HCOPy:SOURce", "HCOPy:DESTination", "HCOPy:GSIZe", "HCOPy:IMMediate"}
 
-    Private Shared ReadOnly Patterns As List(Of KeyValuePair(Of Regex, String)) = BuildPatterns()
-
-    Private Shared Function BuildPatterns() As List(Of KeyValuePair(Of Regex, String))
-        Dim List As New List(Of KeyValuePair(Of Regex, String))
-        For Each Header As String In Headers
-            Dim Nodes As New List(Of String)
-            For Each Node As String In Header.Split(":"c)
-                Dim Name As String = Node.TrimEnd("#"c)
-                Dim ShortForm As String = New String(Name.TakeWhile(Function(C) Not Char.IsLower(C)).ToArray)
-                Nodes.Add("(?:" & Regex.Escape(Name.ToUpper) & "|" & Regex.Escape(ShortForm) & ")" & If(Node.EndsWith("#"), "(\d*)", ""))
-            Next
-            List.Add(New KeyValuePair(Of Regex, String)(New Regex("^:?" & String.Join(":", Nodes) & "$", RegexOptions.IgnoreCase), Header))
-        Next
-        Return List
-    End Function
+    Private Shared ReadOnly Known As New ScpiHeaders(Headers)
 
     Public Sub InitTCP(ByVal Host As String)
         Sim.ReadSettings(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Upx.ini"))
@@ -88,7 +73,7 @@ Public Class Application
     End Function
 
     Public Sub Write(ByVal Command As String)
-        For Each Part As String In SplitOutsideQuotes(Command, ";"c)
+        For Each Part As String In ScpiHeaders.Split(Command, ";"c)
             If Part.Trim <> String.Empty Then Execute(Part.Trim)
         Next
     End Sub
@@ -102,18 +87,8 @@ Public Class Application
         Dim Argument As String = If(Space < 0, String.Empty, Text.Substring(Space + 1).Trim)
         Dim IsQuery As Boolean = HeaderText.EndsWith("?")
         HeaderText = HeaderText.TrimEnd("?"c)
-        Dim Header As String = Nothing
-        Dim Suffix As Integer = 1
-        For Each Pattern As KeyValuePair(Of Regex, String) In Patterns
-            Dim M As Match = Pattern.Key.Match(HeaderText)
-            If M.Success Then
-                Header = Pattern.Value
-                For G As Integer = 1 To M.Groups.Count - 1
-                    If M.Groups(G).Value <> String.Empty Then Suffix = CInt(M.Groups(G).Value)
-                Next
-                Exit For
-            End If
-        Next
+        Dim Suffix As Integer
+        Dim Header As String = Known.Find(HeaderText, Suffix)
         If Header Is Nothing Then
             Errors.Enqueue("-113,""Undefined header;" & Text & """")
             Return
@@ -138,24 +113,5 @@ Public Class Application
     Friend Sub ClearErrors()
         Errors.Clear()
     End Sub
-
-    Friend Shared Function SplitOutsideQuotes(ByVal Text As String, ByVal Separator As Char) As List(Of String)
-        Dim Parts As New List(Of String)
-        Dim Start As Integer = 0
-        Dim Quote As Char = Nothing
-        For Index As Integer = 0 To Text.Length - 1
-            Dim C As Char = Text(Index)
-            If Quote <> Nothing Then
-                If C = Quote Then Quote = Nothing
-            ElseIf C = "'"c Or C = """"c Then
-                Quote = C
-            ElseIf C = Separator Then
-                Parts.Add(Text.Substring(Start, Index - Start))
-                Start = Index + 1
-            End If
-        Next
-        Parts.Add(Text.Substring(Start))
-        Return Parts
-    End Function
 
 End Class

@@ -238,7 +238,16 @@ Friend Class Simulation
                 Evaluation.TryGetValue(Key.Substring(Key.LastIndexOf(":"c) + 1), Result)
                 Return Result.ToString("0.###", Invariant)
             Case "HCOPy:IMMediate"
-                If Value("HCOPY:DESTINATION").ToUpper.StartsWith("CLIP") Then System.Windows.Forms.Clipboard.SetImage(Hardcopy())
+                If Value("HCOPY:DESTINATION").ToUpper.StartsWith("CLIP") Then
+                    ' As a bitmap and as a BMP stream, the form in which Mono's clipboard hands it on.
+                    Dim Picture As Bitmap = Hardcopy()
+                    Dim Stream As New MemoryStream
+                    Picture.Save(Stream, Imaging.ImageFormat.Bmp)
+                    Stream.Position = 0
+                    Dim Data As New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.Bitmap, Picture)
+                    Data.SetData("image/bmp", Stream)
+                    System.Windows.Forms.Clipboard.SetDataObject(Data)
+                End If
             Case Else
                 If IsQuery Then
                     If State.ContainsKey(Key) Then Return State(Key)

@@ -5,7 +5,8 @@
 ' Hann window), filters the input with it (the filter's delay removed, so the output lines up with
 ' the input), lowers the result when its peak would exceed full scale, and writes the output with
 ' the same length and rate and the given bits. SCALE.TXT in the current folder receives the
-' linear factor that undoes that lowering ("." decimal point).
+' linear factor that undoes that lowering ("." decimal point). An input named without an extension
+' is the .wav file of that name.
 Imports System.IO
 
 Module WavFilter
@@ -26,6 +27,7 @@ Module WavFilter
         End If
         Try
             Dim Rate As Integer
+            If Path.GetExtension(Files(0)) = String.Empty Then Files(0) &= ".wav"
             Dim Input() As Double = ReadWav(Files(0), Rate)
             Dim Equalization As Response = Response.Load(Files(2))
 
