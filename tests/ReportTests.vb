@@ -28,6 +28,14 @@ Public Class ReportTests
         Return Pages
     End Function
 
+    ''' <summary>
+    ''' Lets the preview draw its pages, then closes it.
+    ''' </summary>
+    Private Shared Sub SeeAndClose(ByVal Preview As Form)
+        Preview.Refresh()
+        Preview.DialogResult = DialogResult.Cancel
+    End Sub
+
     <Fact>
     Public Sub PreviewDrawsEachResultOfTheModeOnceOverSeveralPages()
         Using P As New Program
@@ -38,7 +46,7 @@ Public Class ReportTests
             P.Control(Of CheckBox)("PreviewCheckBox").Checked = True
             Dim Pages As List(Of Integer()) = Watch(P)
 
-            P.Dialogs.Add(Sub(D) D.DialogResult = DialogResult.Cancel)
+            P.Dialogs.Add(AddressOf SeeAndClose)
             P.Click("ReportAllResultsToolStripMenuItem")
             Assert.True(Pages.Count > 1)
             Assert.Equal(12, Pages.Last()(1))
@@ -46,7 +54,7 @@ Public Class ReportTests
             Assert.Equal(12, Pages.Sum(Function(Page) Page(2)))
             Assert.Equal(0, P.Field(Of Integer)("CurrentRowIndex"))
 
-            P.Dialogs.Add(Sub(D) D.DialogResult = DialogResult.Cancel)
+            P.Dialogs.Add(AddressOf SeeAndClose)
             P.Click("ReportSelectedResultsToolStripMenuItem")
             Dim Selected() As Boolean = Results.Rows.Cast(Of DataRow).Select(Function(R) Not IsDBNull(R("Select")) AndAlso CBool(R("Select"))).ToArray
             Assert.All(Pages, Sub(Page) Assert.Equal(Enumerable.Range(Page(0), Page(1) - Page(0)).Count(Function(I) Selected(I)), Page(2)))
