@@ -34,6 +34,7 @@ Module Cmw
             If Not Line.TrimStart.StartsWith("#") AndAlso Equal > 0 Then Settings(Line.Substring(0, Equal).Trim) = Line.Substring(Equal + 1).Trim
         Next
         Dim Listener As New TcpListener(IPAddress.Loopback, CInt(Setting("Port", "5025")))
+        Listener.Server.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, True)
         Listener.Start()
         Console.WriteLine("CMW stand-in listening on 127.0.0.1:" & Setting("Port", "5025"))
         Do
