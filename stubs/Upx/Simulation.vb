@@ -36,6 +36,7 @@ Friend Class Simulation
                                                     3.16037, 1.78566, 1.00018, 0.562685, 0.317926, 0.178076, 0.09988, 0.056434, 0.03161}
 
     Private ReadOnly Settings As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly Responses As New Dictionary(Of String, Response)(StringComparer.OrdinalIgnoreCase)
     Private SettingsFolder As String = "."
     Private ReadOnly State As New Dictionary(Of String, String)
     Private ClipboardProfile As String = "''"
@@ -59,6 +60,7 @@ Friend Class Simulation
 
     Public Sub ReadSettings(ByVal FileName As String)
         Settings.Clear()
+        Responses.Clear()
         SettingsFolder = Path.GetDirectoryName(FileName)
         If Not File.Exists(FileName) Then Return
         For Each Line As String In File.ReadAllLines(FileName)
@@ -73,9 +75,14 @@ Friend Class Simulation
         Return Double.Parse(Settings(Name), Invariant)
     End Function
 
+    ''' <summary>
+    ''' A response list of the settings, parsed once per reading of the settings file.
+    ''' </summary>
     Private Function SettingResponse(ByVal Name As String) As Response
-        If Not Settings.ContainsKey(Name) Then Return New Response
-        Return Response.Parse(Settings(Name))
+        If Not Responses.ContainsKey(Name) Then
+            Responses(Name) = If(Settings.ContainsKey(Name), Response.Parse(Settings(Name)), New Response)
+        End If
+        Return Responses(Name)
     End Function
 
     Private Sub Reset()
