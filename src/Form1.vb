@@ -45,12 +45,12 @@ Partial Public Class Form1
 
     ' Directories
     Private WorkingDirectory As String = My.Settings.WorkingDirectory
-    Private SetupDir As String = "D:\UPV\AcousticCheck"
-    Private SignalDir As String = "D:\UPV\AcousticCheck"
-    Private CalibDir As String = "D:\UPV\AcousticCheck"
-    Private ExportDir As String = "D:\UPV\AcousticCheck"
-    Private SignalListDir As String = "D:\UPV\AcousticCheck"
-    Private ResultDir As String = "D:\UPV\AcousticCheck"
+    Private SetupDir As String = WorkingDirectory
+    Private SignalDir As String = WorkingDirectory
+    Private CalibDir As String = WorkingDirectory
+    Private ExportDir As String = WorkingDirectory
+    Private SignalListDir As String = WorkingDirectory
+    Private ResultDir As String = WorkingDirectory
 
     ''' <summary>
     ''' Bounds 0 To 3 give four elements.

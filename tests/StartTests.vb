@@ -19,6 +19,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub FirstStartsFileDialogOpensInTheWorkingFolder()
+        Using P As New Program
+            Dim LookIn As String = Nothing
+            P.Dialogs.Press("Browse File").Add(Sub(Dialog)
+                                                   LookIn = DialogAnswers.All(Of ComboBox)(Dialog).First(Function(C) C.GetType.Name = "DirComboBox").Text
+                                                   Dialog.DialogResult = DialogResult.Cancel
+                                               End Sub).Press("Cancel")
+            P.Click("AddButton")
+            Assert.Equal(Path.GetFileName(Program.WorkingFolder), LookIn)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NextStartBringsBackWhatTheLastOneSaved()
         Using P As New Program
             P.Control(Of TabControl)("TabControl1").SelectedIndex = 2
