@@ -220,6 +220,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub CloseCMWInterface()
         CMWInterface.Close()
+        ConnectCMW = False
         CMWToolStripStatusLabel.Text = "CMW: NC"
         CMWIDTextBox.Text = String.Empty
     End Sub

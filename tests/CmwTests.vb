@@ -43,6 +43,12 @@ End Class
 Public Class CmwTests
     Implements IClassFixture(Of CmwStandIn)
 
+    Private ReadOnly Server As CmwStandIn
+
+    Public Sub New(ByVal Server As CmwStandIn)
+        Me.Server = Server
+    End Sub
+
     Private Shared Function Status(ByVal P As Program) As String
         Return P.Control(Of ToolStripStatusLabel)("CMWToolStripStatusLabel").Text
     End Function
@@ -68,6 +74,36 @@ Public Class CmwTests
             P.Click("CMWSearchButton")
             Assert.Equal(1, Gpib.Items.Count)
             Assert.Empty(P.Dialogs.Shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SearchWithoutTheTesterListsNoneAndAfterOffNoEntryConnects()
+        Using P As New Program
+            Server.Stop()
+            Try
+                P.Click("CMWSearchButton")
+            Finally
+                Server.Start()
+            End Try
+            For Each Connection As String In {"GPIB", "LAN", "USB"}
+                Assert.Empty(P.Control(Of ComboBox)("CMW" & Connection & "ComboBox").Items)
+            Next
+            Assert.Empty(P.Dialogs.Shown)
+
+            P.Click("CMWSearchButton")
+            P.Dialogs.Type("127.0.0.1")
+            P.Click("CMWLANEnterButton")
+            Assert.Equal("CMW: LAN", Status(P))
+            P.Control(Of RadioButton)("CMWOffRadioButton").Checked = True
+            P.Control(Of ComboBox)("CMWLANComboBox").SelectedIndex = 0
+            Assert.Equal("CMW: NC", Status(P))
+            Assert.Equal(String.Empty, P.Control(Of TextBox)("CMWIDTextBox").Text)
+
+            P.Dialogs.Type("127.0.0.2").Press("OK")
+            P.Click("CMWLANEnterButton")
+            Assert.Single(P.Dialogs.Shown.Where(Function(Text) Text.Contains("could not be established")))
+            Assert.Empty(P.Dialogs.Unexpected)
         End Using
     End Sub
 

@@ -2,7 +2,7 @@
 ' It is compiled into the program and maps each VISA session onto a TCP connection that speaks SCPI
 ' lines. "TCPIP0::<host>::...INSTR" connects to <host> at the ScpiPort of the settings file; any
 ' other resource (GPIB, USB) must be listed in the settings file's resource table, which names the
-' host:port it stands for. viFindRsrc and viFindNext list the resources of that table.
+' host:port it stands for. viFindRsrc and viFindNext list the resources of that table that answer.
 ' Settings file: VISA.ini beside the program; lines "ScpiPort=5025" and "<resource>=<host>:<port>".
 Imports System.IO
 Imports System.Net.Sockets
@@ -187,13 +187,17 @@ Public Module VISA
     End Function
 
     ''' <summary>
-    ''' Lists the resources of the settings table that match expr, where "?*" stands for any text.
+    ''' Lists the resources of the settings table that match expr, where "?*" stands for any text,
+    ''' and that are present, as a bus scan finds them: their host:port accepts a connection.
     ''' </summary>
     Public Function viFindRsrc(ByVal sesn As Integer, ByVal expr As String, ByRef findList As Integer, ByRef retCount As Integer, ByVal desc As StringBuilder) As Integer
-        Dim ScpiPort As Integer
+        Dim ScpiPort, Present As Integer
         Dim Found As New Session
         For Each Entry As KeyValuePair(Of String, String) In Settings(ScpiPort)
-            If Entry.Key.ToUpper Like expr.ToUpper.Replace("?*", "*") Then Found.Found.Add(Entry.Key)
+            If Entry.Key.ToUpper Like expr.ToUpper.Replace("?*", "*") AndAlso viOpen(sesn, Entry.Key, VI_NULL, 1000, Present) = VI_SUCCESS Then
+                viClose(Present)
+                Found.Found.Add(Entry.Key)
+            End If
         Next
         retCount = Found.Found.Count
         findList = NewHandle(Found)
