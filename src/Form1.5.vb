@@ -442,6 +442,12 @@ Partial Public Class Form1
         If FirstRow.Length > 0 And SecondRow.Length > 0 Then
             FirstRow(0)("No") = Row - 1
             SecondRow(0)("No") = Row
+            ' The two rows change places in the table too, so the table keeps the order the grid
+            ' shows, and Edit, Remove, the saved list and the test run, which go by table position,
+            ' get the row the user sees there.
+            Dim Items() As Object = FirstRow(0).Row.ItemArray
+            FirstRow(0).Row.ItemArray = SecondRow(0).Row.ItemArray
+            SecondRow(0).Row.ItemArray = Items
             ' Setting Sort again reorders the view after the two numbers are swapped.
             SignalDataView.Sort = "No ASC"
         End If
@@ -457,6 +463,9 @@ Partial Public Class Form1
         If FirstRow.Length > 0 And SecondRow.Length > 0 Then
             FirstRow(0)("No") = Row + 1
             SecondRow(0)("No") = Row
+            Dim Items() As Object = FirstRow(0).Row.ItemArray
+            FirstRow(0).Row.ItemArray = SecondRow(0).Row.ItemArray
+            SecondRow(0).Row.ItemArray = Items
             SignalDataView.Sort = "No ASC"
         End If
     End Sub

@@ -109,6 +109,37 @@ Public Class SignalListTests
     End Sub
 
     <Fact>
+    Public Sub UpThenEditAndRemoveTakeTheMarkedSignalAndTheOrderShownIsKept()
+        Using P As New Program
+            For Each Name As String In {"alpha", "bravo", "charlie"}
+                File.Copy(Program.Data("speech1.wav", Folder), Folder & "/" & Name & ".wav", True)
+                P.Dialogs.Press("Browse File", "Save").File(Folder & "/" & Name & ".wav")
+                P.Click("AddButton")
+            Next
+            CType(P.ShowTab("SignalDataGrid"), DataGrid).CurrentRowIndex = 2
+            P.Click("UpButton")
+            Assert.Equal({"alpha", "charlie", "bravo"}, Names(P))
+            P.Dialogs.Add(Sub(D)
+                              DialogAnswers.All(Of NumericUpDown)(D).First.Value = -3D
+                              DialogAnswers.All(Of Button)(D).First(Function(B) B.Text = "Save").PerformClick()
+                          End Sub)
+            P.Click("EditButton")
+            Assert.Equal(-3.0, CDbl(P.Field(Of DataView)("SignalDataView")(1)("Level")))
+            Assert.Empty(P.Dialogs.Unexpected)
+        End Using
+        Using P As New Program(Fresh:=False)
+            Dim Signals As DataTable = P.Field(Of DataTable)("SignalList")
+            Assert.Equal({"alpha", "charlie", "bravo"}, Signals.Rows.Cast(Of DataRow).Select(Function(R) CStr(R("Name"))))
+            Assert.Equal({1, 2, 3}, Signals.Rows.Cast(Of DataRow).Select(Function(R) CInt(R("No"))))
+            CType(P.ShowTab("SignalDataGrid"), DataGrid).CurrentRowIndex = 1
+            P.Dialogs.Press("OK")
+            P.Click("RemoveButton")
+            Assert.Contains("'charlie'", P.Dialogs.Shown.Last)
+            Assert.Equal({"alpha", "bravo"}, Names(P))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MenuItemsThatNeedARowDoNothingOnAnEmptyList()
         Using P As New Program
             For Each Item As String In {"EditMarkedSignalToolStripMenuItem", "RemoveMarkedSignalToolStripMenuItem",
