@@ -1171,6 +1171,7 @@ Partial Class Form1
         '
         'DataGridBoolColumn2
         '
+        Me.DataGridBoolColumn2.AllowNull = False
         Me.DataGridBoolColumn2.HeaderText = "Sel."
         Me.DataGridBoolColumn2.MappingName = "Select"
         Me.DataGridBoolColumn2.Width = 25
@@ -2192,6 +2193,7 @@ Partial Class Form1
         '
         'DataGridBoolColumn1
         '
+        Me.DataGridBoolColumn1.AllowNull = False
         Me.DataGridBoolColumn1.HeaderText = "Sel."
         Me.DataGridBoolColumn1.MappingName = "Select"
         Me.DataGridBoolColumn1.Width = 15

@@ -10,14 +10,17 @@ Public Class UPVReport
     Public Property HasFooter() As Boolean
 
     ''' <summary>
+    ''' The preview window, kept for every preview of this report: under Mono a new window shows no
+    ''' page of a document that an earlier, disposed window has shown.
+    ''' </summary>
+    Private Preview As PrintPreviewDialog
+
+    ''' <summary>
     ''' Shows the pages in a preview window, from which the user can also print them.
     ''' </summary>
     Public Sub PrintPreview()
-        Using Preview As New PrintPreviewDialog
-            Preview.Document = Me
-            Preview.Size = New Size(800, 650)
-            Preview.ShowDialog()
-        End Using
+        If Preview Is Nothing Then Preview = New PrintPreviewDialog With {.Document = Me, .Size = New Size(800, 650)}
+        Preview.ShowDialog()
     End Sub
 
     ''' <summary>

@@ -29,12 +29,17 @@ Public Class ReportTests
     End Function
 
     ''' <summary>
-    ''' Lets the preview draw its pages, then closes it.
+    ''' Lets the preview draw its pages, notes how many pages it shows, then closes it.
     ''' </summary>
-    Private Shared Sub SeeAndClose(ByVal Preview As Form)
-        Preview.Refresh()
-        Preview.DialogResult = DialogResult.Cancel
-    End Sub
+    Private Shared Function SeeAndClose(ByVal Seen As List(Of Integer)) As Action(Of Form)
+        Return Sub(Preview)
+                   Dim Control As PrintPreviewControl = CType(Preview, PrintPreviewDialog).PrintPreviewControl
+                   Control.Refresh()
+                   Console.WriteLine("DBG visible=" & Control.Visible & " handle=" & Control.IsHandleCreated)
+                   Seen.Add(CType(GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Control), Array).Length)
+                   Preview.DialogResult = DialogResult.Cancel
+               End Sub
+    End Function
 
     <Fact>
     Public Sub PreviewDrawsEachResultOfTheModeOnceOverSeveralPages()
@@ -45,17 +50,21 @@ Public Class ReportTests
             Results.Rows(7)("Select") = DBNull.Value
             P.Control(Of CheckBox)("PreviewCheckBox").Checked = True
             Dim Pages As List(Of Integer()) = Watch(P)
+            Dim Seen As New List(Of Integer)
 
-            P.Dialogs.Add(AddressOf SeeAndClose)
+            P.Dialogs.Add(SeeAndClose(Seen))
             P.Click("ReportAllResultsToolStripMenuItem")
             Assert.True(Pages.Count > 1)
+            Console.WriteLine("DBG shown=" & String.Join("|", P.Dialogs.Shown) & " unexpected=" & String.Join("|", P.Dialogs.Unexpected))
+            Assert.Equal({Pages.Count}, Seen)
             Assert.Equal(12, Pages.Last()(1))
             Assert.All(Pages, Sub(Page) Assert.Equal(Page(1) - Page(0), Page(2)))
             Assert.Equal(12, Pages.Sum(Function(Page) Page(2)))
             Assert.Equal(0, P.Field(Of Integer)("CurrentRowIndex"))
 
-            P.Dialogs.Add(AddressOf SeeAndClose)
+            P.Dialogs.Add(SeeAndClose(Seen))
             P.Click("ReportSelectedResultsToolStripMenuItem")
+            Assert.Equal(Pages.Count, Seen.Last)
             Dim Selected() As Boolean = Results.Rows.Cast(Of DataRow).Select(Function(R) Not IsDBNull(R("Select")) AndAlso CBool(R("Select"))).ToArray
             Assert.All(Pages, Sub(Page) Assert.Equal(Enumerable.Range(Page(0), Page(1) - Page(0)).Count(Function(I) Selected(I)), Page(2)))
             Assert.Equal(9, Pages.Sum(Function(Page) Page(2)))

@@ -96,6 +96,38 @@ Public Class ResultListTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Clicks a cell of a grid with the mouse.
+    ''' </summary>
+    Friend Shared Sub ClickCell(ByVal Grid As DataGrid, ByVal Row As Integer, ByVal Column As Integer)
+        Dim Bounds As Drawing.Rectangle = Grid.GetCellBounds(Row, Column)
+        Dim Args As New MouseEventArgs(MouseButtons.Left, 1, Bounds.X + Bounds.Width \ 2, Bounds.Y + Bounds.Height \ 2, 0)
+        For Each Handler As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGrid).GetMethod(Handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {Args})
+        Next
+        Application.DoEvents()
+    End Sub
+
+    <Fact>
+    Public Sub ASelectBoxClickedTwiceAndOnceMoreLeavesTheExportsWhole()
+        Using P As New Program
+            Dim Results As DataTable = P.Field(Of DataTable)("ResultList")
+            Load(P, ResultsFile(3))
+            Dim Grid As DataGrid = CType(P.ShowTab("ResultsDataGrid"), DataGrid)
+            For Click As Integer = 1 To 3
+                ClickCell(Grid, 0, 1)
+            Next
+            Grid.CurrentRowIndex = 2
+            P.Dialogs.File(Folder & "/all.txt")
+            P.Click("ExportAllButton")
+            Assert.Equal(4, File.ReadAllLines(Folder & "/all.txt").Length)
+            P.Dialogs.File(Folder & "/selected.txt")
+            P.Click("ExportSelectedButton")
+            Assert.Equal(2, File.ReadAllLines(Folder & "/selected.txt").Length)
+            Assert.Empty(P.Dialogs.Unexpected)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ClearMarkedClearSelectedSaveLoadAndClearAll()
         Using P As New Program
