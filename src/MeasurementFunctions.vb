@@ -3385,13 +3385,9 @@ Public Class MeasurementFunctions
         Dim Success As Boolean = False
 
         Try
-            ' Determine result file name.
-            If SignalFileName.Contains("\") Then
-                SignalFileName = SignalFileName.Substring(SignalFileName.LastIndexOf("\") + 1)
-            End If
-
-            ' SignalFileName is now a bare name. All names below are relative and resolve against
-            ' the current directory, which is set to WorkingDir only further down.
+            ' Determine result file names. They keep the signal's folder, so the filtered file
+            ' and its level file land beside the signal, where the callers read them; a bare name
+            ' resolves against the current directory, which is set to WorkingDir further down.
             If SignalFileName.Contains(".") Then
                 BaseName = SignalFileName.Remove(SignalFileName.LastIndexOf("."c))
             Else

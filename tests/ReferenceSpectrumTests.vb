@@ -103,4 +103,30 @@ Public Class ReferenceSpectrumTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UplinkListWritesTheEqualizedFilesBesideSignalsOutsideTheWorkingFolder()
+        Dim Folders() As String = {Work & "Signals/a", Work & "Signals/b"}
+        If Directory.Exists(Work & "Signals") Then Directory.Delete(Work & "Signals", True)
+        Using P As New Program
+            Directory.CreateDirectory(CalibrationTests.Folder)
+            CalibrationTests.CalibrateMicrophone(P, CalibrationTests.Folder & "/mic.icl")
+            P.Dialogs.File(CalibrationTests.Folder & "/mouth.ocl")
+            P.Click("MouthCalibrationButton")
+            For Index As Integer = 0 To 1
+                P.Dialogs.Press("Browse File", "Save").File(Program.Data("speech" & (Index + 1) & ".wav", Folders(Index)))
+                P.Click("AddSignalToolStripMenuItem")
+            Next
+            P.Dialogs.Press("OK")
+            P.Click("UplinkReferenceListButton")
+            For Index As Integer = 0 To 1
+                Dim Name As String = "speech" & (Index + 1)
+                Assert.True(File.Exists(Folders(Index) & "/" & Name & "_eq.wav"))
+                Assert.Equal(5, File.ReadAllLines(Folders(Index) & "/" & Name & "_eq.cal").Length)
+                Assert.Equal(20, Spectrum(Folders(Index) & "/ULCal_" & Name & ".cal").Count)
+                Assert.False(File.Exists(Work & "/" & Name & "_eq.wav"))
+            Next
+            Assert.Empty(P.Dialogs.Unexpected)
+        End Using
+    End Sub
+
 End Class
