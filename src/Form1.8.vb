@@ -185,7 +185,7 @@ Partial Public Class Form1
                 ' Calculate sending response
                 If (LRSingleRadioButton.Checked And LRSignalNumericUpDown.Value = Input) Or LRAllRadioButton.Checked Then
                     SLR = New Curve()
-                    If Not Measurements.UplinkResponse(XMLData.Tables("Signal").Rows(Input - 1).Item("Name"), WorkingDir & "\snd" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), DecoderCalValue, SLR, MeanSLR) Then
+                    If Not Measurements.UplinkResponse(SignalFile, WorkingDir & "\snd" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), DecoderCalValue, SLR, MeanSLR) Then
                         MeasureBox.Hide()
                         ProcessErrorMessage("Uplink test", "Sending response calculation not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                         FileClose()
@@ -503,7 +503,7 @@ Partial Public Class Form1
                     RLR = New Curve()
                     ' Downlink passes the device calibration value, whereas uplink passes
                     ' DecoderCalValue.
-                    If Not Measurements.DownlinkResponse(XMLData.Tables("Signal").Rows(Input - 1).Item("Name"), WorkingDir & "\rcv" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), _CalibrationDevice(2).CalValue, RLR, MeanRLR) Then
+                    If Not Measurements.DownlinkResponse(SignalFile, WorkingDir & "\rcv" & Input.ToString & ".wav", 0, BW, SignalSNR(Input - 1), _CalibrationDevice(2).CalValue, RLR, MeanRLR) Then
                         MeasureBox.Hide()
                         ProcessErrorMessage("Downlink test", "Receiving response calculation not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                         FileClose()

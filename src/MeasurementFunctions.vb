@@ -3652,7 +3652,7 @@ Public Class MeasurementFunctions
         ReDim SpRefLevels(19)
 
         Try
-            CalFileName = ProgramMonitoring.WorkingDir & "\DLCal_" & SignalName & ".cal"
+            CalFileName = System.IO.Path.GetDirectoryName(SignalName) & "\DLCal_" & System.IO.Path.GetFileName(SignalName) & ".cal"
             FileOpen(2, CalFileName, OpenMode.Input)
 
             Line = LineInput(2)
@@ -3763,7 +3763,7 @@ Public Class MeasurementFunctions
         ReDim SpRefLevels(19)
 
         Try
-            CalFileName = ProgramMonitoring.WorkingDir & "\ULCal_" & SignalName & ".cal"
+            CalFileName = System.IO.Path.GetDirectoryName(SignalName) & "\ULCal_" & System.IO.Path.GetFileName(SignalName) & ".cal"
             FileOpen(2, CalFileName, OpenMode.Input)
 
             Line = LineInput(2)

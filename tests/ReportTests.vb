@@ -35,7 +35,6 @@ Public Class ReportTests
         Return Sub(Preview)
                    Dim Control As PrintPreviewControl = CType(Preview, PrintPreviewDialog).PrintPreviewControl
                    Control.Refresh()
-                   Console.WriteLine("DBG visible=" & Control.Visible & " handle=" & Control.IsHandleCreated)
                    Seen.Add(CType(GetType(PrintPreviewControl).GetField("page_infos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Control), Array).Length)
                    Preview.DialogResult = DialogResult.Cancel
                End Sub
@@ -55,7 +54,6 @@ Public Class ReportTests
             P.Dialogs.Add(SeeAndClose(Seen))
             P.Click("ReportAllResultsToolStripMenuItem")
             Assert.True(Pages.Count > 1)
-            Console.WriteLine("DBG shown=" & String.Join("|", P.Dialogs.Shown) & " unexpected=" & String.Join("|", P.Dialogs.Unexpected))
             Assert.Equal({Pages.Count}, Seen)
             Assert.Equal(12, Pages.Last()(1))
             Assert.All(Pages, Sub(Page) Assert.Equal(Page(1) - Page(0), Page(2)))

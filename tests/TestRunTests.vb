@@ -202,4 +202,39 @@ Public Class TestRunTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SignalsOutsideTheWorkingFolderAreTestedWithTheSpectraBesideThem()
+        Dim List As String = Program.WorkingFolder & "/data.xml"
+        File.Copy(List, List & ".kept", True)
+        Try
+            Using P As New Program(Fresh:=False)
+                Dim Results As DataTable = P.Field(Of DataTable)("ResultList")
+                Dim Count As Integer = Results.Rows.Count
+                P.Dialogs.Press("OK")
+                P.Click("RemoveAllSignalsToolStripMenuItem")
+                For Each Signal As String In {"Outside/a/speechA", "Outside/b/speechB"}
+                    Directory.CreateDirectory(Path.GetDirectoryName(Program.WorkingFolder & Signal))
+                    File.Copy(Path.Combine(Program.Bin, "Data", "speech1.wav"), Program.WorkingFolder & Signal & ".wav", True)
+                    P.Dialogs.Press("Browse File", "Save").File(Program.WorkingFolder & Signal & ".wav")
+                    P.Click("AddSignalToolStripMenuItem")
+                Next
+                P.Click("DownlinkReferenceListButton")
+                P.Dialogs.Press("OK")
+                P.Click("UplinkReferenceListButton")
+                Assert.True(File.Exists(Program.WorkingFolder & "Outside/b/ULCal_speechB.cal"))
+                P.Control(Of CheckBox)("LRLimitCheckBox").Checked = False
+                P.Control(Of CheckBox)("MOSLimitCheckBox").Checked = False
+                P.Click("TestUplinkButton")
+                Assert.Equal(Count + 1, Results.Rows.Count)
+                AssertUplinkShown(P, Results.Rows(Count))
+                P.Click("TestDownlinkButton")
+                Assert.Equal(Count + 2, Results.Rows.Count)
+                AssertDownlinkShown(P, Results.Rows(Count + 1))
+                Assert.Empty(P.Dialogs.Unexpected)
+            End Using
+        Finally
+            File.Copy(List & ".kept", List, True)
+        End Try
+    End Sub
+
 End Class
