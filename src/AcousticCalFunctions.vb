@@ -1,6 +1,7 @@
 Option Explicit On
 Imports System.Math
 Imports System.IO
+Imports System.Globalization
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -94,7 +95,7 @@ Public Class AcousticCalFunctions
         Dim Query1 As String
 
         Dim Retry As Boolean = False
-        Dim StartTick As Int32
+        Dim StartTick As Stopwatch
         Dim EstimatorInputChannel As Byte = 0
         MicCalibration = NaN
         Try
@@ -144,7 +145,7 @@ Public Class AcousticCalFunctions
                     EndMeasuring()
                     Return NaN
                 End If
-                ProgramMonitoring.UPVCommand("SENSe:FREQuency " & CalFrequency.ToString & " HZ")
+                ProgramMonitoring.UPVCommand("SENSe:FREQuency " & CalFrequency.ToString(CultureInfo.InvariantCulture) & " HZ")
                 If BreakMeasurement Then
                     EndMeasuring()
                     Return NaN
@@ -178,7 +179,7 @@ Public Class AcousticCalFunctions
             End If
             ' Read Level from input channel
             Query1 = "SENS:DATA" & Channel.ToString & "?"
-            StartTick = Environment.TickCount
+            StartTick = Stopwatch.StartNew()
             Do
                 m1 += 1
                 ' Progress runs from 19 to 100 over ten readings and then starts again at 19.
@@ -216,7 +217,7 @@ Public Class AcousticCalFunctions
                 ' between the highest and lowest reading is under 0.2. For example, readings from
                 ' 93.90 to 94.05 (spread 0.15) pass, while 93.90 to 94.10 (spread 0.20) do not.
                 IsSettled = ItemAverage > -60 And ItemAverage < 200 And ItemMax - ItemMin < 0.2
-            Loop While Environment.TickCount <= StartTick + 15000 And Not IsSettled
+            Loop While StartTick.ElapsedMilliseconds <= 15000 And Not IsSettled
             ProgramMonitoring.MeasureBox.Hide()
 
             If IsSettled Then
@@ -236,7 +237,7 @@ Public Class AcousticCalFunctions
             ProcessErrorMessage("Microphone Calibration", "Exception " & ex.ToString, "Microphone calibration not successful.", "Exception")
             _Success = CompletionCode.ErrorOccurred
         End Try
-        _Success = CompletionCode.Completed
+        If _Success = CompletionCode.Running Then _Success = If(IsSettled, CompletionCode.Completed, CompletionCode.ErrorOccurred)
     End Function
 
     ''' <summary>
@@ -337,13 +338,13 @@ Public Class AcousticCalFunctions
                     Return NaN
                 End If
 
-                ProgramMonitoring.UPVCommand("SENS:REF" & Mic.ToString & " " & MicCalValue.ToString & " DBV")
+                ProgramMonitoring.UPVCommand("SENS:REF" & Mic.ToString & " " & MicCalValue.ToString(CultureInfo.InvariantCulture) & " DBV")
                 If BreakMeasurement Then
                     EndMeasuring()
                     Return NaN
                 End If
 
-                ProgramMonitoring.UPVCommand("SOUR:VOLT " & EqualVolts.ToString("0.00") & "MV")
+                ProgramMonitoring.UPVCommand("SOUR:VOLT " & EqualVolts.ToString("0.00", CultureInfo.InvariantCulture) & "MV")
                 If BreakMeasurement Then
                     EndMeasuring()
                     Return NaN
@@ -385,7 +386,7 @@ Public Class AcousticCalFunctions
                     ' too low a source sensitivity.
                     If EqualVolts < 3000 Then
 
-                        ProgramMonitoring.UPVCommand("SOUR:VOLT " & EqualVolts.ToString("0.00") & "MV")
+                        ProgramMonitoring.UPVCommand("SOUR:VOLT " & EqualVolts.ToString("0.00", CultureInfo.InvariantCulture) & "MV")
                         If BreakMeasurement Then
                             EndMeasuring()
                             Return NaN
@@ -418,12 +419,12 @@ Public Class AcousticCalFunctions
                                 EndMeasuring()
                                 Return NaN
                             End If
-                            ProgramMonitoring.UPVCommand("SOURce:SWEep:FREQuency:STARt " & LowerFreq.ToString & " HZ")
+                            ProgramMonitoring.UPVCommand("SOURce:SWEep:FREQuency:STARt " & LowerFreq.ToString(CultureInfo.InvariantCulture) & " HZ")
                             If BreakMeasurement Then
                                 EndMeasuring()
                                 Return NaN
                             End If
-                            ProgramMonitoring.UPVCommand("SOURce:SWEep:FREQuency:STOP " & UpperFreq.ToString & " HZ")
+                            ProgramMonitoring.UPVCommand("SOURce:SWEep:FREQuency:STOP " & UpperFreq.ToString(CultureInfo.InvariantCulture) & " HZ")
                             If BreakMeasurement Then
                                 EndMeasuring()
                                 Return NaN
@@ -475,12 +476,12 @@ Public Class AcousticCalFunctions
                             End If
 
                             'Set the axis limits for the graph
-                            ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:TOP " & (TargetLevel + 10).ToString & " DBR")
+                            ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:TOP " & (TargetLevel + 10).ToString(CultureInfo.InvariantCulture) & " DBR")
                             If BreakMeasurement Then
                                 EndMeasuring()
                                 Return NaN
                             End If
-                            ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:BOTTom " & (TargetLevel - 10).ToString & " DBR")
+                            ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:BOTTom " & (TargetLevel - 10).ToString(CultureInfo.InvariantCulture) & " DBR")
                             If BreakMeasurement Then
                                 EndMeasuring()
                                 Return NaN
@@ -490,7 +491,7 @@ Public Class AcousticCalFunctions
                                 EndMeasuring()
                                 Return NaN
                             End If
-                            ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:REFerence:VALue " & MicCalValue.ToString & "DBV")
+                            ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:REFerence:VALue " & MicCalValue.ToString(CultureInfo.InvariantCulture) & "DBV")
                             If BreakMeasurement Then
                                 EndMeasuring()
                                 Return NaN
@@ -498,7 +499,7 @@ Public Class AcousticCalFunctions
 
                             ' STEP 1: FIRST EQUALIZATION
                             ' STEP 1.1: Volume setting
-                            ProgramMonitoring.UPVCommand("SOUR:VOLT " & EqualVolts.ToString("0.0000") & "MV")
+                            ProgramMonitoring.UPVCommand("SOUR:VOLT " & EqualVolts.ToString("0.0000", CultureInfo.InvariantCulture) & "MV")
                             If BreakMeasurement Then
                                 EndMeasuring()
                                 Return NaN
@@ -648,9 +649,11 @@ Public Class AcousticCalFunctions
             End If
         Catch ex As Exception
             ProcessErrorMessage("Mouth Calibration", "Exception " & ex.ToString, "Mouth calibration not successful.", "Exception")
+            ' The generator may still drive the mouth when the exception came after OUTPUT ON.
+            ProgramMonitoring.UPVCommand("OUTPUT OFF")
             _Success = CompletionCode.ErrorOccurred
         End Try
-        _Success = CompletionCode.Completed
+        If _Success = CompletionCode.Running Then _Success = If(FrqResponseAvailable, CompletionCode.Completed, CompletionCode.ErrorOccurred)
     End Function
 
     ''' <summary>
@@ -738,10 +741,10 @@ Public Class AcousticCalFunctions
                         ' The output keeps the header and both original values and appends
                         ' MouthCalValue and the level adjustment, five lines in all.
                         PrintLine(3, "UPV_1GA62_SCL")
-                        PrintLine(3, OriginalFilterAttenuation.ToString("#.######"))
-                        PrintLine(3, OriginalCalValue.ToString("#.######"))
-                        PrintLine(3, (MouthCalValue).ToString("#.######"))
-                        PrintLine(3, LevelAdjustmentDB.ToString("#.######"))
+                        PrintLine(3, OriginalFilterAttenuation.ToString("#.######", CultureInfo.InvariantCulture))
+                        PrintLine(3, OriginalCalValue.ToString("#.######", CultureInfo.InvariantCulture))
+                        PrintLine(3, (MouthCalValue).ToString("#.######", CultureInfo.InvariantCulture))
+                        PrintLine(3, LevelAdjustmentDB.ToString("#.######", CultureInfo.InvariantCulture))
                         FileClose(3)
                         EqualizationSuccessful = True
                     Else

@@ -67,9 +67,9 @@ Public Class CMWRemoteControl
             ' that error code 0 means no error. Any other reply goes to the ignore check or to the
             ' operator dialog.
             If Not ((myErrStr = String.Empty) Or (myErrStr.StartsWith("0"))) Then
-                ' The ignore text is matched as a substring, ignoring case. The first match clears
+                ' A set ignore text is matched as a substring, ignoring case. The first match clears
                 ' it, so it suppresses at most one error.
-                If (myErrStr.ToLower.Contains(_IgnoreString.ToLower)) Then
+                If _IgnoreString <> String.Empty AndAlso (myErrStr.ToLower.Contains(_IgnoreString.ToLower)) Then
                     _IgnoreString = String.Empty
                     ret = True
                 Else
@@ -137,7 +137,7 @@ Public Class CMWRemoteControl
             ProgramMonitoring.logScpiCommand("<- CMX ", myErrStr)
 
             If Not ((myErrStr = String.Empty) Or (myErrStr.StartsWith("0"))) Then
-                If (myErrStr.ToLower.Contains(_IgnoreString.ToLower)) Then
+                If _IgnoreString <> String.Empty AndAlso (myErrStr.ToLower.Contains(_IgnoreString.ToLower)) Then
                     _IgnoreString = String.Empty
                     ret = True
                 Else
@@ -279,8 +279,7 @@ Public Class CMWRemoteControl
     Private Sub GetOptions()
         Dim tmpanswer As String = String.Empty
         Dim tmpArray() As String
-        ' This catches every exception, including an AbortException from the error dialog, so an
-        ' operator abort during option probing does not propagate.
+        ' An AbortException from the error dialog is passed on; every other exception is caught.
         Try
             If IsPresent() Then
                 If Query("SYSTem:BASE:OPTion:LIST? SWOPtion, VALid", tmpanswer) Then
@@ -308,6 +307,8 @@ Public Class CMWRemoteControl
                 ' After probing, the instrument is handed back to front-panel control.
                 GoToLocal()
             End If
+        Catch tmpAbortException As AbortException
+            Throw tmpAbortException
         Catch ex As Exception
 
         End Try
@@ -317,7 +318,7 @@ Public Class CMWRemoteControl
     Private Sub GetInstalledSoftware()
         Dim tmpanswer As String = String.Empty
         Dim tmpArray() As String
-        ' As in GetOptions, an operator abort raised during this probe is absorbed here.
+        ' As in GetOptions, an operator abort raised during this probe is passed on.
         Try
             If IsPresent() Then
                 If Query("SYSTem:BASE:OPTion:LIST? FWA, FUNCtional", tmpanswer) Then
@@ -347,6 +348,8 @@ Public Class CMWRemoteControl
 
                 GoToLocal()
             End If
+        Catch tmpAbortException As AbortException
+            Throw tmpAbortException
         Catch ex As Exception
 
         End Try

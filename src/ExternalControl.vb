@@ -61,6 +61,8 @@ Public Class ExternalControl
                 If Descriptor.Contains("USB") Then
                     _USBIsOpen = True
                 End If
+            Else
+                viClose(VI_Session)
             End If
 
             Return (Status = VI_SUCCESS)
@@ -129,6 +131,7 @@ Public Class ExternalControl
                 If (Status <> VI_SUCCESS) Or (BytesTransferred <> FileLength) Then
                     Return False
                 End If
+                Return True
 
 
 
@@ -241,6 +244,7 @@ Public Class ExternalControl
     Private Sub VISAClose(ByVal Instrument As Integer)
         If _GPIBIsOpen Or _TCPIPIsOpen Or _USBIsOpen Then
             Status = viClose(Instrument)
+            viClose(VI_Session)
             _GPIBIsOpen = False
             _TCPIPIsOpen = False
             _USBIsOpen = False
@@ -320,26 +324,25 @@ Public Class ExternalControl
 
 #Region "Properties/Common Helper Functions"
     Private Sub Delay(ByVal DelayTime As Long)
-        Dim StartTime As Long
+        Dim StartTime As Stopwatch
 
-        StartTime = Environment.TickCount
+        StartTime = Stopwatch.StartNew()
 
         ' Pumps Windows messages while waiting so the form stays responsive. DelayTime is in
         ' milliseconds, and the loop runs at least once.
         Do
             Application.DoEvents()
-        Loop While Environment.TickCount - StartTime <= DelayTime
+        Loop While StartTime.ElapsedMilliseconds <= DelayTime
     End Sub
 
     ''' <summary>
-    ''' In the field, -1 means no secondary address. The setter takes only 0 to 255, so it cannot
-    ''' restore that state.
+    ''' -1 means no secondary address.
     ''' </summary>
-    Public Property SecondaryAddress() As Byte
+    Public Property SecondaryAddress() As Integer
         Get
             Return _SecondaryAddress
         End Get
-        Set(ByVal Value As Byte)
+        Set(ByVal Value As Integer)
             _SecondaryAddress = Value
         End Set
     End Property
@@ -390,8 +393,8 @@ Public Class ExternalControl
         Dim oldTimeout As Integer
 
         Dim ret As Boolean = True
-        ' Only "CMW" opens anything. Any other instrument name leaves ret True and returns success
-        ' without a connection.
+        ' Only "CMW" opens anything. Any other instrument name opens no connection and returns
+        ' False.
         Select Case _Instrument
             Case "CMW"
 
@@ -415,6 +418,10 @@ Public Class ExternalControl
                     Timeout = oldTimeout
                 End If
                 GoToLocal()
+                ' A device that is not a CMW is released again.
+                If Not ret Then VISAClose(InstrumentHandle)
+            Case Else
+                ret = False
         End Select
 
         Return ret
@@ -504,8 +511,7 @@ Public Class ExternalControl
     Public Function sendFile(ByVal Filename As String, ByVal Destination As String) As Boolean
         Try
             If _GPIBIsOpen Or _TCPIPIsOpen Or _USBIsOpen Then
-                Status = -VISASend(InstrumentHandle, Filename, Destination)
-                Return (Status = VI_SUCCESS)
+                Return VISASend(InstrumentHandle, Filename, Destination)
             Else
                 MessageBox.Show("No connection open", "Write GPIB", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
@@ -550,6 +556,8 @@ Public Class ExternalControl
             Else
                 Return False
             End If
+            Status = viClose(Session)
+            AnnouncementBox.Hide()
             Return True
 
         Catch ex As Exception

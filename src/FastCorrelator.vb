@@ -176,17 +176,20 @@ Public Class FastCorrelator
                 _Divider(_BorderIndex) += 1
 
                 ' The inner bound never exceeds _BufferLevel, so only slots written since the last
-                ' Reset are ever read back.
-                If _BufferLevel >= _BorderIndex Then
-                    InnerBoundary = _BorderIndex
+                ' Reset are ever read back. Lags run up to _BorderIndex, so slot 0 is filled too;
+                ' above the border an even length has one lag fewer.
+                If _BufferLevel > _BorderIndex Then
+                    InnerBoundary = _BorderIndex + 1
                 Else
                     InnerBoundary = _BufferLevel
                 End If
                 For I = 1 To InnerBoundary - 1
                     _CrossCorrelation(_BorderIndex - I) += (Sample1 * _Sample2History(_LatestSample1 - I))
                     _Divider(_BorderIndex - I) += 1
-                    _CrossCorrelation(_BorderIndex + I) += (Sample2 * _Sample1History(_LatestSample1 - I))
-                    _Divider(_BorderIndex + I) += 1
+                    If _BorderIndex + I < _Length Then
+                        _CrossCorrelation(_BorderIndex + I) += (Sample2 * _Sample1History(_LatestSample1 - I))
+                        _Divider(_BorderIndex + I) += 1
+                    End If
                 Next
             Else
                 ' The bound is taken before _BufferLevel rises. Lag J pairs the current Sample2
@@ -229,14 +232,16 @@ Public Class FastCorrelator
                 _Sample1History(_LatestSample1) = Sample1
                 _Sample2History(_LatestSample1) = Sample2
                 _BufferLevel += 1
+                ' Lag J pairs the current sample of one stream with the sample J updates ago of the
+                ' other; lag 0 sits at _BorderIndex.
                 For J = 0 To _BorderIndex
                     If _BufferLevel >= (J + 1) And _Divider(_BorderIndex - J) < _CalculationLength Then
-                        _CrossCorrelation(_BorderIndex - J) += (Sample1 * _Sample2History(_LatestSample1 - J - 1))
+                        _CrossCorrelation(_BorderIndex - J) += (Sample1 * _Sample2History(_LatestSample1 - J))
                         _Divider(_BorderIndex - J) += 1
                     End If
                 Next
-                For J = _BorderIndex + 1 To _Length - 1
-                    If _BufferLevel >= J And _Divider(_BorderIndex + J) < _CalculationLength Then
+                For J = 1 To _Length - 1 - _BorderIndex
+                    If _BufferLevel >= (J + 1) And _Divider(_BorderIndex + J) < _CalculationLength Then
                         _CrossCorrelation(_BorderIndex + J) += (Sample2 * _Sample1History(_LatestSample1 - J))
                         _Divider(_BorderIndex + J) += 1
                     End If

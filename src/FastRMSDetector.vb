@@ -34,9 +34,10 @@ Public Class FastRMSDetector
         If Extended AndAlso Sum IsNot Nothing Then
             For i As Integer = 0 To Sum.Length - 1
                 Sum(i) = 0
-                ' Staggers window starts evenly: a length of 1000 and a count of 4 give offsets 0,
-                ' 250, 500 and 750, so a level is ready every 250 samples.
-                SampleCount(i) = i * _AverageLength / _Count
+                ' Staggers window starts evenly: a length of 1000 and a count of 4 give starts 0,
+                ' 250, 500 and 750 samples late, so after the first window a level is ready every
+                ' 250 samples, each from a full window.
+                SampleCount(i) = -i * _AverageLength / _Count
             Next
         End If
     End Sub
@@ -50,7 +51,7 @@ Public Class FastRMSDetector
             ReDim Sum(Count - 1)
             For i As Integer = 0 To Sum.Length - 1
                 Sum(i) = 0
-                SampleCount(i) = i * _AverageLength / _Count
+                SampleCount(i) = -i * _AverageLength / _Count
             Next
         End If
     End Sub
@@ -68,7 +69,7 @@ Public Class FastRMSDetector
 
                     ' Dividing each square by the window length makes Sum the mean square once the
                     ' window fills.
-                    Sum(i) += SampleSq / _AverageLength
+                    If SampleCount(i) >= 0 Then Sum(i) += SampleSq / _AverageLength
                     SampleCount(i) += 1
                     If SampleCount(i) >= _AverageLength Then
                         _OutBuffer = Math.Sqrt(Sum(i))

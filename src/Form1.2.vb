@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Imports System.Drawing.Drawing2D
 Imports System.Security.Permissions
 Imports System.Runtime.InteropServices.Marshal
@@ -106,10 +107,11 @@ Partial Public Class Form1
             PrintLine(4, CalType)
             ' Keeps up to six decimals: 1.23456789 is written as 1.234568. A value of 0 is written
             ' as an empty line, which Val reads back as 0.
-            PrintLine(4, CalValue.ToString("#.######"))
+            PrintLine(4, CalValue.ToString("#.######", CultureInfo.InvariantCulture))
             FileClose(4)
         Catch ex As Exception
             FileClose(4)
+            MessageBox.Show("Error while writing calibration file.", "Input and Output Calibration for PESQ", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -119,7 +121,7 @@ Partial Public Class Form1
             FileOpen(4, FileName, OpenMode.Output)
             PrintLine(4, "UPV_1GA50_CAL")
             PrintLine(4, CalType)
-            PrintLine(4, CalValue.ToString("#.######"))
+            PrintLine(4, CalValue.ToString("#.######", CultureInfo.InvariantCulture))
             ' With an empty FilterFile no fourth line is written. LoadCalFile then fails on that
             ' read, but it still returns the value it already parsed.
             If FilterFile <> String.Empty Then
@@ -128,6 +130,7 @@ Partial Public Class Form1
             FileClose(4)
         Catch ex As Exception
             FileClose(4)
+            MessageBox.Show("Error while writing calibration file.", "Input and Output Calibration for PESQ", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -147,6 +150,7 @@ Partial Public Class Form1
                 FileClose(4)
             End If
         Catch ex As Exception
+            FileClose(4)
             MessageBox.Show("Error while reading version file.", "Input and Output Calibration for PESQ", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         Return FileVersion
@@ -160,6 +164,7 @@ Partial Public Class Form1
             PrintLine(4, Version)
             FileClose(4)
         Catch ex As Exception
+            FileClose(4)
             MessageBox.Show("Error while writing version file.", "Input and Output Calibration for PESQ", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -202,7 +207,7 @@ Partial Public Class Form1
                         ElseIf RepairForm.ApplyToAll Then
                             Exit Sub
                         End If
-                        RepairForm = Nothing
+                        RepairForm.Dispose()
                     End If
                 End If
             Next

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Imports Microsoft.Win32
 Imports System.ComponentModel
 Imports System.Xml
@@ -21,32 +22,32 @@ Partial Public Class Form1
             ' Single.MaxValue marks "not calibrated" and is written as an empty line, not as a
             ' number.
             If DecoderCalValue <> Single.MaxValue Then
-                PrintLine(2, DecoderCalValue.ToString)
+                PrintLine(2, DecoderCalValue.ToString(CultureInfo.InvariantCulture))
             Else
                 PrintLine(2, "")
             End If
             PrintLine(2, EncoderCalFileTextBox.Text)
             If EncoderCalValue <> Single.MaxValue Then
-                PrintLine(2, EncoderCalValue.ToString)
+                PrintLine(2, EncoderCalValue.ToString(CultureInfo.InvariantCulture))
             Else
                 PrintLine(2, "")
             End If
 
             PrintLine(2, MouthCalFileTextBox.Text)
             If _CalibrationDevice(0).CalValue <> Single.MaxValue Then
-                PrintLine(2, _CalibrationDevice(0).CalValue.ToString)
+                PrintLine(2, _CalibrationDevice(0).CalValue.ToString(CultureInfo.InvariantCulture))
             Else
                 PrintLine(2, "")
             End If
             PrintLine(2, MicCalFileTextBox.Text)
             If _CalibrationDevice(1).CalValue <> Single.MaxValue Then
-                PrintLine(2, _CalibrationDevice(1).CalValue.ToString)
+                PrintLine(2, _CalibrationDevice(1).CalValue.ToString(CultureInfo.InvariantCulture))
             Else
                 PrintLine(2, "")
             End If
             PrintLine(2, EarCalFileTextBox.Text)
             If _CalibrationDevice(2).CalValue <> Single.MaxValue Then
-                PrintLine(2, _CalibrationDevice(2).CalValue.ToString)
+                PrintLine(2, _CalibrationDevice(2).CalValue.ToString(CultureInfo.InvariantCulture))
             Else
                 PrintLine(2, "")
             End If
@@ -90,8 +91,8 @@ Partial Public Class Form1
             End If
             PrintLine(2, EarComboBox.SelectedIndex.ToString)
 
-            PrintLine(2, LowerFreqUpDown.Value.ToString)
-            PrintLine(2, UpperFreqUpDown.Value.ToString)
+            PrintLine(2, LowerFreqUpDown.Value.ToString(CultureInfo.InvariantCulture))
+            PrintLine(2, UpperFreqUpDown.Value.ToString(CultureInfo.InvariantCulture))
             PrintLine(2, PointCountUpDown.Value.ToString)
 
             PrintLine(2, IgnoreHighestNumericUpDown.Value.ToString)
@@ -102,18 +103,18 @@ Partial Public Class Form1
             Else
                 PrintLine(2, "0")
             End If
-            PrintLine(2, SLRLowerNumericUpDown.Value.ToString)
-            PrintLine(2, SLRUpperNumericUpDown.Value.ToString)
-            PrintLine(2, RLRLowerNumericUpDown.Value.ToString)
-            PrintLine(2, RLRUpperNumericUpDown.Value.ToString)
+            PrintLine(2, SLRLowerNumericUpDown.Value.ToString(CultureInfo.InvariantCulture))
+            PrintLine(2, SLRUpperNumericUpDown.Value.ToString(CultureInfo.InvariantCulture))
+            PrintLine(2, RLRLowerNumericUpDown.Value.ToString(CultureInfo.InvariantCulture))
+            PrintLine(2, RLRUpperNumericUpDown.Value.ToString(CultureInfo.InvariantCulture))
 
             If MOSLimitCheckBox.Checked = True Then
                 PrintLine(2, "1")
             Else
                 PrintLine(2, "0")
             End If
-            PrintLine(2, ULMosNumericUpDown.Value.ToString)
-            PrintLine(2, DLMosNumericUpDown.Value.ToString)
+            PrintLine(2, ULMosNumericUpDown.Value.ToString(CultureInfo.InvariantCulture))
+            PrintLine(2, DLMosNumericUpDown.Value.ToString(CultureInfo.InvariantCulture))
 
             If AverageRadioButton.Checked = True Then
                 PrintLine(2, "0")
@@ -198,10 +199,10 @@ Partial Public Class Form1
 
             ' Each of these five arrays writes exactly two lines, 10 lines in all.
             For Counter = 0 To 1
-                PrintLine(2, SignalLevel1(Counter).ToString)
+                PrintLine(2, SignalLevel1(Counter).ToString(CultureInfo.InvariantCulture))
             Next
             For Counter = 0 To 1
-                PrintLine(2, SignalLevel2(Counter).ToString)
+                PrintLine(2, SignalLevel2(Counter).ToString(CultureInfo.InvariantCulture))
             Next
             For Counter = 0 To 1
                 PrintLine(2, SpeedFactor(Counter).ToString)
@@ -210,7 +211,7 @@ Partial Public Class Form1
                 PrintLine(2, CalculationLength(Counter).ToString)
             Next
             For Counter = 0 To 1
-                PrintLine(2, MinSN(Counter).ToString)
+                PrintLine(2, MinSN(Counter).ToString(CultureInfo.InvariantCulture))
             Next
 
             If AllowZeroCheckBox.Checked = True Then
@@ -218,8 +219,8 @@ Partial Public Class Form1
             Else
                 PrintLine(2, "0")
             End If
-            PrintLine(2, BurstUplinkLevelUpDown.Value.ToString)
-            PrintLine(2, BurstDownlinkLevelUpDown.Value.ToString)
+            PrintLine(2, BurstUplinkLevelUpDown.Value.ToString(CultureInfo.InvariantCulture))
+            PrintLine(2, BurstDownlinkLevelUpDown.Value.ToString(CultureInfo.InvariantCulture))
 
             If AutoExportCheckBox.Checked = True Then
                 PrintLine(2, "1")
@@ -246,8 +247,9 @@ Partial Public Class Form1
             XMLData.WriteXml(XMLFile)
         Catch ex As Exception
             ' With no argument, FileClose closes every file opened with FileOpen, so file 2 is not
-            ' left open after an error. The error itself is not reported.
+            ' left open after an error.
             FileClose()
+            MessageBox.Show("Error while saving settings.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -5,6 +5,7 @@ Imports RohdeSchwarz.RsMeDe.RsMeasurementDevices.MeasurementDevice
 Imports PELLEVO.AcousticCheck.TableCollection
 Imports System.Net.Sockets
 Imports System.Math
+Imports System.Globalization
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -26,12 +27,14 @@ Partial Public Class Form1
                     FileOpen(1, .FileName, OpenMode.Output)
 
                     Dim saperator As Char
+                    Dim Numbers As CultureInfo = CultureInfo.CurrentCulture
                     ' FilterIndex counts from 1. The first filter, the text file, uses tabs, and
-                    ' any other choice uses commas.
+                    ' any other choice uses commas, with "." as the decimal mark.
                     If .FilterIndex = 1 Then
                         saperator = vbTab
                     Else
                         saperator = ","
+                        Numbers = CultureInfo.InvariantCulture
                     End If
 
                     ' The field order in both row layouts below must match the order of the
@@ -103,33 +106,33 @@ Partial Public Class Form1
                                 ' converting DBNull to Double throws.
                                 If Not IsDBNull(r("MeanDownlinkMos")) Then
                                     data = r("MeanDownlinkMos")
-                                    ' "0.00" rounds to two decimals and uses the current culture's
-                                    ' decimal mark.
-                                    Print(1, data.ToString("0.00"))
+                                    ' "0.00" rounds to two decimals, with the decimal mark of
+                                    ' Numbers.
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MedianDownlinkMos")) Then
                                     data = r("MedianDownlinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MaxDownlinkMos")) Then
                                     data = r("MaxDownlinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("DownlinkMOSStdDev")) Then
                                     data = r("DownlinkMOSStdDev")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MeanRLR")) Then
                                     data = r("MeanRLR")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
@@ -137,31 +140,31 @@ Partial Public Class Form1
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MeanUplinkMos")) Then
                                     data = r("MeanUplinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MedianUplinkMos")) Then
                                     data = r("MedianUplinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MaxUplinkMos")) Then
                                     data = r("MaxUplinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("UplinkMOSStdDev")) Then
                                     data = r("UplinkMOSStdDev")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MeanSLR")) Then
                                     data = r("MeanSLR")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
@@ -302,50 +305,50 @@ Partial Public Class Form1
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MeanSLR")) Then
                                     data = r("MeanSLR")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MeanRLR")) Then
                                     data = r("MeanRLR")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
 
                                 If Not IsDBNull(r("MeanUplinkMos")) Then
                                     data = r("MeanUplinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MeanDownlinkMos")) Then
                                     data = r("MeanDownlinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MedianUplinkMos")) Then
                                     data = r("MedianUplinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MedianDownlinkMos")) Then
                                     data = r("MedianDownlinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("UplinkMOSStdDev")) Then
                                     data = r("UplinkMOSStdDev")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("DownlinkMOSStdDev")) Then
                                     data = r("DownlinkMOSStdDev")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
@@ -365,13 +368,13 @@ Partial Public Class Form1
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MaxDownlinkMos")) Then
                                     data = r("MaxDownlinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 Print(1, saperator)
                                 If Not IsDBNull(r("MaxUplinkMos")) Then
                                     data = r("MaxUplinkMos")
-                                    Print(1, data.ToString("0.00"))
+                                    Print(1, data.ToString("0.00", Numbers))
                                 End If
 
                                 PrintLine(1)

@@ -148,6 +148,8 @@ Partial Public Class Form1
                 Else
                     ProgramMonitoring.MeasureBox.Hide()
                     ProgramMonitoring.ProcessErrorMessage("Uplink reference calibration", "Invalid content in file" & vbCrLf & "'" & CalFile & "'", String.Empty, "Error")
+                    FileClose(5)
+                    Exit Sub
                 End If
 
                 FileClose(5)

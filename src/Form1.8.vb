@@ -55,6 +55,7 @@ Partial Public Class Form1
                 MeasureBox.Hide()
                 ProcessErrorMessage("Uplink test", "Delay measurement not successful", String.Empty, "Dly Fail")
                 FileSystem.FileClose()
+                UPVRemote.CloseUpx()
                 Return False
             Else
                 Progress += 2
@@ -96,6 +97,7 @@ Partial Public Class Form1
                 If Not File.Exists(ResultFile) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "File " & vbCrLf & "'" & ResultFile & "' not found.", "Calibrate signals for uplink direction!", "File not found")
+                    UPVRemote.CloseUpx()
                     Exit Function
                 End If
 
@@ -119,6 +121,9 @@ Partial Public Class Form1
                 Else
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Invalid content in file" & vbCrLf & "'" & ResultFile & "'", String.Empty, "Error")
+                    FileClose(5)
+                    UPVRemote.CloseUpx()
+                    Return False
                 End If
                 FileClose(5)
 
@@ -134,6 +139,7 @@ Partial Public Class Form1
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Recording not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
+                    UPVRemote.CloseUpx()
                     Return False
                 End If
                 ' SignalSNR is read right after each recording, so every signal keeps its own
@@ -369,12 +375,15 @@ Partial Public Class Form1
             ' Measuring the delay between the PC channels
             If Not Measurements.DownlinkDelay(EncoderCalValue, _CalibrationDevice(2).CalValue + 93.98, Delay) Then
                 MeasureBox.Hide()
+                ProcessErrorMessage("Downlink test", "Delay measurement not successful", String.Empty, "Dly Fail")
                 FileClose()
+                UPVRemote.CloseUpx()
                 Return False
             ElseIf Delay >= System.Single.MaxValue Then
                 MeasureBox.Hide()
                 ProcessErrorMessage("Downlink test", "Delay measurement not successful", String.Empty, "Dly Fail")
                 FileClose()
+                UPVRemote.CloseUpx()
                 Return False
             Else
                 Progress += 2
@@ -407,6 +416,7 @@ Partial Public Class Form1
                 If Not File.Exists(ResultFile) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "File " & vbCrLf & "'" & ResultFile & "' not found.", "Calibrate signals for downlink direction!", "File not found")
+                    UPVRemote.CloseUpx()
                     Exit Function
                 End If
 
@@ -421,8 +431,10 @@ Partial Public Class Form1
                     TmpString = LineInput(5)
                     CalibrationLevel = Val(TmpString)
 
-                    ' The two correction lines are optional. When a file lacks them, the variables
-                    ' keep their earlier values, which start at 1.
+                    ' The two correction lines are optional. When a file lacks them, the factors
+                    ' are 1.
+                    NbCorrection = 1
+                    WbCorrection = 1
                     If Not EOF(5) Then
                         TmpString = LineInput(5)
                         NbCorrection = Val(TmpString)
@@ -446,6 +458,9 @@ Partial Public Class Form1
                 Else
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Invalid content in file" & vbCrLf & "'" & ResultFile & "'", String.Empty, "Error")
+                    FileClose(5)
+                    UPVRemote.CloseUpx()
+                    Return False
                 End If
                 FileClose(5)
 
@@ -460,6 +475,7 @@ Partial Public Class Form1
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Recording not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
+                    UPVRemote.CloseUpx()
                     Return False
                 End If
                 SignalSNR(Input - 1) = (20 * Math.Log10(Measurements.RangeFactor(1) * Math.Pow(2, 31))) - 3

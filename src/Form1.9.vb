@@ -175,18 +175,18 @@ Partial Public Class Form1
 
             'Find current CMW TCPIP Address in available Addresses
             If CMWTCPIPAddress.Length > 0 Then
-                ' The array index is used as the combo index. These agree only while every LAN
-                ' entry was added to the combo.
+                ' The combo holds hosts, also ones entered by hand, so the host is selected as an
+                ' item, not by the array index.
                 For i = 0 To TCPIPAddresses.Length - 1
-                    If TCPIPAddresses(i) = CMWTCPIPAddress Then
-                        CMWLANComboBox.SelectedIndex = i
+                    If TCPIPAddresses(i).Split(":"c)(2) = CMWTCPIPAddress Then
+                        CMWLANComboBox.SelectedItem = CMWTCPIPAddress
                         SelectedStringLAN = True
                     End If
                 Next
 
                 'If TCPIP Address is not found, choose first available address
                 If SelectedStringLAN = False And TCPIPAddresses.Length = 1 Then
-                    CMWLANComboBox.SelectedIndex = 0
+                    CMWLANComboBox.SelectedItem = TCPIPAddresses(0).Split(":"c)(2)
                 End If
             End If
 
@@ -748,7 +748,8 @@ Partial Public Class Form1
             ResForm1 = Nothing
 
         Catch ex As Exception
-
+            If ResForm1 IsNot Nothing Then ResForm1.Dispose()
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -1308,6 +1308,7 @@ Partial Class Form1
         Me.DataGridTextBoxColumn21.FormatInfo = Nothing
         Me.DataGridTextBoxColumn21.HeaderText = "MEAN_SLR"
         Me.DataGridTextBoxColumn21.MappingName = "MeanSLR"
+        Me.DataGridTextBoxColumn21.ReadOnly = True
         Me.DataGridTextBoxColumn21.Width = 50
         '
         'Panel2

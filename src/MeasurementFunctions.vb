@@ -1,4 +1,5 @@
 Imports VB = Microsoft.VisualBasic
+Imports System.Globalization
 
 ''' <summary>
 ''' Talks to the audio analyzer only through ProgramMonitoring.UPVCommand, UPVQuery and UPVRemote.
@@ -337,7 +338,7 @@ Public Class MeasurementFunctions
                 End If
 
                 ' Set next range that allows for (1.5 x) measurement level.
-                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & GeneratorChannel.ToString & ":VALue " & (1.5 * RangeValue).ToString("0.##"))
+                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & GeneratorChannel.ToString & ":VALue " & (1.5 * RangeValue).ToString("0.##", CultureInfo.InvariantCulture))
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return NaN
@@ -383,7 +384,7 @@ Public Class MeasurementFunctions
                     End If
 
                     If (Not RangeChanged) And (Val(TResult) > 0.06) Then  ' '15.09.2010 vorher 0.26
-                        ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & GeneratorChannel.ToString & ":VALue " & (Val(TResult) / 2.1).ToString)
+                        ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & GeneratorChannel.ToString & ":VALue " & (Val(TResult) / 2.1).ToString(CultureInfo.InvariantCulture))
                         If (BreakMeasurement = True) Then
                             EndMeasuring()
                             Return NaN
@@ -403,6 +404,15 @@ Public Class MeasurementFunctions
                             _ErrorMessage = "level instable"
                             Exit While
                         End If
+                        ' The level is measured again in the new range, from the gain before
+                        ' this step.
+                        Gain = Gain + Measurement + 26.0
+                        TResult = ProgramMonitoring.UPVQuery("SENSe:FUNCtion:POLQa:DEGLevel?")
+                        If (BreakMeasurement = True) Then
+                            EndMeasuring()
+                            Return NaN
+                        End If
+                        Measurement = Val(TResult)
                     Else
                         Unstable = True
                         _ErrorMessage = "no signal"
@@ -411,7 +421,7 @@ Public Class MeasurementFunctions
                 Else
                     ' *WAI keeps the level query below from running before the new gain has been
                     ' applied.
-                    ProgramMonitoring.UPVCommand("SENSe:FUNCtion:POLQa:GAIN " & Gain.ToString("0.00") & " DB;*WAI")
+                    ProgramMonitoring.UPVCommand("SENSe:FUNCtion:POLQa:GAIN " & Gain.ToString("0.00", CultureInfo.InvariantCulture) & " DB;*WAI")
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return NaN
@@ -496,7 +506,7 @@ Public Class MeasurementFunctions
         End If
 
         ' Set signal gain in dBr to get 0 dBV output amplitude.
-        ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.0##") & " DBR")
+        ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.0##", CultureInfo.InvariantCulture) & " DBR")
 
         Return True
 
@@ -523,7 +533,7 @@ Public Class MeasurementFunctions
         End If
 
         ' Set signal gain in dBr to get 0 dBV output amplitude.
-        ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.0##") & " DBR")
+        ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.0##", CultureInfo.InvariantCulture) & " DBR")
         If (BreakMeasurement = True) Then
             EndMeasuring()
             Return False
@@ -642,10 +652,10 @@ Public Class MeasurementFunctions
             FileOpen(11, FileName, OpenMode.Output)
             PrintLine(11, "UPV_1GA62_SCL")
             For Index = 0 To Frequencies.Length - 1
-                PrintLine(11, Frequencies(Index).ToString("0.###") & Chr(9) & Levels(Index).ToString("0.000"))
+                PrintLine(11, Frequencies(Index).ToString("0.###", CultureInfo.InvariantCulture) & Chr(9) & Levels(Index).ToString("0.000", CultureInfo.InvariantCulture))
             Next Index
             If (SpeechLevel < NaN) Then
-                PrintLine(11, SpeechLevel.ToString("0.000") & Chr(9) & "#Active Speech Level")
+                PrintLine(11, SpeechLevel.ToString("0.000", CultureInfo.InvariantCulture) & Chr(9) & "#Active Speech Level")
             End If
             FileClose(11)
         Catch ex As Exception
@@ -1022,7 +1032,7 @@ Public Class MeasurementFunctions
                         ' Stored correction = −AL + 20·log10(ScalingFactor). AL −26 dB with
                         ' ScalingFactor 0.5 gives 26 − 6.02 = 19.98 dB. GetLevelCorrection splits
                         ' this line at the tab and checks the tag after it.
-                        PrintLine(1, (-AL + 20.0 * Math.Log10(ScalingFactor)).ToString, Chr(9), _
+                        PrintLine(1, (-AL + 20.0 * Math.Log10(ScalingFactor)).ToString(CultureInfo.InvariantCulture), Chr(9), _
                                   "# Level correction")
                         FileClose(1)
                     Else
@@ -1134,7 +1144,7 @@ Public Class MeasurementFunctions
 
             ' The reference is set before the level below, because the DBR level is relative to
             ' it.
-            ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & GenReference.ToString("0.#######") & " V")
+            ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & GenReference.ToString("0.#######", CultureInfo.InvariantCulture) & " V")
             If (BreakMeasurement = True) Then
                 EndMeasuring()
                 Return False
@@ -1154,7 +1164,7 @@ Public Class MeasurementFunctions
                 ProgramMonitoring.EndMeasuring()
                 Return False
             End If
-            ProgramMonitoring.UPVCommand("SOURce:VOLTage " & GenPeak.ToString("0.####") & " DBR")
+            ProgramMonitoring.UPVCommand("SOURce:VOLTage " & GenPeak.ToString("0.####", CultureInfo.InvariantCulture) & " DBR")
             If (BreakMeasurement = True) Then
                 EndMeasuring()
                 Return False
@@ -1203,7 +1213,7 @@ Public Class MeasurementFunctions
                 End If
                 ' Reference for trace A is −AnalyzerCalibrationValue − 2.22 dBV. A DSLCorrect of
                 ' 3.93 gives −6.15 dBV.
-                ProgramMonitoring.UPVCommand("DISPlay:WAVeform:A:REFerence:VALue " & (-AnalyzerCalibrationValue - 2.22).ToString & " dBV")
+                ProgramMonitoring.UPVCommand("DISPlay:WAVeform:A:REFerence:VALue " & (-AnalyzerCalibrationValue - 2.22).ToString(CultureInfo.InvariantCulture) & " dBV")
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
@@ -1222,7 +1232,7 @@ Public Class MeasurementFunctions
                 End If
                 ' Device input range = 10^((4 − Cal) / 20) V. Cal 3.93 gives about 1.008 V, and
                 ' each extra dB of Cal lowers the range by 1 dB.
-                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe2:VALue " & (10.0 ^ ((4.0 - AnalyzerCalibrationValue) / 20.0)).ToString)
+                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe2:VALue " & (10.0 ^ ((4.0 - AnalyzerCalibrationValue) / 20.0)).ToString(CultureInfo.InvariantCulture))
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
@@ -1266,7 +1276,7 @@ Public Class MeasurementFunctions
                     Return False
                 End If
                 ' Device input range = 10^((30 + Cal) / 20) V. Cal −20 gives 3.16 V.
-                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & (10.0 ^ ((30.0 + AnalyzerCalibrationValue) / 20.0)).ToString)
+                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & (10.0 ^ ((30.0 + AnalyzerCalibrationValue) / 20.0)).ToString(CultureInfo.InvariantCulture))
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
@@ -1800,21 +1810,21 @@ Public Class MeasurementFunctions
                 End If
 
                 ' Set current reference value in generator.
-                ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & OutCal.ToString("0.000000") & " V")
+                ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & OutCal.ToString("0.000000", CultureInfo.InvariantCulture) & " V")
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
                 End If
 
                 ' Set output gain.
-                ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.###") & " DBR")
+                ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.###", CultureInfo.InvariantCulture) & " DBR")
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
                 End If
 
                 ' Set analyzer range to manage arbitrary signal upload.
-                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & Input.ToString & ":VALue " & (0.71 * InCal).ToString)
+                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & Input.ToString & ":VALue " & (0.71 * InCal).ToString(CultureInfo.InvariantCulture))
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
@@ -1954,21 +1964,21 @@ Public Class MeasurementFunctions
                 End If
 
                 ' Set current reference value in generator.
-                ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & OutCal.ToString("0.000000") & " V")
+                ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & OutCal.ToString("0.000000", CultureInfo.InvariantCulture) & " V")
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
                 End If
 
                 ' Set output gain.
-                ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.###") & " DBR")
+                ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.###", CultureInfo.InvariantCulture) & " DBR")
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
                 End If
 
                 ' Set analyzer range to manage arbitrary signal upload.
-                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & Input.ToString & ":VALue " & (0.71 * InCal).ToString)
+                ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe" & Input.ToString & ":VALue " & (0.71 * InCal).ToString(CultureInfo.InvariantCulture))
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
@@ -2487,6 +2497,7 @@ Public Class MeasurementFunctions
                 ' reference spectrum with the file base name of the reference file in
                 ' the file implied by NewCalFile.
                 SaveSpectrum(NewCalFile, Spectrum, Frequencies)
+                Result = True
 
             End If
         Catch ex As Exception
@@ -2552,7 +2563,7 @@ Public Class MeasurementFunctions
                 End If
 
                 ' Set trigger delay.
-                ProgramMonitoring.UPVCommand("TRIGger:DELay " & PreDelay.ToString("0.000") & " MS")
+                ProgramMonitoring.UPVCommand("TRIGger:DELay " & PreDelay.ToString("0.000", CultureInfo.InvariantCulture) & " MS")
                 If (BreakMeasurement = True) Then
                     EndMeasuring()
                     Return False
@@ -2601,21 +2612,21 @@ Public Class MeasurementFunctions
             ProgramMonitoring.MeasureBox.MeasurementDuration = FileLength
 
             ' Set record length.
-            ProgramMonitoring.UPVCommand("SENSe:FUNCtion:RECord:LENGth " & FileLength.ToString("0.######") & " S")
+            ProgramMonitoring.UPVCommand("SENSe:FUNCtion:RECord:LENGth " & FileLength.ToString("0.######", CultureInfo.InvariantCulture) & " S")
             If (BreakMeasurement = True) Then
                 EndMeasuring()
                 Return False
             End If
 
             ' Set current reference value in generator.
-            ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & OutCal.ToString("0.000000") & " V")
+            ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & OutCal.ToString("0.000000", CultureInfo.InvariantCulture) & " V")
             If (BreakMeasurement = True) Then
                 EndMeasuring()
                 Return False
             End If
 
             ' Set output gain.
-            ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.###") & " DBR")
+            ProgramMonitoring.UPVCommand("SOURce:VOLTage:TOTal " & Gain.ToString("0.###", CultureInfo.InvariantCulture) & " DBR")
             If (BreakMeasurement = True) Then
                 EndMeasuring()
                 Return False
@@ -2679,7 +2690,7 @@ Public Class MeasurementFunctions
                         EndMeasuring()
                         Return False
                     End If
-                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & Range1.ToString("0.###"))
+                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & Range1.ToString("0.###", CultureInfo.InvariantCulture))
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
@@ -2697,7 +2708,7 @@ Public Class MeasurementFunctions
                         EndMeasuring()
                         Return False
                     End If
-                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe2:VALue " & Range1.ToString("0.###"))
+                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe2:VALue " & Range1.ToString("0.###", CultureInfo.InvariantCulture))
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
@@ -2715,7 +2726,7 @@ Public Class MeasurementFunctions
                         EndMeasuring()
                         Return False
                     End If
-                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & Range1.ToString("0.###"))
+                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & Range1.ToString("0.###", CultureInfo.InvariantCulture))
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
@@ -2733,12 +2744,12 @@ Public Class MeasurementFunctions
                         EndMeasuring()
                         Return False
                     End If
-                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & Range1.ToString("0.###"))
+                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & Range1.ToString("0.###", CultureInfo.InvariantCulture))
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
                     End If
-                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe2:VALue " & Range1.ToString("0.###"))
+                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe2:VALue " & Range2.ToString("0.###", CultureInfo.InvariantCulture))
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
@@ -2821,7 +2832,7 @@ Public Class MeasurementFunctions
                 ProgramMonitoring.AppendTrace("++++ overrange in channel 1 during mesurement detected; changing analyzer 1 range.")
                 TResult = ProgramMonitoring.UPVQuery("SENSe:VOLTage:RANGe:VALUE?")
                 NewRange = 10.0 * Val(TResult)
-                UPVCommand("SENSe:VOLTage:RANGe:VALUE " & CStr(NewRange) & " V")
+                UPVCommand("SENSe:VOLTage:RANGe:VALUE " & NewRange.ToString(CultureInfo.InvariantCulture) & " V")
                 UPVRemote.UPVStartPlayMeas()
             End If
 
@@ -2829,7 +2840,7 @@ Public Class MeasurementFunctions
                 ProgramMonitoring.AppendTrace("++++ overrange in channel 2 during mesurement detected; changing analyzer 2 range.")
                 TResult = ProgramMonitoring.UPVQuery("SENSe:VOLTage:RANGe2:VALUE?")
                 NewRange = 10.0 * Val(TResult)
-                UPVCommand("SENSe:VOLTage:RANGe2:VALUE " & CStr(NewRange) & " V")
+                UPVCommand("SENSe:VOLTage:RANGe2:VALUE " & NewRange.ToString(CultureInfo.InvariantCulture) & " V")
                 UPVRemote.UPVStartPlayMeas()
             End If
 
@@ -2853,7 +2864,7 @@ Public Class MeasurementFunctions
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA?")
                     If (Val(TResult) < Value) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
-                        Success = False
+                        Return False
                     End If
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA2?")
                     If (Val(TResult) < Value) Then
@@ -2864,7 +2875,7 @@ Public Class MeasurementFunctions
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA?")
                     If (Val(TResult) < Value) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
-                        Success = False
+                        Return False
                     End If
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA2?")
                     If (Val(TResult) < Value) Then
@@ -3291,6 +3302,7 @@ Public Class MeasurementFunctions
                 ' uplink reference spectrum with the file base name of the reference file in
                 ' the file implied by CalFile.
                 SaveSpectrum(CalFile, Spectrum, Frequencies)
+                Result = True
             End If
         Catch ex As Exception
 
@@ -3342,8 +3354,8 @@ Public Class MeasurementFunctions
                 If ActiveLevel(Reader, Reader.Header, SpeechLevel, ActivityFactorResult) Then
                     FileOpen(3, NewCalFile, OpenMode.Output)
                     PrintLine(3, "UPV_1GA62_SCL")
-                    PrintLine(3, SpeechLevel.ToString("#.######"))
-                    PrintLine(3, ActivityFactorResult.ToString("#.######"))
+                    PrintLine(3, SpeechLevel.ToString("#.######", CultureInfo.InvariantCulture))
+                    PrintLine(3, ActivityFactorResult.ToString("#.######", CultureInfo.InvariantCulture))
                     FileClose(3)
                     Success = True
                 Else
@@ -3387,7 +3399,8 @@ Public Class MeasurementFunctions
         Try
             ' Determine result file names. They keep the signal's folder, so the filtered file
             ' and its level file land beside the signal, where the callers read them; a bare name
-            ' resolves against the current directory, which is set to WorkingDir further down.
+            ' resolves against the current directory, which is set to WorkingDir here.
+            System.IO.Directory.SetCurrentDirectory(ProgramMonitoring.WorkingDir)
             If SignalFileName.Contains(".") Then
                 BaseName = SignalFileName.Remove(SignalFileName.LastIndexOf("."c))
             Else
@@ -3417,7 +3430,6 @@ Public Class MeasurementFunctions
             ProgramMonitoring.MeasureBox.Show()
             ProgramMonitoring.Delay(10)
 
-            System.IO.Directory.SetCurrentDirectory(ProgramMonitoring.WorkingDir)
             ' Delete scale file from previous execution if existing.
             ScaleFile = WorkingDir & "\" & "SCALE.TXT"
             ' SCALE.TXT is deleted before the run, so a factor left by an earlier run is never
@@ -3472,18 +3484,21 @@ Public Class MeasurementFunctions
                     ' MouthCalValue, and the scaling factor from wavfilter.exe.
                     FileOpen(3, NewCalFile, OpenMode.Output)
                     PrintLine(3, "UPV_1GA62_SCL")
-                    PrintLine(3, AL.ToString("#.######"))
-                    PrintLine(3, SpeechLevelRef.ToString("#.######"))
-                    PrintLine(3, MouthCalValue.ToString("#.######"))
-                    PrintLine(3, ScalingFactor.ToString("#.######"))
+                    PrintLine(3, AL.ToString("#.######", CultureInfo.InvariantCulture))
+                    PrintLine(3, SpeechLevelRef.ToString("#.######", CultureInfo.InvariantCulture))
+                    PrintLine(3, MouthCalValue.ToString("#.######", CultureInfo.InvariantCulture))
+                    PrintLine(3, ScalingFactor.ToString("#.######", CultureInfo.InvariantCulture))
                     FileClose(3)
                 Else
                     ProgramMonitoring.MeasureBox.Hide()
                     ProgramMonitoring.ProcessErrorMessage("File equalization", "Invalid content in file" & vbCrLf & "'" & CalFile & "'", String.Empty, "Error")
+                    FileClose(2)
+                    Exit Function
                 End If
             Else
                 ProgramMonitoring.MeasureBox.Hide()
                 MessageBox.Show("File '" & CalFile & "' not found." & vbCrLf & "File equalization aborted.")
+                Exit Function
             End If
 
             Success = True
@@ -3648,8 +3663,9 @@ Public Class MeasurementFunctions
         ' SpRef refers to the same array, not to a copy.
         SpRef = ParamComputedSensitivity
 
-        ' Spectrum determined by DownlinkReferenceSpectrum().
-        ReDim SpRefLevels(19)
+        ' Spectrum determined by DownlinkReferenceSpectrum(), up to the 21 bands of the widest
+        ' analysis.
+        ReDim SpRefLevels(20)
 
         Try
             CalFileName = System.IO.Path.GetDirectoryName(SignalName) & "\DLCal_" & System.IO.Path.GetFileName(SignalName) & ".cal"
@@ -3658,7 +3674,7 @@ Public Class MeasurementFunctions
             Line = LineInput(2)
             If Line = "UPV_1GA62_SCL" Then
                 Count = 0
-                ' Reads "frequency<TAB>level" lines after the header. SpRefLevels has 20 slots, so
+                ' Reads "frequency<TAB>level" lines after the header. SpRefLevels has 21 slots, so
                 ' a file with more data lines throws and ends in the catch. With a wrong header
                 ' SpRefLevels stays 0 and the analysis continues.
                 While Not EOF(2)
@@ -3760,7 +3776,7 @@ Public Class MeasurementFunctions
         Dim DSLCorrect As Double
 
         Dim Result() As Single = New Single() {}
-        ReDim SpRefLevels(19)
+        ReDim SpRefLevels(20)
 
         Try
             CalFileName = System.IO.Path.GetDirectoryName(SignalName) & "\ULCal_" & System.IO.Path.GetFileName(SignalName) & ".cal"
@@ -3905,10 +3921,10 @@ Public Class MeasurementFunctions
         ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:BOTTom -200 dBr")
         ' The Y scale spans 40 dB, from 5 dB above the maximum to 35 dB below it. MaxY 10 gives 15
         ' … −25 dBr.
-        ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:TOP " & (MaxY + 5.0).ToString("0.0####") & " dBr")
-        ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:BOTTom " & (MaxY - 35.0).ToString("0.0####") & " dBr")
-        ProgramMonitoring.UPVCommand("DISPlay:SWEep:X:RIGHt " & MaxX.ToString("0.0####") & " Hz")
-        ProgramMonitoring.UPVCommand("DISPlay:SWEep:X:LEFT " & MinX.ToString("0.0####") & " Hz")
+        ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:TOP " & (MaxY + 5.0).ToString("0.0####", CultureInfo.InvariantCulture) & " dBr")
+        ProgramMonitoring.UPVCommand("DISPlay:SWEep:A:BOTTom " & (MaxY - 35.0).ToString("0.0####", CultureInfo.InvariantCulture) & " dBr")
+        ProgramMonitoring.UPVCommand("DISPlay:SWEep:X:RIGHt " & MaxX.ToString("0.0####", CultureInfo.InvariantCulture) & " Hz")
+        ProgramMonitoring.UPVCommand("DISPlay:SWEep:X:LEFT " & MinX.ToString("0.0####", CultureInfo.InvariantCulture) & " Hz")
         ProgramMonitoring.UPVCommand("DISPLAY:SWEep:X:SPACing LOGarithmic")
 
         ' X and Y are sent as comma lists built by Assemble.
@@ -4073,13 +4089,13 @@ Public Class MeasurementFunctions
                 
             Else ' cross corelation deactivated; so far this has not been used.
                 If LoadSetup(WorkingDir & "\" & _AuxDelaySetupName(0)) Then
-                    ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & MouthCalibration.CalValue.ToString() & " MV")
+                    ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & MouthCalibration.CalValue.ToString(CultureInfo.InvariantCulture) & " MV")
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
                     End If
 
-                    ProgramMonitoring.UPVCommand("SOURce:VOLTage " & _BurstLevel(0).ToString("0.0###") & " DBR")
+                    ProgramMonitoring.UPVCommand("SOURce:VOLTage " & _BurstLevel(0).ToString("0.0###", CultureInfo.InvariantCulture) & " DBR")
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
@@ -4100,7 +4116,7 @@ Public Class MeasurementFunctions
 
                     Do ' Measurement loop
                         ' Level sweep primer.
-                        ProgramMonitoring.UPVCommand("DISPlay:WAVeform:A:LIMUpper:SOURce:VALue " & Amplitude.ToString("0.0000") & " V")
+                        ProgramMonitoring.UPVCommand("DISPlay:WAVeform:A:LIMUpper:SOURce:VALue " & Amplitude.ToString("0.0000", CultureInfo.InvariantCulture) & " V")
                         If (BreakMeasurement = True) Then
                             EndMeasuring()
                             Return False
@@ -4255,18 +4271,18 @@ Public Class MeasurementFunctions
             Else           
                 ' delay measurement
                 If LoadSetup(WorkingDir & "\" & _AuxDelaySetupName(1)) Then
-                    ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & EncoderCalibrationValue.ToString() & " MV")
+                    ProgramMonitoring.UPVCommand("SOURce:VOLTage:REFerence " & EncoderCalibrationValue.ToString(CultureInfo.InvariantCulture) & " MV")
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
                     End If
-                    ProgramMonitoring.UPVCommand("SOURce:VOLTage " & _BurstLevel(1).ToString("0.0###") & " DBR")
+                    ProgramMonitoring.UPVCommand("SOURce:VOLTage " & _BurstLevel(1).ToString("0.0###", CultureInfo.InvariantCulture) & " DBR")
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
                     End If
                     ' Range = 10^((Ear + 36) / 20) V, so an ear value of −30 gives about 2 V.
-                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & ((10.0 ^ ((EarCalibrationValue + 36.0) / 20.0)).ToString) & " V")
+                    ProgramMonitoring.UPVCommand("SENSe:VOLTage:RANGe:VALue " & ((10.0 ^ ((EarCalibrationValue + 36.0) / 20.0)).ToString(CultureInfo.InvariantCulture)) & " V")
                     If (BreakMeasurement = True) Then
                         EndMeasuring()
                         Return False
@@ -4286,7 +4302,7 @@ Public Class MeasurementFunctions
                     Application.DoEvents()
 
                     Do ' Measurement loop
-                        ProgramMonitoring.UPVCommand("DISPlay:WAVeform:A:LIMUpper:SOURce:VALue " & Amplitude.ToString("0.0000") & " V")
+                        ProgramMonitoring.UPVCommand("DISPlay:WAVeform:A:LIMUpper:SOURce:VALue " & Amplitude.ToString("0.0000", CultureInfo.InvariantCulture) & " V")
                         If (BreakMeasurement = True) Then
                             EndMeasuring()
                             Return False
@@ -4345,9 +4361,8 @@ Public Class MeasurementFunctions
                     ' spread below 0.055, and not out of range.
                     If (Values.Length > 40) And ((Values(Values.Length - 1) - Values(0)) < 0.055) And (Outofrange = False) Then
                         DelayValue = Values(0)
+                        Success = True
                     End If
-
-                    Success = True
                 Else
                     ProgramMonitoring.MeasureBox.Hide()
                     ProgramMonitoring.ProcessErrorMessage("Delay", "No signal.", "Please check connection to mobile and try again!", "Error")

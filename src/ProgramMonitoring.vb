@@ -130,12 +130,12 @@ Public Class ProgramMonitoring
     ''' run up to about 50 ms over.
     ''' </summary>
     Public Shared Sub Sleep(ByVal DelayTime As Int64)
-        Dim StartInstance As Int64 = Environment.TickCount
+        Dim StartInstance As Stopwatch = Stopwatch.StartNew()
         Do
             Thread.Sleep(50)
             Application.DoEvents()
             ' Delay
-        Loop While (Environment.TickCount - StartInstance) <= (DelayTime)
+        Loop While StartInstance.ElapsedMilliseconds <= (DelayTime)
         ' Warteschleife
 
     End Sub
@@ -233,10 +233,10 @@ Public Class ProgramMonitoring
 	''' Unlike Sleep, this loops without pausing and keeps one CPU core busy.
 	''' </summary>
 	Public Shared Sub Delay(ByVal DelayTime As Int64)
-		Dim StartInstance As Int64 = Environment.TickCount
+		Dim StartInstance As Stopwatch = Stopwatch.StartNew()
 		Do
 			Application.DoEvents()
-		Loop While (Environment.TickCount - StartInstance) <= (DelayTime)
+		Loop While StartInstance.ElapsedMilliseconds <= (DelayTime)
 	End Sub
 
 

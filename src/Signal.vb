@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 
 Public Class Signal
 
@@ -22,7 +23,7 @@ Public Class Signal
             End If
 
             If Not IsDBNull(_SignalDataRow("Length")) Then
-                LengthTextBox.Text = CType(_SignalDataRow("Length"), String)
+                LengthTextBox.Text = CDbl(_SignalDataRow("Length")).ToString(CultureInfo.InvariantCulture)
             End If
 
             If Not IsDBNull(_SignalDataRow("Level")) Then
@@ -229,9 +230,9 @@ Public Class Signal
                     FolderPathTextBox.Text = FolderPath(.FileName)
                     ' Keeps the chosen folder so the next Browse starts there.
                     _SignalFolder = FolderPathTextBox.Text
-                    ' Shown with a unit, e.g. 2.5 becomes "2.500 s"; Save reads it back with Val,
-                    ' which stops at the unit.
-                    LengthTextBox.Text = GetLength(.FileName).ToString("0.000 s")
+                    ' Shown with a unit and a "." decimal mark, e.g. 2.5 becomes "2.500 s"; Save
+                    ' reads it back with Val, which stops at the unit.
+                    LengthTextBox.Text = GetLength(.FileName).ToString("0.000 s", CultureInfo.InvariantCulture)
                 End If
             End If
 
@@ -286,6 +287,7 @@ Public Class Signal
 
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
             Me.Close()
+            Exit Sub
 
         End Try
 

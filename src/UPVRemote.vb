@@ -26,12 +26,12 @@ Public Class UPVRemote
     ''' </summary>
     Private Shared Sub Delay(ByVal DelayTime As Int64)
         'This sub causes a delay using Doevents so other processing can continue
-        Dim StartTime As Int64
+        Dim StartTime As Stopwatch
 
-        StartTime = Environment.TickCount
+        StartTime = Stopwatch.StartNew()
         Do
             System.Windows.Forms.Application.DoEvents()
-        Loop Until (Environment.TickCount - StartTime) > DelayTime
+        Loop Until StartTime.ElapsedMilliseconds > DelayTime
     End Sub
 
     ''' <summary>
@@ -39,13 +39,13 @@ Public Class UPVRemote
     ''' </summary>
     Private Shared Sub Snooze(ByVal DelayTime As Int64)
         'This sub does a sleep/doevents loop so that all other tasks can be performed during a long wait.
-        Dim StartTime As Int64
+        Dim StartTime As Stopwatch
 
-        StartTime = Environment.TickCount
+        StartTime = Stopwatch.StartNew()
         Do
             System.Threading.Thread.Sleep(50)
             System.Windows.Forms.Application.DoEvents()
-        Loop Until (Environment.TickCount - StartTime) > DelayTime
+        Loop Until StartTime.ElapsedMilliseconds > DelayTime
     End Sub
 
     Public Shared Function InitiateUpx(ByVal Input As String) As Boolean
@@ -109,7 +109,8 @@ Public Class UPVRemote
             ' Gives the instrument time to answer before the read.
             Delay(100)
             ReadBuffer = UPV.Read
-        Loop Until ReadBuffer.Substring(0, 1) = "0"
+            ' An empty read means no reply came, so there is nothing left to clear.
+        Loop Until ReadBuffer = String.Empty OrElse ReadBuffer.StartsWith("0")
         ProgramMonitoring.logScpiCommand("-> UPV ", "ClearErrorQueue")
     End Sub
 
@@ -133,7 +134,7 @@ Public Class UPVRemote
 
         Dim UPVError As String
         Dim count As Integer = 0
-        Dim TimeInitial As Long
+        Dim TimeInitial As Stopwatch
 
         UPV.Write(CommandString)
 
@@ -142,11 +143,11 @@ Public Class UPVRemote
 
             ' Each attempt gets its own deadline of _UPVTimeout + 1000 ms (51000 ms with the
             ' default). count > 3 means four attempts all returned empty.
-            TimeInitial = Environment.TickCount + _UPVTimeout + 1000
+            TimeInitial = Stopwatch.StartNew()
             UPV.Write("Syst:Err?")
             Do
                 UPVError = UPV.Read()
-            Loop Until (UPVError <> String.Empty) Or (Environment.TickCount > TimeInitial)
+            Loop Until (UPVError <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
 
         Loop Until (UPVError <> String.Empty) Or count > 3
 
@@ -197,9 +198,10 @@ Public Class UPVRemote
 
         'Check if UPV has an error. If the UPV meas. Time is too short then it will show sweep error.
         UPV.Write("Syst:Err?")
+        Dim TimeInitial As Stopwatch = Stopwatch.StartNew()
         Do
             ReadBuffer = UPV.Read()
-        Loop Until (ReadBuffer <> String.Empty)
+        Loop Until (ReadBuffer <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
         ProgramMonitoring.logScpiCommand("<- UPV ", "Err = " & ReadBuffer)
 
         If Not (ReadBuffer.StartsWith("0")) Then
@@ -226,9 +228,10 @@ Public Class UPVRemote
 
         'Check if UPV has an error. If the UPV meas. Time is too short then it will show sweep error.
         UPV.Write("Syst:Err?")
+        Dim TimeInitial As Stopwatch = Stopwatch.StartNew()
         Do
             ReadBuffer = UPV.Read()
-        Loop Until (ReadBuffer <> String.Empty)
+        Loop Until (ReadBuffer <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
         ProgramMonitoring.logScpiCommand("<- UPV ", "Err = " & ReadBuffer)
 
         If Not (ReadBuffer.StartsWith("0")) Then
@@ -266,9 +269,10 @@ Public Class UPVRemote
 
         'Check if UPV has an error. If the UPV meas. Time is too short then it will show sweep error.
         UPV.Write("Syst:Err?")
+        Dim TimeInitial As Stopwatch = Stopwatch.StartNew()
         Do
             ReadBuffer = UPV.Read()
-        Loop Until (ReadBuffer <> String.Empty)
+        Loop Until (ReadBuffer <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
         ProgramMonitoring.logScpiCommand("<- UPV ", "Err = " & ReadBuffer)
 
         If Not (ReadBuffer.StartsWith("0")) Then
@@ -330,9 +334,10 @@ Public Class UPVRemote
         End If
         'Check if UPV has an error. If the UPV meas. Time is too short then it will show sweep error.
         UPV.Write("Syst:Err?")
+        Dim TimeInitial As Stopwatch = Stopwatch.StartNew()
         Do
             ReadBuffer = UPV.Read()
-        Loop Until (ReadBuffer <> String.Empty)
+        Loop Until (ReadBuffer <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
 
         If Not (ReadBuffer.StartsWith("0")) Then
             _UPVError = True
@@ -346,13 +351,13 @@ Public Class UPVRemote
         Dim ReadBuffer As String
         Dim UPVError As String
         Dim count As Integer = 0
-        Dim TimeInitial As Long
+        Dim TimeInitial As Stopwatch
         Try
 
             Do
                 count = count + 1
 
-                TimeInitial = Environment.TickCount + _UPVTimeout + 1000
+                TimeInitial = Stopwatch.StartNew()
 
                 ProgramMonitoring.logScpiCommand("-> UPV ", QueryString)
                 UPV.Write(QueryString)
@@ -361,13 +366,9 @@ Public Class UPVRemote
 
                 Do
                     ReadBuffer = UPV.Read()
-                    ' An empty read re-sends the query before reading again, until the deadline
-                    ' passes.
-                    If ReadBuffer = String.Empty Then
-                        UPV.Write(QueryString)
-                    End If
-
-                Loop Until (ReadBuffer <> String.Empty) Or (Environment.TickCount > TimeInitial)
+                    ' An empty read is read again until the deadline passes; the query is sent
+                    ' again only by the next attempt.
+                Loop Until (ReadBuffer <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
 
             Loop Until (ReadBuffer <> String.Empty) Or count > 3
 
@@ -382,11 +383,11 @@ Public Class UPVRemote
             Do
                 count = count + 1
 
-                TimeInitial = Environment.TickCount + _UPVTimeout + 1000
+                TimeInitial = Stopwatch.StartNew()
                 UPV.Write("Syst:Err?")
                 Do
                     UPVError = UPV.Read()
-                Loop Until (UPVError <> String.Empty) Or (Environment.TickCount > TimeInitial)
+                Loop Until (UPVError <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
 
             Loop Until (UPVError <> String.Empty) Or count > 3
 
@@ -431,11 +432,11 @@ Public Class UPVRemote
             Delay(50)
             ReadBuffer = UPV.Read()
             UPV.Write("Syst:Err?")
-
+            Dim TimeInitial As Stopwatch = Stopwatch.StartNew()
 
             Do
                 UPVError = UPV.Read()
-            Loop Until (UPVError <> String.Empty)
+            Loop Until (UPVError <> String.Empty) Or (TimeInitial.ElapsedMilliseconds > _UPVTimeout + 1000)
 
             If Not (UPVError.StartsWith("0")) Then
                 _UPVError = True

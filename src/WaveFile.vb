@@ -291,6 +291,7 @@ Public Class WaveFileReader
         _Header.BitsPerSample = wordNo
         'Now that this is all done with, calculate the length of the file, but remeber
         'that if it is compressed then the number of channels is "true" channel #.
+        ' This first estimate counts the whole file; the data chunk's size replaces it once found.
         _Header.DurationInSeconds = 8 * _Header.FileSize / (_Header.SamplesPerSecond * _Header.BitsPerSample * _Header.Channels)
         'If this is more than 16 bytes the we have an extended header or more stuff in it.
         If _Header.FmtChunkSize > 16 Then
@@ -354,6 +355,7 @@ Public Class WaveFileReader
             ' The stream is left at the first sample byte, which is where GetMonoSample and
             ' GetStereoSample begin reading.
             ChunkEnd = fs.Position + ChunkLength
+            _Header.DurationInSeconds = 8 * ChunkLength / (_Header.SamplesPerSecond * _Header.BitsPerSample * _Header.Channels)
             dataChunkFound = True
         Else
             'Not the data chunk, so move on.
@@ -361,7 +363,8 @@ Public Class WaveFileReader
             If fs.Length < fs.Position + ChunkLength Then
                 Throw New Exception("Unexpected end of file")
             End If
-            fs.Position += ChunkLength
+            ' A chunk of odd length is followed by a pad byte.
+            fs.Position += ChunkLength + (ChunkLength And 1)
         End If
         doneOK = dataChunkFound
         Return doneOK
@@ -380,22 +383,20 @@ Public Class WaveFileReader
         Dim dataChunkFound As Boolean
         'Make sure that the wav file exists
         If Not File.Exists(FileName) Then
-            ' A missing file only shows the message and returns. No stream is opened, so later
-            ' reads on this object fail.
+            ' A missing file shows the message and throws, so the caller does not go on to read.
             System.Windows.Forms.MessageBox.Show("Wave file '" & FileName & "' not found!", "Wav File Reader", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
-            Exit Sub
+            Throw New FileNotFoundException("Wave file '" & FileName & "' not found!", FileName)
         End If
-        'First determin if this file is set as read only
-        Dim at As FileAttributes = File.GetAttributes(FileName)
-        ' The mask keeps only the top attribute bit and clears ReadOnly among the others. This is
-        ' needed because FileMode.Open with no access argument asks for read and write access.
-        Dim attributes As FileAttributes = CType((at And -2147483648L), FileAttributes)
-        File.SetAttributes(FileName, attributes)
-        'In this case the filename is turned into the full path and name.
-        fs = New FileStream(FileName, FileMode.Open)
+        ' Opened for reading only, so a read-only file opens as it is.
+        fs = New FileStream(FileName, FileMode.Open, FileAccess.Read)
         br = New BinaryReader(fs)
         fs.Position = 0
-        ReadHeader()
+        Try
+            ReadHeader()
+        Catch
+            fs.Close()
+            Throw
+        End Try
         ' This is an estimate from the header duration, not a count of frames in the data chunk.
         SampleCount = CInt(Math.Round(_Header.SamplesPerSecond * _Header.DurationInSeconds))
         'Now that the header has been read, look for the data chunk.
@@ -590,8 +591,8 @@ Public Class WaveFileReader
     ''' <remarks></remarks>
     Public ReadOnly Property FileEnd() As Boolean
         Get
-            ' The 16-byte margin is measured against the stream length.
-            Return (fs.Length - fs.Position) < 16
+            ' The 16-byte margin is measured against the end of the data chunk.
+            Return (ChunkEnd - fs.Position) < 16
         End Get
     End Property
 
@@ -606,8 +607,8 @@ Public Class WaveFileReader
     ''' <remarks></remarks>
     Public ReadOnly Property FileEndOK() As Boolean
         Get
-            ' This is true only once every byte of the stream has been consumed.
-            Return (fs.Length - fs.Position) <= 0
+            ' This is true only once every byte of the data chunk has been consumed.
+            Return (ChunkEnd - fs.Position) <= 0
         End Get
     End Property
 

@@ -115,6 +115,9 @@ Public Class CmwTests
             Assert.Contains("could not be established", P.Dialogs.Shown.Last)
             Assert.True(P.Control(Of RadioButton)("CMWOffRadioButton").Checked)
             Assert.Equal("CMW: NC", Status(P))
+            ' A search selects the tester it finds, not the address entered before.
+            P.Click("CMWSearchButton")
+            Assert.Equal("127.0.0.1", P.Control(Of ComboBox)("CMWLANComboBox").SelectedItem)
 
             P.Dialogs.Type("127.0.0.1")
             P.Click("CMWLANEnterButton")

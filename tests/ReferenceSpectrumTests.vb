@@ -56,6 +56,48 @@ Public Class ReferenceSpectrumTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Writes speech1.wav as Name with a chunk of Size bytes of text before or after its audio.
+    ''' </summary>
+    Private Shared Function WithChunk(ByVal Name As String, ByVal Size As Integer, ByVal BeforeAudio As Boolean) As String
+        Dim Wave() As Byte = File.ReadAllBytes(Path.Combine(Program.Bin, "Data", "speech1.wav"))
+        ' The fmt chunk of the speech files ends at byte 36.
+        Dim At As Integer = If(BeforeAudio, 36, Wave.Length)
+        Dim Bytes As New List(Of Byte)(Wave.Take(At))
+        Bytes.AddRange(Text.Encoding.ASCII.GetBytes("LIST"))
+        Bytes.AddRange(BitConverter.GetBytes(Size))
+        Bytes.AddRange(Enumerable.Repeat(CByte(AscW("x"c)), Size + (Size And 1)))
+        Bytes.AddRange(Wave.Skip(At))
+        Dim Result() As Byte = Bytes.ToArray
+        BitConverter.GetBytes(Result.Length - 8).CopyTo(Result, 4)
+        File.WriteAllBytes(Work & "/" & Name, Result)
+        Return Work & "/" & Name
+    End Function
+
+    <Fact>
+    Public Sub DownlinkListReadsOnlyTheAudioOfEachSignalAndLeavesItsFileAsItWas()
+        Using P As New Program
+            Dim Signals() As String = {Program.Data("speech1.wav", Work), WithChunk("speechA.wav", 3200, False), WithChunk("speechB.wav", 3, True)}
+            File.SetAttributes(Signals(0), FileAttributes.ReadOnly)
+            Try
+                For Each Signal As String In Signals
+                    P.Dialogs.Press("Browse File", "Save").File(Signal)
+                    P.Click("AddSignalToolStripMenuItem")
+                Next
+                Assert.All(P.Field(Of DataTable)("SignalList").Rows.Cast(Of DataRow), Sub(Row) Assert.Equal(5.059, CDbl(Row("Length"))))
+                P.Click("DownlinkReferenceListButton")
+                Assert.Equal(FileAttributes.ReadOnly, File.GetAttributes(Signals(0)) And FileAttributes.ReadOnly)
+                For Each Name As String In {"speechA", "speechB"}
+                    Assert.Equal(File.ReadAllLines(Work & "/speech1.cal"), File.ReadAllLines(Work & "/" & Name & ".cal"))
+                    Assert.Equal(File.ReadAllLines(Work & "/DLCal_speech1.cal"), File.ReadAllLines(Work & "/DLCal_" & Name & ".cal"))
+                Next
+                Assert.Empty(P.Dialogs.Unexpected)
+            Finally
+                File.SetAttributes(Signals(0), FileAttributes.Normal)
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub UplinkButtonsEqualizePlayAndRecordTheReferenceSpectrum()
         Using P As New Program

@@ -146,6 +146,73 @@ Public Class TestRunTests
     End Sub
 
     <Fact>
+    Public Sub SuperWidebandTestAllAddsARow()
+        Using P As New Program(Fresh:=False)
+            Dim Results As DataTable = P.Field(Of DataTable)("ResultList")
+            Dim Count As Integer = Results.Rows.Count
+            P.Control(Of CheckBox)("LRLimitCheckBox").Checked = False
+            P.Control(Of CheckBox)("MOSLimitCheckBox").Checked = False
+            P.Control(Of RadioButton)("SuperWidebandRadioButton").Checked = True
+            P.Click("TestAllButton")
+            Assert.Equal(Count + 1, Results.Rows.Count)
+            AssertUplinkShown(P, Results.Rows(Count))
+            AssertDownlinkShown(P, Results.Rows(Count))
+            Assert.Empty(P.Dialogs.Unexpected)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ALevelFileWithoutItsHeaderStopsTheTestWithoutARow()
+        For Each Test As String() In {New String() {"TestUplinkButton", "speech2_eq.cal", "Uplink test"}, New String() {"TestDownlinkButton", "speech2.cal", "Downlink test"}}
+            Dim Level As String = Program.WorkingFolder & "/" & Test(1)
+            File.Copy(Level, Level & ".kept", True)
+            Try
+                File.WriteAllLines(Level, {"UPV_1GA50_CAL", "-26", "0.5", "1", "1"})
+                Using P As New Program(Fresh:=False)
+                    Dim Count As Integer = P.Field(Of DataTable)("ResultList").Rows.Count
+                    P.Dialogs.Press("OK")
+                    P.Click(Test(0))
+                    Assert.StartsWith(Test(2) & ": Invalid content in file" & vbCrLf & "'" & Program.WorkingFolder & "\" & Test(1) & "'", P.Dialogs.Shown.Last)
+                    Assert.Equal(Count, P.Field(Of DataTable)("ResultList").Rows.Count)
+                    Assert.Empty(P.Dialogs.Unexpected)
+                End Using
+            Finally
+                File.Copy(Level & ".kept", Level, True)
+                File.Delete(Level & ".kept")
+            End Try
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AnErrorOfTheTesterIsShownToTheOperator()
+        Using P As New Program(Fresh:=False)
+            Dim Results As DataTable = P.Field(Of DataTable)("ResultList")
+            Dim Count As Integer = Results.Rows.Count
+            P.Dialogs.Type("127.0.0.1")
+            P.Click("CMWLANEnterButton")
+            ' Another client's unknown command leaves an error in the tester's queue.
+            Using Client As New Net.Sockets.TcpClient("127.0.0.1", 5025), Reader As New StreamReader(Client.GetStream), Writer As New StreamWriter(Client.GetStream)
+                Writer.NewLine = vbLf
+                Writer.AutoFlush = True
+                Writer.WriteLine("BOGUS:HEADer")
+                Writer.WriteLine("*IDN?")
+                Reader.ReadLine()
+            End Using
+            Dim Shown As String = Nothing
+            P.Dialogs.Add(Sub(Dialog)
+                              Shown = Dialog.Text & ": " & String.Join(" ", DialogAnswers.All(Of TextBox)(Dialog).Select(Function(Box) Box.Text))
+                              DialogAnswers.All(Of Button)(Dialog).First(Function(B) B.Text = "Continue").PerformClick()
+                          End Sub)
+            P.Control(Of CheckBox)("ImportMEIDCheckBox").Checked = True
+            P.Click("TestUplinkButton")
+            Assert.Equal("CMW SCPI Error: -113,""Undefined header;BOGUS:HEADer"" *IDN?", Shown)
+            Assert.Equal(Count + 1, Results.Rows.Count)
+            Assert.Empty(P.Dialogs.Unexpected)
+            P.Control(Of CheckBox)("ImportMEIDCheckBox").Checked = False
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ImportMeidTakesTheMobileIdFromTheTester()
         For Each Imei As String In {"351111111111111", "352222222222222"}
             Cmw.Start("IMEI=" & Imei)
