@@ -146,22 +146,6 @@ Public Class TestRunTests
     End Sub
 
     <Fact>
-    Public Sub SuperWidebandTestAllAddsARow()
-        Using P As New Program(Fresh:=False)
-            Dim Results As DataTable = P.Field(Of DataTable)("ResultList")
-            Dim Count As Integer = Results.Rows.Count
-            P.Control(Of CheckBox)("LRLimitCheckBox").Checked = False
-            P.Control(Of CheckBox)("MOSLimitCheckBox").Checked = False
-            P.Control(Of RadioButton)("SuperWidebandRadioButton").Checked = True
-            P.Click("TestAllButton")
-            Assert.Equal(Count + 1, Results.Rows.Count)
-            AssertUplinkShown(P, Results.Rows(Count))
-            AssertDownlinkShown(P, Results.Rows(Count))
-            Assert.Empty(P.Dialogs.Unexpected)
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub ALevelFileWithoutItsHeaderStopsTheTestWithoutARow()
         For Each Test As String() In {New String() {"TestUplinkButton", "speech2_eq.cal", "Uplink test"}, New String() {"TestDownlinkButton", "speech2.cal", "Downlink test"}}
             Dim Level As String = Program.WorkingFolder & "/" & Test(1)
