@@ -44,7 +44,7 @@ Public Class FastCorrelator
             Dim ResultComplex(_Length - 1) As Single
             Dim HilbertTransformComplex() As Single
             Dim Result(_Length - 1) As Single
-            Dim I, J As Integer
+            Dim J As Integer
             ' Each lag needs at least one product before this is read. A zero divider gives 0/0 =
             ' NaN, and the Hilbert sum then carries the NaN into every lag.
             For J = 0 To _Length - 1
@@ -305,7 +305,7 @@ Public Class FastCorrelator
     ''' </summary>
     Public ReadOnly Property ProbableDelay() As IntegerArray
         Get
-            Dim I, J, Delay, ProbLimit As Integer
+            Dim I, J, ProbLimit As Integer
             Dim Maximum As Boolean
             Dim First As Boolean = True
             Dim IntValues As New IntegerArray

@@ -115,10 +115,10 @@ Public Class FastRMSDetector
     End Property
     Public ReadOnly Property DataAvailable() As Boolean
         Get
-            Dim _DA As Boolean = _DataAvailable
+            Dim Available As Boolean = _DataAvailable
             ' Reading clears the flag, so each completion is reported once.
             _DataAvailable = False
-            Return _DA
+            Return Available
         End Get
     End Property
 #End Region

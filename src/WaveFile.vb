@@ -340,17 +340,12 @@ Public Class WaveFileReader
     ''' <remarks></remarks>
     Private Function OpenNextDataChunk() As Boolean
         Dim ChunkLength As Integer
-        Dim fmtTagCode As Byte = 0
-        Dim dwordNo As Integer = 0
-        Dim wordNo As Int16 = 0
         Dim referenceString As String = Nothing
-        Dim doneOK As Boolean
         Dim dataChunkFound As Boolean = False
         ' The caller must leave the stream at a chunk boundary. Each call reads the 4-character id
         ' and the 4-byte length, then either marks the data chunk or skips past the body.
         referenceString = New String(br.ReadChars(4))
-        dwordNo = br.ReadInt32
-        ChunkLength = dwordNo
+        ChunkLength = br.ReadInt32
         If referenceString = "data" Then
             ' The stream is left at the first sample byte, which is where GetMonoSample and
             ' GetStereoSample begin reading.
@@ -366,8 +361,7 @@ Public Class WaveFileReader
             ' A chunk of odd length is followed by a pad byte.
             fs.Position += ChunkLength + (ChunkLength And 1)
         End If
-        doneOK = dataChunkFound
-        Return doneOK
+        Return dataChunkFound
     End Function
 
 #End Region
@@ -492,21 +486,21 @@ Public Class WaveFileReader
         ' Each call reads one channel's sample for the header bit depth. Any depth other than 16,
         ' 24 or 32 returns 0.0 and leaves the stream where it was.
         Dim sampleData As Double
-        Dim tempDoubleToIntInteger As Integer
+        Dim Sample24 As Integer
         Select Case _Header.BitsPerSample
             Case 32
                 sampleData = CDbl(br.ReadInt32) / Fs32
             Case 24
                 ' The three bytes are little-endian, so the low byte comes first.
-                tempDoubleToIntInteger = CInt(br.ReadByte)
-                tempDoubleToIntInteger = tempDoubleToIntInteger + 256 * br.ReadByte
-                tempDoubleToIntInteger = tempDoubleToIntInteger + 65536 * br.ReadByte
+                Sample24 = CInt(br.ReadByte)
+                Sample24 = Sample24 + 256 * br.ReadByte
+                Sample24 = Sample24 + 65536 * br.ReadByte
                 ' This sign-extends bit 23. For example, bytes 00 00 80 give 0x800000, which
                 ' becomes -8,388,608 and scales to -1.0, and bytes FF FF FF give -1.
-                If (tempDoubleToIntInteger And &H800000) > 0 Then
-                    tempDoubleToIntInteger = (tempDoubleToIntInteger And &H7FFFFF) - &H800000
+                If (Sample24 And &H800000) > 0 Then
+                    Sample24 = (Sample24 And &H7FFFFF) - &H800000
                 End If
-                sampleData = CDbl(tempDoubleToIntInteger) / Fs24
+                sampleData = CDbl(Sample24) / Fs24
             Case 16
                 sampleData = CDbl(br.ReadInt16) / Fs16
         End Select
@@ -523,7 +517,7 @@ Public Class WaveFileReader
         ' The left value is read first, then the right, matching the interleaved frame order in
         ' the data chunk.
         Dim tempSample As WaveFile.StereoSample
-        Dim tempDoubleToIntInteger As Integer
+        Dim Sample24 As Integer
         Select Case _Header.BitsPerSample
             Case 32
                 tempSample.LeftChannel = CDbl(br.ReadInt32) / Fs32
@@ -531,20 +525,20 @@ Public Class WaveFileReader
             Case 24
                 ' This uses the same little-endian assembly and bit-23 sign extension as
                 ' GetMonoSample, once per channel.
-                tempDoubleToIntInteger = CInt(br.ReadByte)
-                tempDoubleToIntInteger = tempDoubleToIntInteger + 256 * br.ReadByte
-                tempDoubleToIntInteger = tempDoubleToIntInteger + 65536 * br.ReadByte
-                If (tempDoubleToIntInteger And &H800000) > 0 Then
-                    tempDoubleToIntInteger = (tempDoubleToIntInteger And &H7FFFFF) - &H800000
+                Sample24 = CInt(br.ReadByte)
+                Sample24 = Sample24 + 256 * br.ReadByte
+                Sample24 = Sample24 + 65536 * br.ReadByte
+                If (Sample24 And &H800000) > 0 Then
+                    Sample24 = (Sample24 And &H7FFFFF) - &H800000
                 End If
-                tempSample.LeftChannel = CDbl(tempDoubleToIntInteger) / Fs24
-                tempDoubleToIntInteger = CInt(br.ReadByte)
-                tempDoubleToIntInteger = tempDoubleToIntInteger + 256 * br.ReadByte
-                tempDoubleToIntInteger = tempDoubleToIntInteger + 65536 * br.ReadByte
-                If (tempDoubleToIntInteger And &H800000) > 0 Then
-                    tempDoubleToIntInteger = (tempDoubleToIntInteger And &H7FFFFF) - &H800000
+                tempSample.LeftChannel = CDbl(Sample24) / Fs24
+                Sample24 = CInt(br.ReadByte)
+                Sample24 = Sample24 + 256 * br.ReadByte
+                Sample24 = Sample24 + 65536 * br.ReadByte
+                If (Sample24 And &H800000) > 0 Then
+                    Sample24 = (Sample24 And &H7FFFFF) - &H800000
                 End If
-                tempSample.RightChannel = CDbl(tempDoubleToIntInteger) / Fs24
+                tempSample.RightChannel = CDbl(Sample24) / Fs24
             Case 16
                 tempSample.LeftChannel = CDbl(br.ReadInt16) / Fs16
                 tempSample.RightChannel = CDbl(br.ReadInt16) / Fs16
@@ -870,11 +864,11 @@ Public Class WaveFileWriter
         ' The 32-bit case scales by 2^15 and writes 4 bytes. Position advances 2 there and 2 more
         ' after the Select, for 4 in all.
         fs.Position = Position
-        Dim tempDoubleToIntInteger As Integer
+        Dim Sample32 As Integer
         Select Case _Header.BitsPerSample
             Case 32
-                tempDoubleToIntInteger = CInt(SampleData * Fs16)
-                bw.Write(tempDoubleToIntInteger)
+                Sample32 = CInt(SampleData * Fs16)
+                bw.Write(Sample32)
                 Position += 2
             Case 16
                 bw.Write(SampleData)
@@ -903,28 +897,28 @@ Public Class WaveFileWriter
         Select Case _Header.BitsPerSample
             Case 32
                 ' This case writes data for a 32 bit integer, this is the same as 4 bytes
-                Dim tempDoubleToIntInteger1 As Integer
-                Dim tempDoubleToIntInteger2 As Integer
-                tempDoubleToIntInteger1 = CInt(LeftValue * Fs32)
-                tempDoubleToIntInteger2 = CInt(RightValue * Fs32)
-                bw.Write(tempDoubleToIntInteger1)
+                Dim LeftSample As Integer
+                Dim RightSample As Integer
+                LeftSample = CInt(LeftValue * Fs32)
+                RightSample = CInt(RightValue * Fs32)
+                bw.Write(LeftSample)
                 Position += 4
                 fs.Position = Position
-                bw.Write(tempDoubleToIntInteger2)
+                bw.Write(RightSample)
                 Position += 4
                 fs.Position = Position
             Case 24
                 'This case writes out data for a 24 bit integer, need to write out 3 bytes...
                 Throw New Exception("24 writing of 24 bit wav files not supported")
             Case 16
-                Dim tempDoubleToIntInteger1 As Int16
-                Dim tempDoubleToIntInteger2 As Int16
-                tempDoubleToIntInteger1 = CShort(LeftValue * Fs16)
-                tempDoubleToIntInteger2 = CShort(RightValue * Fs16)
-                bw.Write(tempDoubleToIntInteger1)
+                Dim LeftSample As Int16
+                Dim RightSample As Int16
+                LeftSample = CShort(LeftValue * Fs16)
+                RightSample = CShort(RightValue * Fs16)
+                bw.Write(LeftSample)
                 Position += 2
                 fs.Position = Position
-                bw.Write(tempDoubleToIntInteger2)
+                bw.Write(RightSample)
                 Position += 2
                 fs.Position = Position
         End Select
