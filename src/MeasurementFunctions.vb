@@ -204,12 +204,12 @@ Public Class MeasurementFunctions
     End Function ' SubArray
 
 
-    'Wrests Filename from FilePath.
+    'Returns the folder of FilePath.
     Private Function FolderPath(ByVal FilePath As String) As String
 
         ' The result is everything before the last separator: "C:\data\deg.wav" gives "C:\data".
         FolderPath = System.IO.Path.GetDirectoryName(FilePath)
-    End Function ' Filename
+    End Function ' FolderPath
 
 
     ' Doubles single quotes so that a text can be passed as a quoted SCPI string.
@@ -561,8 +561,8 @@ Public Class MeasurementFunctions
     End Function 'SetgeneratorSignal
 
 
-    'Sorts Values array in descending order (injection sort algorithm).
-    Private Sub SortDescending(ByRef Values() As Double)
+    'Sorts Values array in ascending order (bubble sort algorithm).
+    Private Sub SortAscending(ByRef Values() As Double)
 
         Dim Index1, Index2 As Integer
         Dim Swap As Double
@@ -580,7 +580,7 @@ Public Class MeasurementFunctions
             Next Index2
         Next Index1
 
-    End Sub 'SortDescending
+    End Sub 'SortAscending
 
 
     ' Returns the average of Values().
@@ -890,9 +890,7 @@ Public Class MeasurementFunctions
             If System.IO.File.Exists(FileName) Then
 
                 'Load measurement setup.
-                Dim SetupFile As String = FileName.Substring(FileName.Length - 3, 3)
-                Dim RecordCommand As String = ("MMEMory:LOAD:STATe '" & ScpiText(FileName) & "';*WAI")
-                ProgramMonitoring.UPVCommand(RecordCommand)
+                ProgramMonitoring.UPVCommand("MMEMory:LOAD:STATe '" & ScpiText(FileName) & "';*WAI")
 
                 Success = True
             Else
@@ -1179,15 +1177,11 @@ Public Class MeasurementFunctions
 
         Return False
 
-    End Function 'SetgeneratorSignal
+    End Function 'SetGenerator
 
 
     ' Configures analyzer, producing mouth or ear reference output levels.
     Private Function SetAnalyzer(ByVal AnalyzerCalibrationValue As Double, ByVal TestPath As ProgramMonitoring.PathDescription) As Boolean
-
-        ' Variables
-        Dim AnLevel As Double
-        Dim MaxLevel As Double
 
         ' Measurement code
         Try
@@ -1338,85 +1332,83 @@ Public Class MeasurementFunctions
 
         ' Variables
         Dim Pos, Insert, LeftMark, RightMark As Integer
-        Dim Delta As Boolean
-        ' Primer is the position of the last accepted peak, Secundär is the first position
-        ' examined, and Dritter is a loop index.
-        Dim Primer, Secundär, Dritter As Integer
+        Dim IsPeak As Boolean
+        Dim LastPeak, FirstPosition, Index As Integer
 
         'Return Variable
-        Dim Extremwerte As New Curve
+        Dim Maxima As New Curve
         ' −2 lets position 0 pass the test "more than one position after the previous peak".
-        Primer = -2
+        LastPeak = -2
 
-        ReDim Extremwerte.XArray(0)
-        ReDim Extremwerte.YArray(0)
+        ReDim Maxima.XArray(0)
+        ReDim Maxima.YArray(0)
         ' Position 0, which is lag 0 in DelayMeasurementCorr, is examined only when zero delay is
         ' allowed.
         If _AllowZeroDelay Then
-            Secundär = 0
+            FirstPosition = 0
         Else
-            Secundär = 1
+            FirstPosition = 1
         End If
 
 
         ' A Length of 0 or less returns one-element arrays holding 0.
         If Length > 0 Then
 
-            ReDim Extremwerte.XArray(Length - 1)
-            ReDim Extremwerte.YArray(Length - 1)
+            ReDim Maxima.XArray(Length - 1)
+            ReDim Maxima.YArray(Length - 1)
 
             'Initialize values.
             For Pos = 0 To Length - 1
                 ' Unused result slots keep −1E+20 as Y and 0 as X, so callers see them as the
                 ' weakest entries.
-                Extremwerte.YArray(Pos) = -1.0E+20
+                Maxima.YArray(Pos) = -1.0E+20
             Next Pos
 
             'Determine extremum values.
-            For Pos = Secundär To YArray.Length - 2
+            For Pos = FirstPosition To YArray.Length - 2
                 ' The last sample is never examined. The window is Pos ± Interval, clipped to the
                 ' array: with Interval 96 at Pos 10 it runs from 0 to 106.
                 If (Pos - Interval >= 0) Then LeftMark = Pos - Interval Else LeftMark = 0
                 If (Pos + Interval <= YArray.Length - 1) Then RightMark = Pos + Interval Else RightMark = YArray.Length - 1
                 ' A new peak must lie more than one position after the previously accepted one.
-                Delta = ((Pos - Primer) > 1)
+                IsPeak = ((Pos - LastPeak) > 1)
 
                 ' A peak must be strictly greater than every value to its left but only greater
                 ' than or equal to those on its right. On a flat top the leftmost sample is
                 ' therefore taken.
                 If LeftMark < Pos Then
-                    For Dritter = LeftMark To Pos - 1
-                         Delta = Delta And (YArray(Pos) > YArray(Dritter))
-                    Next Dritter
+                    For Index = LeftMark To Pos - 1
+                         IsPeak = IsPeak And (YArray(Pos) > YArray(Index))
+                    Next Index
                 End If
 
                 If RightMark > Pos Then
-                    For Dritter = Pos + 1 To RightMark
-                         Delta = Delta And (YArray(Pos) >= YArray(Dritter))
-                    Next Dritter
+                    For Index = Pos + 1 To RightMark
+                         IsPeak = IsPeak And (YArray(Pos) >= YArray(Index))
+                    Next Index
                 End If
 
-                If Delta Then
-                    Primer = Pos
+                If IsPeak Then
+                    LastPeak = Pos
 
                     ' Inserts into a list kept in descending Y order. Entries from the insert
                     ' point onward move down one slot, and the smallest drops off the end.
-                    For Dritter = 0 To Extremwerte.YArray.Length - 1
-                        If YArray(Pos) > Extremwerte.YArray(Dritter) Then
-                            If Dritter < Extremwerte.YArray.Length - 1 Then
+                    For Index = 0 To Maxima.YArray.Length - 1
+                        If YArray(Pos) > Maxima.YArray(Index) Then
+                            If Index < Maxima.YArray.Length - 1 Then
 
-                                For Insert = Extremwerte.YArray.Length - 2 To Dritter Step -1
-                                    Extremwerte.YArray(Insert + 1) = Extremwerte.YArray(Insert)
-                                    Extremwerte.XArray(Insert + 1) = Extremwerte.XArray(Insert)
+                                For Insert = Maxima.YArray.Length - 2 To Index Step -1
+                                    Maxima.YArray(Insert + 1) = Maxima.YArray(Insert)
+                                    Maxima.XArray(Insert + 1) = Maxima.XArray(Insert)
                                 Next Insert
 
                             End If
 
-                            Extremwerte.XArray(Dritter) = XArray(Pos)
-                            Extremwerte.YArray(Dritter) = YArray(Pos)
+                            Maxima.XArray(Index) = XArray(Pos)
+                            Maxima.YArray(Index) = YArray(Pos)
                             Exit For
                         End If
-                    Next Dritter
+                    Next Index
 
                 End If
 
@@ -1424,7 +1416,7 @@ Public Class MeasurementFunctions
 
         End If
 
-        Return Extremwerte
+        Return Maxima
 
     End Function 'AbsoluteMaxima
 
@@ -1541,9 +1533,9 @@ Public Class MeasurementFunctions
         Dim TResult As String
         Dim Values() As Single
         Dim MaxValue As Double
-        Dim Threshold As Double
+        Dim Lag As Double
         Dim Curve As Curve
-        Dim YArray() As Single
+        Dim Lags() As Single
 
         ' Initialization 
         ReDim Distances(1)
@@ -1612,7 +1604,7 @@ Public Class MeasurementFunctions
             ' before the peak search.
             Values = Smooth(Values, 5)
             Values = ToProcent(Values)
-            ReDim YArray(n - 1)
+            ReDim Lags(n - 1)
             If Bidirectional Then
                 ' Center is half of ResultLength in samples, with a small downward bias before
                 ' rounding. 34800 gives 17400, so with Bidirectional the first lag is −17400 / 48
@@ -1621,19 +1613,19 @@ Public Class MeasurementFunctions
             End If
             For Index = 0 To n - 1
                 If Bidirectional Then
-                    ' YArray here is the lag axis in ms. Index 100 with SpeedFactor 6 is 600
+                    ' Lags is in ms. Index 100 with SpeedFactor 6 is 600
                     ' samples, i.e. 12.5 ms.
-                    YArray(Index) = (Index * _SpeedFactor(_DelaySignalIndex) - Center) / 48.0
+                    Lags(Index) = (Index * _SpeedFactor(_DelaySignalIndex) - Center) / 48.0
                 Else
-                    YArray(Index) = (Index * _SpeedFactor(_DelaySignalIndex)) / 48.0
+                    Lags(Index) = (Index * _SpeedFactor(_DelaySignalIndex)) / 48.0
                 End If
 
             Next Index
             ' Collects up to 10 peaks that are at least 96 lag steps apart: 96 × 6 / 48 = 12 ms
             ' with SpeedFactor 6, or 16 ms with 8.
-            Curve = AbsoluteMaxima(YArray, Values, 96, 10)
+            Curve = AbsoluteMaxima(Lags, Values, 96, 10)
             ' Decreases the values to 300
-            Length = Math.Round((YArray.Length / 300 - 0.5))
+            Length = Math.Round((Lags.Length / 300 - 0.5))
             ' Length above is the block size for a display curve of about 300 points, roughly n /
             ' 300 rounded, so 5800 points give 19. With 300 or fewer points Length becomes 0. The
             ' division by it then yields infinity, CInt throws, and the run ends in the error
@@ -1646,10 +1638,10 @@ Public Class MeasurementFunctions
                     ' Each block keeps its largest absolute value and the lag where it occurs, for
                     ' YValues and XValues.
                     MaxValue = Math.Abs(Values(Length * Index + Counter))
-                    Threshold = YArray(Length * Index + Counter)
+                    Lag = Lags(Length * Index + Counter)
                     If MaxValue > YValues(Index) Then
                         YValues(Index) = MaxValue
-                        XValues(Index) = Threshold
+                        XValues(Index) = Lag
                     End If
                 Next
             Next
@@ -1698,7 +1690,7 @@ Public Class MeasurementFunctions
 
         Return False
 
-    End Function 'DelayMeasurement
+    End Function 'DelayMeasurementCorr
 
 
     'Wandelt den durch Kommata begrenzten String Valuelist in ein Array um und liefert dieses zurück.
@@ -2080,13 +2072,13 @@ Public Class MeasurementFunctions
         ' 3 dB steps, an envelope from two 30 ms smoothing stages, and a 200 ms hangover. The
         ' active level is where the level over the active time lies 15.9 dB above the threshold,
         ' interpolated between neighbouring thresholds.
-        Dim Buffer As Double
+        Dim Sample As Double
         Dim Fast As Double
         Dim K As Double
         Dim LongTermLevel As Double
         Dim ActiveLevelDown As Double
-        Dim Dimension As Integer
-        Dim Center As Integer
+        Dim Index As Integer
+        Dim Hangover As Integer
         Dim SoundSum As Double = 0.0
         Dim LongTimeAverage As Double = 0.0
         Dim Level1 As Double = 0.0               ' Level immediately following Sample as average over absolute values.
@@ -2095,19 +2087,19 @@ Public Class MeasurementFunctions
         ' Return variables
         Dim Result As Boolean = False
 
-        Dim Dur() As Double
-        Dim CTC0() As Integer
-        Dim CTC1() As Integer
+        Dim Threshold() As Double
+        Dim SinceActive() As Integer
+        Dim ActiveCount() As Integer
         Dim SignalLevel() As Double
-        Dim RVF(20) As Double
+        Dim ThresholdLevel(20) As Double
 
         Dim Factor As Double
 
         ' Program - initialize variables
-        ReDim Dur(20)
-        ReDim CTC0(20)                       ' Array to save number of occurrence of all window lengths.
-        ReDim CTC1(20)                       ' Array to save the noise increment integers.
-        ReDim SignalLevel(20)                ' Array to save the test signal increment integers.
+        ReDim Threshold(20)
+        ReDim SinceActive(20)                ' Samples since the envelope last reached each threshold.
+        ReDim ActiveCount(20)                ' Active samples per threshold.
+        ReDim SignalLevel(20)                ' Level over the active time per threshold.
 
         Factor = 100.0 / (Header.DurationInSeconds * Header.SamplesPerSecond)
 
@@ -2128,72 +2120,72 @@ Public Class MeasurementFunctions
             K = 1.0 - Fast
 
             ' Hangover of 0.2 s in samples, i.e. 9600 at 48 kHz.
-            Center = 0.2 * Header.SamplesPerSecond
+            Hangover = 0.2 * Header.SamplesPerSecond
 
-            'Initialize noise values.
-            Dur(0) = 0.5
-            ' CTC0 starts at the hangover length, so the start of the file counts as inactive
-            ' until the envelope first reaches a threshold.
-            CTC0(0) = Center
-            For Dimension = 1 To 20
+            'Initialize thresholds.
+            Threshold(0) = 0.5
+            ' SinceActive starts at the hangover length, so the start of the file counts as
+            ' inactive until the envelope first reaches a threshold.
+            SinceActive(0) = Hangover
+            For Index = 1 To 20
                 ' Each threshold is 1/√2 of the previous one, i.e. 3 dB lower. They run from 0.5
                 ' (−6.02 dB) down to 0.5 / 2^10 ≈ 0.000488 (−66.2 dB).
-                Dur(Dimension) = Dur(Dimension - 1) / 1.4142135623730951
-                CTC1(Dimension) = 0
-                CTC0(Dimension) = Center
-            Next Dimension
+                Threshold(Index) = Threshold(Index - 1) / 1.4142135623730951
+                ActiveCount(Index) = 0
+                SinceActive(Index) = Hangover
+            Next Index
 
             While Reader.FileEnd = False
-                Buffer = Reader.GetMonoSample
+                Sample = Reader.GetMonoSample
                 Counter += 1
-                SoundSum += Buffer
-                LongTimeAverage += (Buffer * Buffer)
-                Level1 = (Fast * Level1) + (K * Math.Abs(Buffer))
+                SoundSum += Sample
+                LongTimeAverage += (Sample * Sample)
+                Level1 = (Fast * Level1) + (K * Math.Abs(Sample))
                 ' Second smoothing stage. Its input is Level1, which is already positive.
                 Level1Down = (Fast * Level1Down) + (K * Math.Abs(Level1))
 
                 ' Count samples for all threshold values and determine active and non-active samples.
-                For Dimension = 0 To 20
+                For Index = 0 To 20
                     ' For each threshold, a sample counts as active when the envelope reaches the
-                    ' threshold, or while fewer than Center samples have passed since it last did.
-                    If (Level1Down >= Dur(Dimension)) Then
-                        CTC1(Dimension) += 1
-                        CTC0(Dimension) = 0
+                    ' threshold, or while fewer than Hangover samples have passed since it last did.
+                    If (Level1Down >= Threshold(Index)) Then
+                        ActiveCount(Index) += 1
+                        SinceActive(Index) = 0
                         DeltaValue = True
                     End If
-                    If (Level1Down < Dur(Dimension)) And (CTC0(Dimension) < Center) Then
-                        CTC1(Dimension) += 1
-                        CTC0(Dimension) += 1
+                    If (Level1Down < Threshold(Index)) And (SinceActive(Index) < Hangover) Then
+                        ActiveCount(Index) += 1
+                        SinceActive(Index) += 1
                     End If
-                Next Dimension
+                Next Index
 
                 Application.DoEvents()
             End While
 
             ' An empty file gives 0 / 0 here, i.e. NaN.
             LongTermLevel = 10 * Math.Log10(LongTimeAverage / Counter)
-            For Dimension = 0 To 20
-                ' Energy over the active time only. A threshold that was never reached leaves CTC1
-                ' at 0, which makes this level +Infinity rather than raising an exception.
-                SignalLevel(Dimension) = 10 * Math.Log10(LongTimeAverage / CTC1(Dimension))
-                RVF(Dimension) = 20 * Math.Log10(Dur(Dimension))
+            For Index = 0 To 20
+                ' Energy over the active time only. A threshold that was never reached leaves
+                ' ActiveCount at 0, which makes this level +Infinity rather than raising an exception.
+                SignalLevel(Index) = 10 * Math.Log10(LongTimeAverage / ActiveCount(Index))
+                ThresholdLevel(Index) = 20 * Math.Log10(Threshold(Index))
             Next
 
             ' If the margin never crosses 15.9 dB, ActiveLevelResult keeps the value passed in,
             ' and True is still returned.
-            For Dimension = 0 To 19
-                If (SignalLevel(Dimension) - RVF(Dimension)) = 15.9 Then
-                    ActiveLevelResult = SignalLevel(Dimension)
+            For Index = 0 To 19
+                If (SignalLevel(Index) - ThresholdLevel(Index)) = 15.9 Then
+                    ActiveLevelResult = SignalLevel(Index)
                 End If
-                If ((SignalLevel(Dimension) - RVF(Dimension)) < 15.9) And ((SignalLevel(Dimension + 1) - RVF(Dimension + 1)) > 15.9) Then
+                If ((SignalLevel(Index) - ThresholdLevel(Index)) < 15.9) And ((SignalLevel(Index + 1) - ThresholdLevel(Index + 1)) > 15.9) Then
                     ' Linear interpolation to 15.9 dB. Margins of 15 and 17 dB with levels −30 and
                     ' −28 dB give −30 + 2 × 0.9 / 2 = −29.1 dB.
-                    ActiveLevelResult = SignalLevel(Dimension) + (SignalLevel(Dimension + 1) - SignalLevel(Dimension)) * (15.9 - (SignalLevel(Dimension) - RVF(Dimension))) _
-                    / (SignalLevel(Dimension + 1) - RVF(Dimension + 1) - (SignalLevel(Dimension) - RVF(Dimension)))
-                    ActiveLevelDown = RVF(Dimension) + (RVF(Dimension + 1) - RVF(Dimension)) * (15.9 - (SignalLevel(Dimension) - RVF(Dimension))) _
-                    / (SignalLevel(Dimension + 1) - RVF(Dimension + 1) - (SignalLevel(Dimension) - RVF(Dimension)))
+                    ActiveLevelResult = SignalLevel(Index) + (SignalLevel(Index + 1) - SignalLevel(Index)) * (15.9 - (SignalLevel(Index) - ThresholdLevel(Index))) _
+                    / (SignalLevel(Index + 1) - ThresholdLevel(Index + 1) - (SignalLevel(Index) - ThresholdLevel(Index)))
+                    ActiveLevelDown = ThresholdLevel(Index) + (ThresholdLevel(Index + 1) - ThresholdLevel(Index)) * (15.9 - (SignalLevel(Index) - ThresholdLevel(Index))) _
+                    / (SignalLevel(Index + 1) - ThresholdLevel(Index + 1) - (SignalLevel(Index) - ThresholdLevel(Index)))
                 End If
-            Next Dimension
+            Next Index
 
             ' Percentage of active time. A long-term level of −30 dB and an active level of −27 dB
             ' give 100 × 10^(−0.3) ≈ 50.1 %.
@@ -2254,7 +2246,7 @@ Public Class MeasurementFunctions
 
         ' Variables
         Dim Response As String
-        Dim Time As Single = Single.MaxValue
+        Dim RangeGain As Single = Single.MaxValue
         Dim AD As Double
         Dim Counter As Integer = 0
 
@@ -2281,26 +2273,26 @@ Public Class MeasurementFunctions
         ' Evaluates last parameter in command "SENSE:VOLTAGE:RANGE<X>:VALUE?" to determine amplification.
         Response = ProgramMonitoring.UPVQuery("SENSe:VOLTage:RANGe" & Channel.ToString & ":VALue?")
 
-        ' Only these exact reply strings are recognised. Any other reply leaves Time at
+        ' Only these exact reply strings are recognised. Any other reply leaves RangeGain at
         ' Single.MaxValue, which makes the factor close to 0.
         Try
             Select Case Response
-                Case "0.018" : Time = 179.3481F
-                Case "0.03" : Time = 100.456F
-                Case "0.06" : Time = 56.68059F
-                Case "0.1" : Time = 31.74781F
-                Case "0.18" : Time = 17.93803F
-                Case "0.3" : Time = 10.04741F
-                Case "0.6" : Time = 5.64233F
-                Case "1" : Time = 3.16037F
-                Case "1.8" : Time = 1.78566F
-                Case "3" : Time = 1.00018F
-                Case "6" : Time = 0.562685F
-                Case "10" : Time = 0.317926F
-                Case "18" : Time = 0.178076F
-                Case "30" : Time = 0.09988F
-                Case "60" : Time = 0.056434F
-                Case "100" : Time = 0.03161F
+                Case "0.018" : RangeGain = 179.3481F
+                Case "0.03" : RangeGain = 100.456F
+                Case "0.06" : RangeGain = 56.68059F
+                Case "0.1" : RangeGain = 31.74781F
+                Case "0.18" : RangeGain = 17.93803F
+                Case "0.3" : RangeGain = 10.04741F
+                Case "0.6" : RangeGain = 5.64233F
+                Case "1" : RangeGain = 3.16037F
+                Case "1.8" : RangeGain = 1.78566F
+                Case "3" : RangeGain = 1.00018F
+                Case "6" : RangeGain = 0.562685F
+                Case "10" : RangeGain = 0.317926F
+                Case "18" : RangeGain = 0.178076F
+                Case "30" : RangeGain = 0.09988F
+                Case "60" : RangeGain = 0.056434F
+                Case "100" : RangeGain = 0.03161F
             End Select
 
             ' AD is close to 2^31 for any filter count. With no filters it is (2^23 − 1) × 2^8 =
@@ -2310,7 +2302,7 @@ Public Class MeasurementFunctions
             ' Example with no filters, range reply "1" and CalRange 1: 6.1224 / 3.16037 /
             ' 2147483392 ≈ 9.02E−10, so RangeFactor × 2^31 ≈ 1.937. An exception returns the NaN
             ' marker.
-            Return (((2.0 ^ Counter) * (6.1224 / CalRange(Channel))) / Time) / AD
+            Return (((2.0 ^ Counter) * (6.1224 / CalRange(Channel))) / RangeGain) / AD
         Catch ex As Exception
             Return NaN
         End Try
@@ -2335,12 +2327,12 @@ Public Class MeasurementFunctions
         ' StartIndex is not read here. Analysis starts at the reader's current position, which is
         ' why callers call Reset first. AnalysisLength counts input samples at the file's own
         ' rate. Any exception returns False without a message.
-        Dim HPBand As Byte
+        Dim LastBand As Byte
         Dim Value As Single
         Dim Coefficients() As FastIIRFilterCoefficients
-        Dim StdDev() As FastRMSDetector
+        Dim Detectors() As FastRMSDetector
         Dim Filt() As FastIIRFilter
-        Dim SampleCTC, DownIndex As Integer
+        Dim Repeats As Integer
         Dim Success As Boolean = False
         Dim Samples As Long = 0
         Dim SamplesPerSecond As Integer
@@ -2350,48 +2342,48 @@ Public Class MeasurementFunctions
             Select Case SpeechBandwidth
                 ' The band count follows ThirdOctaveFrequencies: 16 means bands 0 to 16 (100 Hz to
                 ' 4 kHz), 19 goes up to 8 kHz, and 20 up to 10 kHz.
-                Case ProgramMonitoring.CodecBandwidth.Narrowband : HPBand = 16
-                Case ProgramMonitoring.CodecBandwidth.Wideband : HPBand = 19
-                Case Else : HPBand = 20
+                Case ProgramMonitoring.CodecBandwidth.Narrowband : LastBand = 16
+                Case ProgramMonitoring.CodecBandwidth.Wideband : LastBand = 19
+                Case Else : LastBand = 20
             End Select
 
             SamplesPerSecond = WavReader.Header.SamplesPerSecond
-            ' The filters run at 48 kHz, so each input sample is repeated DownIndex times; a 16
+            ' The filters run at 48 kHz, so each input sample is fed Repeats times; a 16
             ' kHz file gives 3. A 44.1 kHz file gives 1 and is filtered as if it were 48 kHz.
-            DownIndex = Convert.ToInt32(48000.0 / SamplesPerSecond)
+            Repeats = Convert.ToInt32(48000.0 / SamplesPerSecond)
 
-            ReDim Filt(HPBand)
-            ReDim StdDev(HPBand)
+            ReDim Filt(LastBand)
+            ReDim Detectors(LastBand)
 
-            ' The coefficient set must hold at least HPBand + 1 filters.
+            ' The coefficient set must hold at least LastBand + 1 filters.
             Coefficients = FastSpecialCoefficients.ThirdOctaveFilters()
 
-            For SampleCTC = 0 To HPBand
-                Filt(SampleCTC) = New FastIIRFilter(4, Coefficients(SampleCTC).StageCoefficients)
-                StdDev(SampleCTC) = New FastRMSDetector()
-            Next SampleCTC
+            For Band = 0 To LastBand
+                Filt(Band) = New FastIIRFilter(4, Coefficients(Band).StageCoefficients)
+                Detectors(Band) = New FastRMSDetector()
+            Next Band
 
             While (Samples < AnalysisLength) And (WavReader.FileEnd = False)
                 Value = WavReader.GetMonoSample
 
                 Samples += 1
 
-                ' Decrease the sampling rate to UPV default of 48 kHz.
-                For SampleCTC = 0 To HPBand
-                    For Index = 1 To DownIndex
-                        Filt(SampleCTC).Update(Value)
-                        StdDev(SampleCTC).Update(Filt(SampleCTC).OutputSample)
+                ' Raise the sampling rate to the UPV default of 48 kHz.
+                For Band = 0 To LastBand
+                    For Index = 1 To Repeats
+                        Filt(Band).Update(Value)
+                        Detectors(Band).Update(Filt(Band).OutputSample)
                     Next Index
                 Next
             End While
 
-            ReDim Spectrum(HPBand)
-            ReDim Frequencies(HPBand)
+            ReDim Spectrum(LastBand)
+            ReDim Frequencies(LastBand)
 
             ' Load third octave band filtered input sum values to levels.
-            For Band = 0 To HPBand
+            For Band = 0 To LastBand
                 ' Level in dB of the RMS of the filtered signal. An RMS of 0 gives −Infinity.
-                Spectrum(Band) = 20.0 * Math.Log10(StdDev(Band).TotalRMS)
+                Spectrum(Band) = 20.0 * Math.Log10(Detectors(Band).TotalRMS)
                 Frequencies(Band) = ThirdOctaveFrequencies(Band)
             Next
 
@@ -2409,9 +2401,7 @@ Public Class MeasurementFunctions
     Public Function FirmwareVersion() As Integer
 
         Try
-            Dim Version As Integer = GetFWVersion()
-
-            Return Version
+            Return GetFWVersion()
         Catch ex As Exception
             Return 0
         End Try
@@ -2534,16 +2524,16 @@ Public Class MeasurementFunctions
         ' Variables
         Dim TResult As String
         Dim FileLength As Double
-        Dim Value As Double
+        Dim MinReading As Double
         Dim NewRange As Double
 
         ' Return variable.
         Dim Success As Boolean = False
 
         ' Compute minimum level.
-        Value = 10.0 ^ (MinLevel / 20.0)
+        MinReading = 10.0 ^ (MinLevel / 20.0)
 
-        ' Value above is MinLevel as a linear reading: −240 dB gives 1E−12 and −60 dB gives 0.001.
+        ' MinReading above is MinLevel as a linear reading: −240 dB gives 1E−12 and −60 dB gives 0.001.
         ' Each recorded channel must read at least this much.
         Try
             ' Reset measurement error/error message label.
@@ -2848,37 +2838,37 @@ Public Class MeasurementFunctions
             Select Case AnalyzerChannels
                 Case ProgramMonitoring.Channels.Channel1
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA?")
-                    ' The reply is compared against Value; a channel below it ends with "No
+                    ' The reply is compared against MinReading; a channel below it ends with "No
                     ' Signal".
-                    If (Val(TResult) < Value) Then
+                    If (Val(TResult) < MinReading) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
                         Return False
                     End If
                 Case ProgramMonitoring.Channels.Channel2
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA2?")
-                    If (Val(TResult) < Value) Then
+                    If (Val(TResult) < MinReading) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
                         Return False
                     End If
                 Case ProgramMonitoring.Channels.Channel2is1
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA?")
-                    If (Val(TResult) < Value) Then
+                    If (Val(TResult) < MinReading) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
                         Return False
                     End If
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA2?")
-                    If (Val(TResult) < Value) Then
+                    If (Val(TResult) < MinReading) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
                         Return False
                     End If
                 Case ProgramMonitoring.Channels.Channel1and2
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA?")
-                    If (Val(TResult) < Value) Then
+                    If (Val(TResult) < MinReading) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
                         Return False
                     End If
                     TResult = ProgramMonitoring.UPVQuery("SENS:DATA2?")
-                    If (Val(TResult) < Value) Then
+                    If (Val(TResult) < MinReading) Then
                         ProgramMonitoring.ProcessErrorMessage("Play and Record", "No Signal.", "Check connections and re-try!", "No Signal")
                         Return False
                     End If
@@ -3323,7 +3313,7 @@ Public Class MeasurementFunctions
         Dim ActivityFactorResult As Double = NaN
         Dim Reader As New WaveFileReader
 
-        Dim ext As String
+        Dim BaseName As String
         Dim NewCalFile As String
 
         Dim Open As Boolean = False
@@ -3337,8 +3327,8 @@ Public Class MeasurementFunctions
 
             ' Path without its extension: "C:\sig\five.wav" gives "C:\sig\five.cal". A name
             ' without a dot throws at Remove and ends in the outer catch.
-            ext = SignalFileName.Remove(SignalFileName.LastIndexOf("."c))
-            NewCalFile = ext & ".cal"
+            BaseName = SignalFileName.Remove(SignalFileName.LastIndexOf("."c))
+            NewCalFile = BaseName & ".cal"
 
             Try
                 Reader.OpenFile(SignalFileName)
@@ -3389,7 +3379,7 @@ Public Class MeasurementFunctions
         Dim PreFilterProcess As New System.Diagnostics.Process()
         Dim FilteredFile As String
         Dim Line As String
-        Dim SpeechLevelRef As Double
+        Dim ActivityFactor As Double
         Dim ScaleFile As String
         Dim D As Char = Chr(34) ' Quotation mark
 
@@ -3477,7 +3467,7 @@ Public Class MeasurementFunctions
                     Line = LineInput(2)
                     AL = Val(Line)
                     Line = LineInput(2)
-                    SpeechLevelRef = Val(Line)
+                    ActivityFactor = Val(Line)
                     FileClose(2)
 
                     ' New calibration file: header, the two level lines copied from CalFile,
@@ -3485,7 +3475,7 @@ Public Class MeasurementFunctions
                     FileOpen(3, NewCalFile, OpenMode.Output)
                     PrintLine(3, "UPV_1GA62_SCL")
                     PrintLine(3, AL.ToString("#.######", CultureInfo.InvariantCulture))
-                    PrintLine(3, SpeechLevelRef.ToString("#.######", CultureInfo.InvariantCulture))
+                    PrintLine(3, ActivityFactor.ToString("#.######", CultureInfo.InvariantCulture))
                     PrintLine(3, MouthCalValue.ToString("#.######", CultureInfo.InvariantCulture))
                     PrintLine(3, ScalingFactor.ToString("#.######", CultureInfo.InvariantCulture))
                     FileClose(3)
@@ -3636,7 +3626,7 @@ Public Class MeasurementFunctions
         Dim counter As Integer
         Dim Count As Integer
         Dim Line, CalFileName, Param() As String
-        Dim ParamComputedSensitivity(19), SpRef() As Double
+        Dim ParamComputedSensitivity(19) As Double
 
         ' Per-band corrections for bands 0 to 19. They are added to the measured levels before RLR
         ' is computed.
@@ -3660,8 +3650,6 @@ Public Class MeasurementFunctions
         ParamComputedSensitivity(17) = 4.7
         ParamComputedSensitivity(18) = -9.5
         ParamComputedSensitivity(19) = -3.9
-        ' SpRef refers to the same array, not to a copy.
-        SpRef = ParamComputedSensitivity
 
         ' Spectrum determined by DownlinkReferenceSpectrum(), up to the 21 bands of the widest
         ' analysis.
@@ -3726,7 +3714,7 @@ Public Class MeasurementFunctions
             End If
 
             For counter = 0 To Index
-                Levels(counter) = Levels(counter) + SpRef(counter)
+                Levels(counter) = Levels(counter) + ParamComputedSensitivity(counter)
             Next
 
             If SpeechBandwidth = ProgramMonitoring.CodecBandwidth.Narrowband Then
@@ -3887,9 +3875,8 @@ Public Class MeasurementFunctions
         Dim data As System.Windows.Forms.IDataObject
         Dim arrayValue As Object
 
-        Dim Bild As Image = Nothing
+        Dim Picture As Image = Nothing
 
-        Dim Achse() As String
         Dim Count As Integer
 
         Dim AY As String
@@ -3898,9 +3885,7 @@ Public Class MeasurementFunctions
 
         MaxY = Maximum(YValues)
         MinY = Minimum(YValues)
-        MaxX = Maximum(XValues)
-        ' The X axis runs from 100 Hz to 4 kHz for narrowband and to 8 kHz otherwise. The maximum
-        ' of XValues is not used.
+        ' The X axis runs from 100 Hz to 4 kHz for narrowband and to 8 kHz otherwise.
         MinX = 100
         Count = 0
 
@@ -3949,22 +3934,21 @@ Public Class MeasurementFunctions
 
             Try
                 data = Clipboard.GetDataObject()
-                Achse = data.GetFormats()
-                Bild = CType(data.GetData(DataFormats.Bitmap), Image)
-                If Bild Is Nothing Then
+                Picture = CType(data.GetData(DataFormats.Bitmap), Image)
+                If Picture Is Nothing Then
                     ' Some clipboard contents arrive as an "image/bmp" stream instead of a Bitmap.
                     arrayValue = data.GetData("image/bmp")
-                    Bild = Image.FromStream(CType(arrayValue, System.IO.Stream))
+                    Picture = Image.FromStream(CType(arrayValue, System.IO.Stream))
                 End If
             Catch ex As Exception
 
             End Try
-        Loop While (Bild Is Nothing) And (Count < 5)
+        Loop While (Picture Is Nothing) And (Count < 5)
 
         ProgramMonitoring.UPVCommand("SYSTem:DISPlay:SCPiupdate OFF")
         ProgramMonitoring.UPVCommand("SENSe:FUNCtion " & Measure)
 
-        Return Bild
+        Return Picture
 
     End Function
 
@@ -3984,14 +3968,10 @@ Public Class MeasurementFunctions
         Dim DelayResponse As String
         Dim Values() As Double
         Dim Amplitude As Double
-        Dim DBG_Check As Boolean = False
         Dim SNCorrelation As Double
 
         ' Return variable.
         Dim Success As Boolean = False
-
-        Dim LimiterSetup As Boolean = False
-        Dim InRangeLimiterVoltage As Boolean = False
 
         Dim XValues(0) As Double
         Dim YValues(0) As Double
