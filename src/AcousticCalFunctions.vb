@@ -85,7 +85,7 @@ Public Class AcousticCalFunctions
     ''' </summary>
     Function MicCalibration(ByVal SetupFile As String, ByVal Channel As Byte, ByVal Selective As Boolean, ByVal CalSPL As Double, ByVal CalFrequency As Double) As Double
         Dim LineIn1 As String
-        Dim m1 As Integer = 0
+        Dim Slot As Integer = 0
         Dim i As Integer
         Dim ItemData(9) As Double
         Dim ItemMin As Double
@@ -94,9 +94,7 @@ Public Class AcousticCalFunctions
         Dim ItemAverage As Double
         Dim Query1 As String
 
-        Dim Retry As Boolean = False
         Dim StartTick As Stopwatch
-        Dim EstimatorInputChannel As Byte = 0
         MicCalibration = NaN
         Try
             _Success = CompletionCode.Running
@@ -181,10 +179,10 @@ Public Class AcousticCalFunctions
             Query1 = "SENS:DATA" & Channel.ToString & "?"
             StartTick = Stopwatch.StartNew()
             Do
-                m1 += 1
+                Slot += 1
                 ' Progress runs from 19 to 100 over ten readings and then starts again at 19.
-                ProgramMonitoring.UpdateProgressBar(10 + m1 * 9)
-                If m1 > 9 Then m1 -= 10
+                ProgramMonitoring.UpdateProgressBar(10 + Slot * 9)
+                If Slot > 9 Then Slot -= 10
                 UPVRemote.UPVStartSingle()
                 If BreakMeasurement Then
                     EndMeasuring()
@@ -196,11 +194,11 @@ Public Class AcousticCalFunctions
                     Return NaN
                 End If
 
-                ' The readings form a ring of ten slots. m1 runs 1..9 and then wraps to 0, so each
+                ' The readings form a ring of ten slots. Slot runs 1..9 and then wraps to 0, so each
                 ' new reading overwrites the oldest one. Slots not yet written hold 0 and still
                 ' count toward min, max and average, so a level far from 0 can only pass the
                 ' spread test once all ten slots hold real readings.
-                ItemData(m1) = Val(LineIn1)
+                ItemData(Slot) = Val(LineIn1)
                 ItemMax = -1000
                 ItemMin = 1000
                 ItemAverage = 0
@@ -259,14 +257,9 @@ Public Class AcousticCalFunctions
         Dim FrequencyField As Object
         Dim EqualFilterField As Object
         ' Local Double variables
-        Dim TargetVolts As Double
         Dim MeasuredSPL As Double
         ' Local Boolean variables
         Dim IsSettled As Boolean = False
-        Dim StartTick As Int32
-        Dim DialogResult As DialogResult = Windows.Forms.DialogResult.Ignore
-        Dim EstimatorInputChannel As Byte = 1
-        Dim ErrorOccurred As Boolean
         SourceCal = NaN
 #End Region
         Dim FreqResponse(,) As Double
@@ -665,19 +658,19 @@ Public Class AcousticCalFunctions
     Function PreFilter(ByVal SignalFileName As String, ByVal EqualizationFileName As String, ByVal MouthCalValue As Double) As Boolean
         Dim FilterProcess As New Process
         Dim LevelAdjustmentDB As Double
-        Dim OriginalFilterAttenuation As Double
-        Dim OriginalCalValue As Double
+        Dim SpeechLevel As Double
+        Dim ActivityFactor As Double
         Dim OutputFileName As String
-        Dim OriginalFilterFile As String
-        Dim EqualFilterFile As String
+        Dim CalFile As String
+        Dim EqualizedCalFile As String
         Dim LineIn As String
         Dim EqualizationSuccessful As Boolean = False
-        Dim DummyStr As String
-        Dim lc As Char = Chr(34)
+        Dim ScaleFile As String
+        Dim Quote As Char = Chr(34)
         Try
             OutputFileName = SignalFileName & "_eq.wav"
-            OriginalFilterFile = SignalFileName & ".cal"
-            EqualFilterFile = SignalFileName & "_eq.cal"
+            CalFile = SignalFileName & ".cal"
+            EqualizedCalFile = SignalFileName & "_eq.cal"
             ' The old output and SCALE.TXT are deleted first, so their presence afterwards can
             ' only come from this run.
             If File.Exists(OutputFileName) Then
@@ -686,7 +679,7 @@ Public Class AcousticCalFunctions
             ' Perform amplitude scaling and equalization
             FilterProcess.StartInfo.FileName = _WorkingDirectory & "\wavfilter.exe"
             ' Each path is wrapped in double quotes so names with spaces stay one argument.
-            FilterProcess.StartInfo.Arguments = lc & SignalFileName & ".wav" & lc & " " & lc & OutputFileName & lc & " " & lc & EqualizationFileName & lc & " -b 16 -f 1024"
+            FilterProcess.StartInfo.Arguments = Quote & SignalFileName & ".wav" & Quote & " " & Quote & OutputFileName & Quote & " " & Quote & EqualizationFileName & Quote & " -b 16 -f 1024"
             FilterProcess.StartInfo.WindowStyle = ProcessWindowStyle.Minimized
             ' The filter runs to completion without a break check, so the break button is hidden.
             ProgramMonitoring.MeasureBox.BreakButtonVisible = False
@@ -697,9 +690,9 @@ Public Class AcousticCalFunctions
             ' The working directory is made the process's current directory while the filter runs;
             ' SCALE.TXT is looked for there afterwards.
             Directory.SetCurrentDirectory(_WorkingDirectory)
-            DummyStr = _WorkingDirectory & "\" & "SCALE.TXT"
-            If File.Exists(DummyStr) Then
-                File.Delete(DummyStr)
+            ScaleFile = _WorkingDirectory & "\" & "SCALE.TXT"
+            If File.Exists(ScaleFile) Then
+                File.Delete(ScaleFile)
             End If
             FilterProcess.Start()
             FilterProcess.WaitForExit()
@@ -707,8 +700,8 @@ Public Class AcousticCalFunctions
             ' Check for the existence of the equalized file
             If File.Exists(OutputFileName) Then
                 ' Determine the amplitude scaling factor
-                If File.Exists(DummyStr) Then
-                    FileOpen(1, DummyStr, OpenMode.Input)
+                If File.Exists(ScaleFile) Then
+                    FileOpen(1, ScaleFile, OpenMode.Input)
                     ' Only the first line of SCALE.TXT is read, as the level adjustment in dB.
                     LevelAdjustmentDB = Val(LineInput(1))
                     FileClose(1)
@@ -720,36 +713,36 @@ Public Class AcousticCalFunctions
                 End If
                 ' ##### Depending on filter type, copy the calibration files #####
                 ' Check for the existence of the original calibration file
-                If File.Exists(OriginalFilterFile) Then
+                If File.Exists(CalFile) Then
                     ' Delete the filtered calibration file prior to its creation
-                    If File.Exists(EqualFilterFile) Then
-                        File.Delete(EqualFilterFile)
+                    If File.Exists(EqualizedCalFile) Then
+                        File.Delete(EqualizedCalFile)
                     End If
                     ' Detect header
-                    FileOpen(2, OriginalFilterFile, OpenMode.Input)
+                    FileOpen(2, CalFile, OpenMode.Input)
                     LineIn = LineInput(2)
                     ' Only files starting with this header line are accepted. The next two lines
-                    ' are read as filter attenuation and calibration value.
+                    ' are read as speech level and activity factor.
                     If LineIn = "UPV_1GA62_SCL" Then
                         LineIn = LineInput(2)
-                        OriginalFilterAttenuation = Val(LineIn)
+                        SpeechLevel = Val(LineIn)
                         LineIn = LineInput(2)
-                        OriginalCalValue = Val(LineIn)
+                        ActivityFactor = Val(LineIn)
                         FileClose(2)
                         ' Create filtered calibration file
-                        FileOpen(3, EqualFilterFile, OpenMode.Output)
+                        FileOpen(3, EqualizedCalFile, OpenMode.Output)
                         ' The output keeps the header and both original values and appends
                         ' MouthCalValue and the level adjustment, five lines in all.
                         PrintLine(3, "UPV_1GA62_SCL")
-                        PrintLine(3, OriginalFilterAttenuation.ToString("#.######", CultureInfo.InvariantCulture))
-                        PrintLine(3, OriginalCalValue.ToString("#.######", CultureInfo.InvariantCulture))
+                        PrintLine(3, SpeechLevel.ToString("#.######", CultureInfo.InvariantCulture))
+                        PrintLine(3, ActivityFactor.ToString("#.######", CultureInfo.InvariantCulture))
                         PrintLine(3, (MouthCalValue).ToString("#.######", CultureInfo.InvariantCulture))
                         PrintLine(3, LevelAdjustmentDB.ToString("#.######", CultureInfo.InvariantCulture))
                         FileClose(3)
                         EqualizationSuccessful = True
                     Else
                         ProgramMonitoring.MeasureBox.Hide()
-                        MessageBox.Show("Invalid content in file" & vbNewLine & "'" & OriginalFilterFile & "'", "POLQA Tests Tool", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        MessageBox.Show("Invalid content in file" & vbNewLine & "'" & CalFile & "'", "POLQA Tests Tool", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         ' Close original filter file
                         FileClose(2)
                     End If
@@ -757,7 +750,7 @@ Public Class AcousticCalFunctions
                     ProgramMonitoring.MeasureBox.Hide()
                     ' The equalized wav stays on disk even though no _eq.cal is written, and the
                     ' function returns False.
-                    MessageBox.Show("File '" & OriginalFilterFile & "' not found." & vbNewLine & "File equalization aborted.")
+                    MessageBox.Show("File '" & CalFile & "' not found." & vbNewLine & "File equalization aborted.")
                 End If
             Else
                 ProgramMonitoring.MeasureBox.Hide()
