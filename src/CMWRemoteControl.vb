@@ -105,12 +105,9 @@ Public Class CMWRemoteControl
     Public Function Query(ByVal CommandString As String, ByRef Answer As String) As Boolean
         Dim ret As Boolean
         Dim myErrStr As String
-        Dim Retry As Integer = 0
-        Dim TickTime As Long
 
         Try
             ProgramMonitoring.logScpiCommand("-> CMX ", CommandString)
-            TickTime = Environment.TickCount
             ' Unlike Command, a failed write gets one close, reopen and rewrite. If that fails,
             ' the method returns False without showing a dialog.
             If Not ProgramMonitoring.CMWInterface.Write(CommandString) Then
@@ -701,10 +698,8 @@ Public Class CMWRemoteControl
         Dim tmpAnswer, qMode As String
         Dim tmpStringArray() As String
         Dim delay As Double
-        Dim tickTime As Double
 
         tmpAnswer = String.Empty
-        tickTime = 0.01
         qMode = "SENSe:"
 
         Try

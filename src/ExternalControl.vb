@@ -528,8 +528,6 @@ Public Class ExternalControl
     End Sub
 
     Public Function FindGPIBDevices(ByRef Address() As Integer, ByRef Ident() As String) As Boolean
-        Dim Message As New StringBuilder(255)
-        Dim Message2 As New StringBuilder()
         Dim Index As Integer
         Dim Session As Integer
         Dim StringArray() As String = {}
@@ -546,9 +544,9 @@ Public Class ExternalControl
                 findVISASection(Session, "GPIB", StringArray, Ident)
 
                 'move over the Names to the list of Devices
-                ReDim Address(0 To CInt(StringArray.Length - 1))
+                ReDim Address(0 To StringArray.Length - 1)
 
-                For Index = 0 To CInt(StringArray.Length - 1)
+                For Index = 0 To StringArray.Length - 1
                     ' A non-numeric address throws here, and the catch turns that into False.
                     Address(Index) = CInt(StringArray(Index))
                 Next
@@ -588,7 +586,7 @@ Public Class ExternalControl
         Status = viFindRsrc(Session, deviceType & "?*INSTR", Find, retCount, Message)
 
         If retCount > 0 Then
-            For Index = 0 To CInt(retCount - 1)
+            For Index = 0 To retCount - 1
                 If Status = VI_SUCCESS Then
                     TempStr = Message.ToString()
 
@@ -646,8 +644,6 @@ Public Class ExternalControl
     End Sub
 
     Public Function FindVISADevices(ByRef Address() As String, ByRef TCPIPAddress() As String, ByRef USBAddress() As String, ByRef Ident() As String, ByRef TCPIPIdent() As String, ByRef USBIdent() As String) As Boolean
-        Dim Message As New StringBuilder(255)
-        Dim Message2 As New StringBuilder()
         Dim Session As Integer
 
        

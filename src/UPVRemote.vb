@@ -50,7 +50,6 @@ Public Class UPVRemote
 
     Public Shared Function InitiateUpx(ByVal Input As String) As Boolean
         'This function opens the remote connection to the UPV
-        Dim ReadBuffer As String = String.Empty
         Dim sString As String
         Dim Count As Integer
         Dim NoError = False
