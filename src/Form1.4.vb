@@ -436,12 +436,12 @@ Partial Public Class Form1
 
     Private Function StringGet(ByVal FileNum As Integer) As String
         Dim Outstring As String
-        Dim HandleStr As Integer
-        FileGet(FileNum, HandleStr)
+        Dim StringLen As Integer
+        FileGet(FileNum, StringLen)
         ' In binary mode FileGet reads as many characters as the target string already holds, so
         ' the buffer is sized first. A negative length makes New String throw.
-        Outstring = New String(" "c, HandleStr) 'change of reserved string lenth
-        If HandleStr > 0 Then
+        Outstring = New String(" "c, StringLen) 'change of reserved string lenth
+        If StringLen > 0 Then
             FileGet(FileNum, Outstring)
         Else
             ' A length of 0 reads no characters.

@@ -14,8 +14,8 @@ Partial Public Class Form1
     Private Sub EarCalibration()
         Dim CalFileName As String
         Dim MicCalValue, Level As Double
-        Dim m_sCardName As String
-        Dim m_iType As Byte
+        Dim CardName As String
+        Dim CardType As Byte
 
         Try
             Select Case EarComboBox.SelectedIndex
@@ -75,10 +75,10 @@ Partial Public Class Form1
                         ' as a Double, in that order. File number 4 must not already be open
                         ' elsewhere.
                         FileOpen(4, CalFileName, OpenMode.Binary)
-                        m_sCardName = "RS_UPV_CL"
-                        FilePut(4, m_sCardName) 'Give storage card name
-                        m_iType = 0
-                        FilePut(4, m_iType)    'Define type of storage card as 0
+                        CardName = "RS_UPV_CL"
+                        FilePut(4, CardName) 'Give storage card name
+                        CardType = 0
+                        FilePut(4, CardType)    'Define type of storage card as 0
                         FilePut(4, MicCalValue) 'Store calibration value
                         FileClose(4)
                         ' Keeps only the folder for the next dialog. For example,
@@ -99,7 +99,7 @@ Partial Public Class Form1
     Private Sub MouthCalibration()
         Dim CalFileName, EqFileName As String
         Dim SourceCalValue As Double
-        Dim m_iType As Byte
+        Dim CardType As Byte
         Try
             UPVRemote.ResetUPVErrorInfo()
             UPVRemote.InitiateUpx("localhost")
@@ -144,8 +144,8 @@ Partial Public Class Form1
                         ' order and types.
                         FileOpen(4, CalFileName, OpenMode.Binary)
                         FilePut(4, "RS_UPV_CL") 'Give storage card name
-                        m_iType = 1
-                        FilePut(4, m_iType)    'Define type of storage card as 1
+                        CardType = 1
+                        FilePut(4, CardType)    'Define type of storage card as 1
                         FilePut(4, SourceCalValue) 'Store calibration value
                         FilePut(4, 89.3) 'Store target level
                         FilePut(4, LowerFreqUpDown.Value) 'Store minimum calibration frequency 
@@ -184,7 +184,7 @@ Partial Public Class Form1
                     TempDecoderCalValue = LoadCalFile(.FileName, "decoder", CalFileName)
                     ' A value at or above this limit is not taken. The previous value and texts
                     ' stay, but the folder is still remembered.
-                    If TempDecoderCalValue < 3.402823466385E+38 Then
+                    If TempDecoderCalValue < ProgramMonitoring.NaN Then
                         DecoderCalValue = TempDecoderCalValue
                         DecoderCalFileTextBox.Text = .FileName
                         ' Stored in volts and shown in mV. For example, 0.5 is shown as "500 mV".
@@ -241,7 +241,7 @@ Partial Public Class Form1
                     TempEncoderCalValue = LoadCalFile(.FileName, "encoder", CalFileName)
                     ' A value at or above this limit is not taken. The previous value and texts
                     ' stay, but the folder is still remembered.
-                    If TempEncoderCalValue < 3.402823466385E+38 Then
+                    If TempEncoderCalValue < ProgramMonitoring.NaN Then
                         EncoderCalValue = TempEncoderCalValue
                         EncoderCalFileTextBox.Text = .FileName
                         EncoderCalValueTextBox.Text = (1000 * EncoderCalValue).ToString("#.## mV")
@@ -283,8 +283,8 @@ Partial Public Class Form1
 #Region " Local declarations and measurement procedures"
 
     Private Sub AddSignal()
-        Dim MinLevel As Double = 3.402823466385E+38
-        Dim MaxLevel As Double = 3.402823466385E+38
+        Dim MinLevel As Double = ProgramMonitoring.NaN
+        Dim MaxLevel As Double = ProgramMonitoring.NaN
         Dim SignalData As New Signal
         SignalData.SignalDataRow = SignalList.NewRow
         ' Items are numbered from 1 in list order. The new row is added only on OK, so cancelling

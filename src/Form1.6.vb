@@ -1,7 +1,6 @@
 Option Explicit On
 Imports System.Runtime.Serialization.Formatters.Binary
 Imports Microsoft.VisualBasic.FileIO
-Imports RohdeSchwarz.RsMeDe.RsMeasurementDevices.MeasurementDevice
 Imports PELLEVO.AcousticCheck.TableCollection
 Imports System.Net.Sockets
 Imports System.Math
@@ -26,14 +25,14 @@ Partial Public Class Form1
                     ' Output mode replaces any existing file with the same name.
                     FileOpen(1, .FileName, OpenMode.Output)
 
-                    Dim saperator As Char
+                    Dim Separator As Char
                     Dim Numbers As CultureInfo = CultureInfo.CurrentCulture
                     ' FilterIndex counts from 1. The first filter, the text file, uses tabs, and
                     ' any other choice uses commas, with "." as the decimal mark.
                     If .FilterIndex = 1 Then
-                        saperator = vbTab
+                        Separator = vbTab
                     Else
-                        saperator = ","
+                        Separator = ","
                         Numbers = CultureInfo.InvariantCulture
                     End If
 
@@ -46,12 +45,12 @@ Partial Public Class Form1
                         ' end.
                         Print(1, CompatibleHeadline(0))
                         For i = 1 To CompatibleHeadline.Length - 1
-                            Print(1, (saperator & CompatibleHeadline(i)))
+                            Print(1, (Separator & CompatibleHeadline(i)))
                         Next
                     Else
                         Print(1, AllDataHeadline(0))
                         For i = 1 To AllDataHeadline.Length - 1
-                            Print(1, (saperator & AllDataHeadline(i)))
+                            Print(1, (Separator & AllDataHeadline(i)))
                         Next
                     End If
 
@@ -80,28 +79,28 @@ Partial Public Class Form1
                                     Print(1, (r("TestDateTime").ToString))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("TestOperator")) Then Print(1, r("TestOperator"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("Manufacturer")) Then Print(1, r("Manufacturer"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("Model")) Then Print(1, r("Model"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 ' The apostrophe is written into the file as part of the field.
                                 ' Spreadsheet programs that honour it read the MEID as text, not
                                 ' as a number.
                                 If Not IsDBNull(r("MEID")) Then Print(1, "'" & r("MEID"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkCount")) Then Print(1, r("DownlinkCount").ToString)
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 ' The null check is needed before the assignment, because
                                 ' converting DBNull to Double throws.
                                 If Not IsDBNull(r("MeanDownlinkMos")) Then
@@ -111,66 +110,66 @@ Partial Public Class Form1
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MedianDownlinkMos")) Then
                                     data = r("MedianDownlinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MaxDownlinkMos")) Then
                                     data = r("MaxDownlinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkMOSStdDev")) Then
                                     data = r("DownlinkMOSStdDev")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MeanRLR")) Then
                                     data = r("MeanRLR")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("UplinkCount")) Then Print(1, r("UplinkCount").ToString)
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MeanUplinkMos")) Then
                                     data = r("MeanUplinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MedianUplinkMos")) Then
                                     data = r("MedianUplinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MaxUplinkMos")) Then
                                     data = r("MaxUplinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("UplinkMOSStdDev")) Then
                                     data = r("UplinkMOSStdDev")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MeanSLR")) Then
                                     data = r("MeanSLR")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 ' The second separator leaves an empty column between the mean SLR
                                 ' and the downlink MOS verdict.
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkMOSVerdict")) Then
                                     ' The compatible layout writes verdicts as 1 for pass and 0
                                     ' for fail.
@@ -178,7 +177,7 @@ Partial Public Class Form1
                                     Print(1, downlinkmosverdict.ToString)
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("RLRVerdict")) Then
                                     If r("RLRVerdict") Then
                                         rlrverdict = 1
@@ -188,7 +187,7 @@ Partial Public Class Form1
                                     Print(1, rlrverdict.ToString)
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("UplinkMOSVerdict")) Then
                                     If r("UplinkMOSVerdict") Then
                                         uplinkmosverdict = 1
@@ -198,7 +197,7 @@ Partial Public Class Form1
                                     Print(1, uplinkmosverdict.ToString)
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("SLRVerdict")) Then
                                     If r("SLRVerdict") Then
                                         slrverdict = 1
@@ -214,7 +213,7 @@ Partial Public Class Form1
                                     ' The SLR verdict is written here, not after its own null
                                     ' check, so that it is only written alongside the combined
                                     ' code.
-                                    Print(1, (slrverdict.ToString & saperator))
+                                    Print(1, (slrverdict.ToString & Separator))
                                     ' Packs the four verdicts into one code from 0 to 15: bit 0 is
                                     ' RLR, bit 1 downlink MOS, bit 2 SLR and bit 3 uplink MOS. For
                                     ' example, RLR pass, downlink fail, SLR pass and uplink pass
@@ -222,36 +221,36 @@ Partial Public Class Form1
                                     eval = rlrverdict + 2 * downlinkmosverdict + 4 * slrverdict + 8 * uplinkmosverdict
                                     ' The code is followed by its own separator and then the one
                                     ' printed after this block.
-                                    Print(1, (eval.ToString & saperator))
+                                    Print(1, (eval.ToString & Separator))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 PrintLine(1)
 
                             Else
                                 If Not IsDBNull(r("No")) Then Print(1, r("No").ToString)
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("MEID")) Then Print(1, "'" & r("MEID"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("Model")) Then Print(1, r("Model"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("Manufacturer")) Then Print(1, r("Manufacturer"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("TestOperator")) Then Print(1, r("TestOperator"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("TestDateTime")) Then Print(1, r("TestDateTime").ToString)
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 ' The full-data layout writes verdicts as "Pass" or "Fail" rather
                                 ' than 1 or 0.
@@ -263,7 +262,7 @@ Partial Public Class Form1
                                     End If
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("UplinkMOSVerdict")) Then
                                     If r("UplinkMOSVerdict") Then
                                         Print(1, "Pass")
@@ -272,7 +271,7 @@ Partial Public Class Form1
                                     End If
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("SLRVerdict")) Then
                                     If r("SLRVerdict") Then
                                         Print(1, "Pass")
@@ -281,7 +280,7 @@ Partial Public Class Form1
                                     End If
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkMOSVerdict")) Then
                                     If r("DownlinkMOSVerdict") Then
                                         Print(1, "Pass")
@@ -290,7 +289,7 @@ Partial Public Class Form1
                                     End If
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("RLRVerdict")) Then
                                     If r("RLRVerdict") Then
                                         Print(1, "Pass")
@@ -299,79 +298,79 @@ Partial Public Class Form1
                                     End If
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkCount")) Then Print(1, r("DownlinkCount").ToString)
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MeanSLR")) Then
                                     data = r("MeanSLR")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MeanRLR")) Then
                                     data = r("MeanRLR")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
 
                                 If Not IsDBNull(r("MeanUplinkMos")) Then
                                     data = r("MeanUplinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MeanDownlinkMos")) Then
                                     data = r("MeanDownlinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MedianUplinkMos")) Then
                                     data = r("MedianUplinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MedianDownlinkMos")) Then
                                     data = r("MedianDownlinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("UplinkMOSStdDev")) Then
                                     data = r("UplinkMOSStdDev")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkMOSStdDev")) Then
                                     data = r("DownlinkMOSStdDev")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 ' The single SLR, RLR and MOS values are written as stored,
                                 ' without the two-decimal format used for the statistics.
                                 If Not IsDBNull(r("SLR")) Then Print(1, r("SLR"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("RLR")) Then Print(1, r("RLR"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("UplinkMOS")) Then Print(1, r("UplinkMOS"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("DownlinkMOS")) Then Print(1, r("DownlinkMOS"))
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MaxDownlinkMos")) Then
                                     data = r("MaxDownlinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
                                 End If
 
-                                Print(1, saperator)
+                                Print(1, Separator)
                                 If Not IsDBNull(r("MaxUplinkMos")) Then
                                     data = r("MaxUplinkMos")
                                     Print(1, data.ToString("0.00", Numbers))
@@ -387,7 +386,7 @@ Partial Public Class Form1
                     ExportDir = System.IO.Path.GetDirectoryName(.FileName)
                 End If
             End With
-        Catch ez As Exception
+        Catch ex As Exception
             ' With no argument, FileClose closes every file opened through FileOpen, including
             ' number 1 if the error came after it was opened. Any lines already written stay in
             ' the file, and the exception detail is dropped.

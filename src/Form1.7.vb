@@ -95,18 +95,19 @@ Partial Public Class Form1
 
     Private Sub UplinkReferenceSpectrumCalibration(ByVal SignalFile As String)
         Dim RecordedFile As New WaveFileReader()
-        Dim IntegrationFrequency As Double
+        Dim ActivityFactor As Double
         Dim EqualizedFile As String
         Dim CalFile As String
         Dim SourceLevel As Double
         Dim FileBuffer As String
-        Dim IntegrationLevel As Double
-        Dim LevelBase As Double
-        Dim IntegrationTime As Long
+        Dim MouthCalValue As Double
+        Dim ScalingFactor As Double
+        Dim SignalLength As Long
         Dim GeneratorLevel As Double
         Dim FilenamePart As String
 
-        Dim FeedbackSingleUpB1 As Double
+        Dim SpeechLevel As Double
+        Dim DriveVoltage As Double
         Try
 
 
@@ -138,13 +139,13 @@ Partial Public Class Form1
                 ' order. Val yields 0 for text it cannot read.
                 If FileBuffer = "UPV_1GA62_SCL" Then
                     FileBuffer = LineInput(5)
-                    FeedbackSingleUpB1 = Val(FileBuffer)
+                    SpeechLevel = Val(FileBuffer)
                     FileBuffer = LineInput(5)
-                    IntegrationFrequency = Val(FileBuffer)
+                    ActivityFactor = Val(FileBuffer)
                     FileBuffer = LineInput(5)
-                    IntegrationLevel = Val(FileBuffer)
+                    MouthCalValue = Val(FileBuffer)
                     FileBuffer = LineInput(5)
-                    LevelBase = Val(FileBuffer)
+                    ScalingFactor = Val(FileBuffer)
                 Else
                     ProgramMonitoring.MeasureBox.Hide()
                     ProgramMonitoring.ProcessErrorMessage("Uplink reference calibration", "Invalid content in file" & vbCrLf & "'" & CalFile & "'", String.Empty, "Error")
@@ -153,16 +154,15 @@ Partial Public Class Form1
                 End If
 
                 FileClose(5)
-                ' Level in dB. With FeedbackSingleUpB1 10 and LevelBase 1, this is -10 - 4.7 + 0 =
-                ' -14.7. With LevelBase 0.5, 20*Log10 adds about -6.02, giving -20.72.
+                ' Level in dB. With SpeechLevel 10 and ScalingFactor 1, this is -10 - 4.7 + 0 =
+                ' -14.7. With ScalingFactor 0.5, 20*Log10 adds about -6.02, giving -20.72.
                 GeneratorLevel = _
-                    -FeedbackSingleUpB1 - 4.7 + 20 * Log10(LevelBase)
+                    -SpeechLevel - 4.7 + 20 * Log10(ScalingFactor)
 
-                ' FeedbackSingleUpB1 is reused for the linear value. Staying under 10 means the dB
-                ' sum must be below 20. For example, CalValue -80 with GeneratorLevel -14.7 gives
-                ' 10^(-0.035), about 0.92.
-                FeedbackSingleUpB1 = 10 ^ ((_CalibrationDevice(0).CalValue + GeneratorLevel + 94) / 20)
-                If FeedbackSingleUpB1 < 10 Then
+                ' Staying under 10 V means the dB sum must be below 20. For example, CalValue -80
+                ' with GeneratorLevel -14.7 gives 10^(-0.035), about 0.92.
+                DriveVoltage = 10 ^ ((_CalibrationDevice(0).CalValue + GeneratorLevel + 94) / 20)
+                If DriveVoltage < 10 Then
                     UPVRemote.InitiateUpx("localhost")
                     If Measurements.PlayAndRecord(ProgramMonitoring.WorkingDir & "\PlayAndRecord.set", _
                                     EqualizedFile, ProgramMonitoring.WorkingDir & "\recorded.wav", _
@@ -175,10 +175,10 @@ Partial Public Class Form1
                         ProgramMonitoring.UpdateProgressBar(100 * ProgramMonitoring.Progress / ProgramMonitoring.MaxProgress)
                         Application.DoEvents()
                         RecordedFile.OpenFile(ProgramMonitoring.WorkingDir & "\recorded.wav")
-                        IntegrationTime = CLng(48000 * RecordedFile.Header.DurationInSeconds)
+                        SignalLength = CLng(48000 * RecordedFile.Header.DurationInSeconds)
                         RecordedFile.Reset()
                         Measurements.UplinkReferenceSpectrum(SignalFile, RecordedFile, _
-                                    24000, IntegrationTime - 48000, _CalibrationDevice(1).CalValue, _
+                                    24000, SignalLength - 48000, _CalibrationDevice(1).CalValue, _
                                     CodecBandwidth.Wideband)
                         RecordedFile.CloseFile()
                         ProgramMonitoring.Progress += 1
@@ -383,7 +383,7 @@ Partial Public Class Form1
         Dim DownlinkVerdict As Integer
         Dim SLRVerdict As Integer
         Dim TotalVerdict As Integer = 0
-        Dim Delimitter As Char = vbTab
+        Dim Delimiter As Char = vbTab
         Dim Result As Double
         Try
             ' The headline is written only when the file is created. An existing file is appended
@@ -392,7 +392,7 @@ Partial Public Class Form1
                 FileOpen(33, CompatibleLogFile, OpenMode.Output, OpenAccess.Write, OpenShare.LockWrite)
                 Print(33, CompatibleHeadline(0))
                 For Index = 1 To CompatibleHeadline.Length - 1
-                    Print(33, Delimitter & CompatibleHeadline(Index))
+                    Print(33, Delimiter & CompatibleHeadline(Index))
                 Next
                 PrintLine(33)
                 FileClose(33)
@@ -406,30 +406,30 @@ Partial Public Class Form1
             End If
             ' A delimiter is written even when the value is null, so later columns keep their
             ' positions.
-            Print(33, Delimitter)
+            Print(33, Delimiter)
 
             If Not NewResult.IsNull("TestOperator") Then
                 Print(33, NewResult("TestOperator"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("Manufacturer") Then
                 Print(33, NewResult("Manufacturer"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("Model") Then
                 Print(33, NewResult("Model"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MEID") Then
                 ' The MEID field always starts with an apostrophe in the log.
                 Print(33, "'" & NewResult("MEID"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
 
             If Not NewResult.IsNull("DownlinkCount") Then
                 Print(33, NewResult("DownlinkCount").ToString)
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
 
             If Not NewResult.IsNull("MeanDownlinkMos") Then
                 Result = NewResult("MeanDownlinkMos")
@@ -437,52 +437,52 @@ Partial Public Class Form1
                 ' settings.
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MedianDownlinkMos") Then
                 Result = NewResult("MedianDownlinkMos")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MaxDownlinkMos") Then
                 Result = NewResult("MaxDownlinkMos")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("DownlinkMOSStdDev") Then
                 Result = NewResult("DownlinkMOSStdDev")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MeanRLR") Then
                 Result = NewResult("MeanRLR")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
 
             If Not NewResult.IsNull("UplinkCount") Then
                 Print(33, NewResult("UplinkCount").ToString)
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MeanUplinkMos") Then
                 Result = NewResult("MeanUplinkMos")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MedianUplinkMos") Then
                 Result = NewResult("MedianUplinkMos")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("MaxUplinkMos") Then
                 Result = NewResult("MaxUplinkMos")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("UplinkMOSStdDev") Then
                 Result = NewResult("UplinkMOSStdDev")
                 Print(33, Result.ToString("0.00"))
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
 
             If Not NewResult.IsNull("MeanSLR") Then
                 Result = NewResult("MeanSLR")
@@ -490,8 +490,8 @@ Partial Public Class Form1
             End If
             ' The second delimiter leaves one empty field, so the verdict columns start one column
             ' later.
-            Print(33, Delimitter)
-            Print(33, Delimitter)
+            Print(33, Delimiter)
+            Print(33, Delimiter)
 
 
             If Not NewResult.IsNull("DownlinkMOSVerdict") Then
@@ -502,7 +502,7 @@ Partial Public Class Form1
                 End If
                 Print(33, DownlinkVerdict.ToString)
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("RLRVerdict") Then
                 If NewResult("RLRVerdict") Then
                     RLRVerdict = 1
@@ -511,7 +511,7 @@ Partial Public Class Form1
                 End If
                 Print(33, RLRVerdict.ToString)
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("UplinkMOSVerdict") Then
                 If NewResult("UplinkMOSVerdict") Then
                     UplinkVerdict = 1
@@ -520,7 +520,7 @@ Partial Public Class Form1
                 End If
                 Print(33, UplinkVerdict.ToString)
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
             If Not NewResult.IsNull("SLRVerdict") Then
                 If NewResult("SLRVerdict") Then
                     SLRVerdict = 1
@@ -529,7 +529,7 @@ Partial Public Class Form1
                 End If
                 Print(33, SLRVerdict.ToString)
             End If
-            Print(33, Delimitter)
+            Print(33, Delimiter)
 
             ' The total is written only when all four verdicts are present. Otherwise the field
             ' stays empty, and the defaulted zeros above are never combined.
@@ -544,8 +544,8 @@ Partial Public Class Form1
 
             ' The record ends with two more delimiters before the line break, so every row carries
             ' two trailing empty fields.
-            Print(33, Delimitter)
-            PrintLine(33, Delimitter)
+            Print(33, Delimiter)
+            PrintLine(33, Delimiter)
             FileClose(33)
         Catch ex As Exception
             FileClose(33)

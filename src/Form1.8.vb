@@ -3,7 +3,6 @@ Imports System.IO
 
 Imports PELLEVO.AcousticCheck.ProgramMonitoring
 Imports PELLEVO.AcousticCheck.UPVRemote
-Imports PELLEVO.AcousticCheck.Measurements
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -32,20 +31,20 @@ Partial Public Class Form1
 
         ' Initializing of variables
         Dim SignalFile As String
-        Dim ResultFile As Object
+        Dim ResultFile As String
         Dim TmpResult As String
         Dim SignalSNR() As Double
-        Dim CalibrationLevel As Double
-        Dim CalibrationScale As Double
+        Dim ActivityFactor As Double
+        Dim SpeechLevel As Double
         Dim Input As Integer
         Dim TmpString As String
-        Dim OutputScale As Double
+        Dim ScalingFactor As Double
         Dim CalLevel As Double
 
-        Dim CalibCoeff() As Double
-        Dim SlrCurves() As Curve
-        Dim MosFile() As Double
-        Dim CalibrationSamplerate As Double
+        Dim SignalMOS() As Double
+        Dim ResponseCurves() As Curve
+        Dim LoudnessRatings() As Double
+        Dim MouthCalValue As Double
 
         Try
             ' Initializations
@@ -78,11 +77,11 @@ Partial Public Class Form1
 
             ' Setting up the result arrays
             If LRAllRadioButton.Checked Then
-                ' MosFile and SlrCurves exist only in "all signals" mode. Every read and write of
-                ' them sits under the same LRAllRadioButton check, and those guards must stay in
-                ' sync with this one.
-                ReDim MosFile(XMLData.Tables("Signal").Rows.Count - 1)
-                ReDim SlrCurves(XMLData.Tables("Signal").Rows.Count - 1)
+                ' LoudnessRatings and ResponseCurves exist only in "all signals" mode. Every read and
+                ' write of them sits under the same LRAllRadioButton check, and those guards must
+                ' stay in sync with this one.
+                ReDim LoudnessRatings(XMLData.Tables("Signal").Rows.Count - 1)
+                ReDim ResponseCurves(XMLData.Tables("Signal").Rows.Count - 1)
             End If
             ReDim SignalSNR(XMLData.Tables("Signal").Rows.Count - 1)
 
@@ -103,21 +102,22 @@ Partial Public Class Form1
 
                 FileSystem.FileOpen(5, ResultFile, OpenMode.Input)
                 TmpString = LineInput(5)
-                ' The first line must match this header exactly. The next four lines hold scale,
-                ' level, sample rate and output scale in that order. Val parses with "." as the
-                ' decimal separator whatever the culture, and returns 0 for text it cannot read.
+                ' The first line must match this header exactly. The next four lines hold speech
+                ' level, activity factor, mouth calibration value and scaling factor in that order.
+                ' Val parses with "." as the decimal separator whatever the culture, and returns 0
+                ' for text it cannot read.
                 If TmpString = "UPV_1GA62_SCL" Then
                     TmpString = LineInput(5)
-                    CalibrationScale = Val(TmpString)
+                    SpeechLevel = Val(TmpString)
 
                     TmpString = LineInput(5)
-                    CalibrationLevel = Val(TmpString)
+                    ActivityFactor = Val(TmpString)
 
                     TmpString = LineInput(5)
-                    CalibrationSamplerate = Val(TmpString)
+                    MouthCalValue = Val(TmpString)
 
                     TmpString = LineInput(5)
-                    OutputScale = Val(TmpString)
+                    ScalingFactor = Val(TmpString)
                 Else
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Invalid content in file" & vbCrLf & "'" & ResultFile & "'", String.Empty, "Error")
@@ -128,14 +128,14 @@ Partial Public Class Form1
                 FileClose(5)
 
                 ' Setting speech level to -16 dBov mean
-                CalLevel = -CalibrationScale - 4.7 + 20 * Math.Log10(OutputScale)
+                CalLevel = -SpeechLevel - 4.7 + 20 * Math.Log10(ScalingFactor)
 
                 ' Start playing the signal
                 ResultFile = SignalFile & "_eq.wav"
                 ' Recording always uses Fullband, and BW is applied only later in UplinkResponse
                 ' and the diagram. The gain term is 10^((CalValue + 94) / 20); for example,
                 ' CalValue −54 gives 100.
-                If Not Measurements.PlayAndRecord(VoiceSetFile, CStr(ResultFile), WorkingDir & "\snd" & Input.ToString & ".wav", 10 ^ ((_CalibrationDevice(0).CalValue + 94) / 20), CalLevel, 1, ProgramMonitoring.Channels.Channel2, True, DecoderCalValue, 1, String.Empty, String.Empty, Dly, CodecBandwidth.Fullband, MinLevel) Then
+                If Not Measurements.PlayAndRecord(VoiceSetFile, ResultFile, WorkingDir & "\snd" & Input.ToString & ".wav", 10 ^ ((_CalibrationDevice(0).CalValue + 94) / 20), CalLevel, 1, ProgramMonitoring.Channels.Channel2, True, DecoderCalValue, 1, String.Empty, String.Empty, Dly, CodecBandwidth.Fullband, MinLevel) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Recording not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -156,7 +156,7 @@ Partial Public Class Form1
             Next
 
             ' Setting the offline parameters
-            ReDim CalibCoeff(XMLData.Tables("Signal").Rows.Count - 1)
+            ReDim SignalMOS(XMLData.Tables("Signal").Rows.Count - 1)
 
             ' Calculating the MOS with PESQ
             If PesqNBRadioButton.Checked Then VoiceSetFile = WorkingDir & "\OfflinePESQ_NB.set"
@@ -199,10 +199,10 @@ Partial Public Class Form1
                         Return False
                     End If
                     If LRAllRadioButton.Checked Then
-                        ' In "all" mode, MosFile collects the mean SLR per signal and SlrCurves
-                        ' the curves. Both are averaged after the loop.
-                        MosFile(Input - 1) = MeanSLR
-                        SlrCurves(Input - 1) = SLR
+                        ' In "all" mode, LoudnessRatings collects the mean SLR per signal and
+                        ' ResponseCurves the curves. Both are averaged after the loop.
+                        LoudnessRatings(Input - 1) = MeanSLR
+                        ResponseCurves(Input - 1) = SLR
                     End If
 
                     Progress += 2
@@ -210,7 +210,7 @@ Partial Public Class Form1
                 End If
 
                 ' Receiving MOS
-                If Not Measurements.GetOfflineMOS(CalibCoeff(Input - 1)) Then
+                If Not Measurements.GetOfflineMOS(SignalMOS(Input - 1)) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Uplink test", "Evaluation not successful" & vbCrLf & "'snd" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -225,30 +225,30 @@ Partial Public Class Form1
             Next
 
             ' Calculating the statistic variables
-            TmpResult = TabSeparatedString(CalibCoeff, "0.00")
+            TmpResult = TabSeparatedString(SignalMOS, "0.00")
             UplinkMosTextBox.Text = TmpResult
-            Sort(CalibCoeff)
+            Sort(SignalMOS)
             ' Ignore runs on the sorted array, so it drops the lowest and highest scores. Example:
             ' 8 signals with 2 lowest and 2 highest ignored leaves 4 values for average, median
             ' and deviation.
-            CalibCoeff = Ignore(CalibCoeff, Convert.ToInt32(IgnoreLowestNumericUpDown.Value), Convert.ToInt32(IgnoreHighestNumericUpDown.Value))
+            SignalMOS = Ignore(SignalMOS, Convert.ToInt32(IgnoreLowestNumericUpDown.Value), Convert.ToInt32(IgnoreHighestNumericUpDown.Value))
 
-            Dim UplinkMOSAverage As Double = Average(CalibCoeff)
+            Dim UplinkMOSAverage As Double = Average(SignalMOS)
             UplinkAverageTextBox.Text = UplinkMOSAverage.ToString("0.00")
 
-            Dim UplinkMOSMedian As Double = Median(CalibCoeff)
+            Dim UplinkMOSMedian As Double = Median(SignalMOS)
             UplinkMedianTextBox.Text = UplinkMOSMedian.ToString("0.00")
 
-            Dim UplinkMOSStandardDeviation As Double = StandardDeviation(CalibCoeff)
+            Dim UplinkMOSStandardDeviation As Double = StandardDeviation(SignalMOS)
             UplinkDevTextBox.Text = UplinkMOSStandardDeviation.ToString("0.00")
 
             If LRAllRadioButton.Checked Then
-                TabSepSLR = TabSeparatedString(MosFile, "0.00")
+                TabSepSLR = TabSeparatedString(LoudnessRatings, "0.00")
                 SLRTextBox.Text = TabSepSLR
                 ' In "all" mode, MeanSLR and SLR become averages over every signal. In single mode
                 ' they keep the values of the selected signal.
-                MeanSLR = Average(MosFile)
-                SLR = Average(SlrCurves)
+                MeanSLR = Average(LoudnessRatings)
+                SLR = Average(ResponseCurves)
             End If
 
             SLRAverageTextBox.Text = MeanSLR.ToString("0.00 dB")
@@ -313,7 +313,7 @@ Partial Public Class Form1
             ResultsRow.Item("UplinkMOS") = TmpResult
             ' After sorting and trimming, the last element is the highest MOS that was kept. If
             ' the trim leaves no values this line throws, and the Catch returns False.
-            ResultsRow.Item("MaxUplinkMOS") = CalibCoeff(CalibCoeff.Length - 1)
+            ResultsRow.Item("MaxUplinkMOS") = SignalMOS(SignalMOS.Length - 1)
 
             TestUplink = True
         Catch ex As Exception
@@ -354,18 +354,18 @@ Partial Public Class Form1
         Dim Delay As Double = Single.MaxValue
         ' Initializing of variables
         Dim SignalFile As String
-        Dim ResultFile As Object
+        Dim ResultFile As String
         Dim TmpResult As String
         Dim SignalSNR() As Double
-        Dim CalibrationLevel As Double
-        Dim CalibrationScale As Double
+        Dim ActivityFactor As Double
+        Dim SpeechLevel As Double
         Dim Input As Integer
         Dim TmpString As String
         Dim CalLevel As Double
 
-        Dim CalibCoeff() As Double
-        Dim SlrCurves() As Curve
-        Dim MosFile() As Double
+        Dim SignalMOS() As Double
+        Dim ResponseCurves() As Curve
+        Dim LoudnessRatings() As Double
 
         Try
             ' Initializations
@@ -403,8 +403,8 @@ Partial Public Class Form1
 
             ' Setting up the result arrays
             If LRAllRadioButton.Checked Then
-                ReDim MosFile(XMLData.Tables("Signal").Rows.Count - 1)
-                ReDim SlrCurves(XMLData.Tables("Signal").Rows.Count - 1)
+                ReDim LoudnessRatings(XMLData.Tables("Signal").Rows.Count - 1)
+                ReDim ResponseCurves(XMLData.Tables("Signal").Rows.Count - 1)
             End If
             ReDim SignalSNR(XMLData.Tables("Signal").Rows.Count - 1)
 
@@ -422,14 +422,14 @@ Partial Public Class Form1
 
                 FileSystem.FileOpen(5, ResultFile, OpenMode.Input)
                 TmpString = LineInput(5)
-                ' Downlink files use the same header, followed by scale, level and the two
-                ' optional correction factors.
+                ' Downlink files use the same header, followed by speech level, activity factor and
+                ' the two optional correction factors.
                 If TmpString = "UPV_1GA62_SCL" Then
                     TmpString = LineInput(5)
-                    CalibrationScale = Val(TmpString)
+                    SpeechLevel = Val(TmpString)
 
                     TmpString = LineInput(5)
-                    CalibrationLevel = Val(TmpString)
+                    ActivityFactor = Val(TmpString)
 
                     ' The two correction lines are optional. When a file lacks them, the factors
                     ' are 1.
@@ -466,12 +466,12 @@ Partial Public Class Form1
 
 
                 ' Setting speech level to -19 dBspl
-                CalLevel = -CalibrationScale - 3 - 16 - 3.14 + 20 * Math.Log10(DiffuseScale)
+                CalLevel = -SpeechLevel - 3 - 16 - 3.14 + 20 * Math.Log10(DiffuseScale)
                 ResultFile = SignalFile & ".wav"
 
                 ' The gain term is 10^((CalValue + 93.98 + 25) / 20); for example, CalValue −58.98
                 ' gives 1000.
-                If Not Measurements.PlayAndRecord(VoiceSetFile, CStr(ResultFile), WorkingDir & "\rcv" & Input.ToString & ".wav", EncoderCalValue, CalLevel, 2, ProgramMonitoring.Channels.Channel1, True, 10 ^ ((_CalibrationDevice(2).CalValue + 93.98 + 25) / 20), 1, String.Empty, WorkingDir & "\33_DIFF.npz", Delay, CodecBandwidth.Fullband, MinLevel) Then
+                If Not Measurements.PlayAndRecord(VoiceSetFile, ResultFile, WorkingDir & "\rcv" & Input.ToString & ".wav", EncoderCalValue, CalLevel, 2, ProgramMonitoring.Channels.Channel1, True, 10 ^ ((_CalibrationDevice(2).CalValue + 93.98 + 25) / 20), 1, String.Empty, WorkingDir & "\33_DIFF.npz", Delay, CodecBandwidth.Fullband, MinLevel) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Recording not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -486,7 +486,7 @@ Partial Public Class Form1
             Next
 
             ' Setting the offline parameters
-            ReDim CalibCoeff(XMLData.Tables("Signal").Rows.Count - 1)
+            ReDim SignalMOS(XMLData.Tables("Signal").Rows.Count - 1)
 
             ' Calculating the MOS with PESQ
             If PesqNBRadioButton.Checked Then VoiceSetFile = WorkingDir & "\OfflinePESQ_NB.set"
@@ -527,8 +527,8 @@ Partial Public Class Form1
                         Return False
                     End If
                     If LRAllRadioButton.Checked Then
-                        MosFile(Input - 1) = MeanRLR
-                        SlrCurves(Input - 1) = RLR
+                        LoudnessRatings(Input - 1) = MeanRLR
+                        ResponseCurves(Input - 1) = RLR
                     End If
 
                     Progress += 2
@@ -536,7 +536,7 @@ Partial Public Class Form1
                 End If
 
                 ' Receiving MOS
-                If Not Measurements.GetOfflineMOS(CalibCoeff(Input - 1)) Then
+                If Not Measurements.GetOfflineMOS(SignalMOS(Input - 1)) Then
                     MeasureBox.Hide()
                     ProcessErrorMessage("Downlink test", "Evaluation not successful" & vbCrLf & "'rcv" & Input.ToString & ".wav'", String.Empty, "Error")
                     FileClose()
@@ -548,25 +548,25 @@ Partial Public Class Form1
             Next
 
             ' Calculating the statistic variables
-            TmpResult = TabSeparatedString(CalibCoeff, "0.00")
+            TmpResult = TabSeparatedString(SignalMOS, "0.00")
             DownlinkMosTextBox.Text = TmpResult
-            Sort(CalibCoeff)
-            CalibCoeff = Ignore(CalibCoeff, Convert.ToInt32(IgnoreLowestNumericUpDown.Value), Convert.ToInt32(IgnoreHighestNumericUpDown.Value))
+            Sort(SignalMOS)
+            SignalMOS = Ignore(SignalMOS, Convert.ToInt32(IgnoreLowestNumericUpDown.Value), Convert.ToInt32(IgnoreHighestNumericUpDown.Value))
 
-            Dim DownlinkMOSAverage As Double = Average(CalibCoeff)
+            Dim DownlinkMOSAverage As Double = Average(SignalMOS)
             DownlinkAverageTextBox.Text = DownlinkMOSAverage.ToString("0.00")
 
-            Dim DownlinkMOSMedian As Double = Median(CalibCoeff)
+            Dim DownlinkMOSMedian As Double = Median(SignalMOS)
             DownlinkMedianTextBox.Text = DownlinkMOSMedian.ToString("0.00")
 
-            Dim DownlinkMOSStandardDeviation As Double = StandardDeviation(CalibCoeff)
+            Dim DownlinkMOSStandardDeviation As Double = StandardDeviation(SignalMOS)
             DownlinkDevTextBox.Text = DownlinkMOSStandardDeviation.ToString("0.00")
 
             If LRAllRadioButton.Checked Then
-                TabSepRLR = TabSeparatedString(MosFile, "0.00")
+                TabSepRLR = TabSeparatedString(LoudnessRatings, "0.00")
                 RLRTextBox.Text = TabSepRLR
-                MeanRLR = Average(MosFile)
-                RLR = Average(SlrCurves)
+                MeanRLR = Average(LoudnessRatings)
+                RLR = Average(ResponseCurves)
             End If
 
             RLRAverageTextBox.Text = MeanRLR.ToString("0.00 dB")
@@ -622,7 +622,7 @@ Partial Public Class Form1
             ResultsRow.Item("DownlinkMosStdDev") = DownlinkMOSStandardDeviation
             ResultsRow.Item("RLR") = TabSepRLR
             ResultsRow.Item("DownlinkMOS") = TmpResult
-            ResultsRow.Item("MaxDownlinkMOS") = CalibCoeff(CalibCoeff.Length - 1)
+            ResultsRow.Item("MaxDownlinkMOS") = SignalMOS(SignalMOS.Length - 1)
 
             TestDownlink = True
         Catch ex As Exception

@@ -230,8 +230,6 @@ Partial Public Class Form1
     ''' warns and switches remote control off.
     ''' </summary>
     Private Sub OpenCMWInterface(ByVal ConnectionType As String)
-        Dim e As Exception
-
         Try
             Select Case ConnectionType
                 Case "GPIB"
@@ -270,8 +268,7 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
-            e = ex
-            Throw e
+            Throw ex
 
         End Try
 
@@ -709,19 +706,19 @@ Partial Public Class Form1
 #End Region
 
     Private Sub CMWLANEnterButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CMWLANEnterButton.Click
-        Dim ResForm1 As Form2
+        Dim Entry As Form2
 
         Try
             CloseCMWInterface()
 
             'Open Form2 to enter the IP address
-            ResForm1 = New Form2()
-            ResForm1.Text = "enter IP address"
-            ResForm1.Textstring = ""
+            Entry = New Form2()
+            Entry.Text = "enter IP address"
+            Entry.Textstring = ""
 
             ' Only an OK result adds the typed address, selects it and tries to connect.
-            If ResForm1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                CMWLANComboBox.Items.Add(ResForm1.Textstring)
+            If Entry.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                CMWLANComboBox.Items.Add(Entry.Textstring)
                 CMWLANRadioButton.Enabled = True
                 CMWLANComboBox.Enabled = True
                 ' Selects the new entry, which is always the last item.
@@ -729,7 +726,7 @@ Partial Public Class Form1
 
 
                 ' The typed address becomes current before opening, so OpenCMWInterface uses it.
-                CMWTCPIPAddress = ResForm1.Textstring
+                CMWTCPIPAddress = Entry.Textstring
                 Call OpenCMWInterface("TCPIP")
 
                 If CMWInterface.IsOpen Then
@@ -743,12 +740,12 @@ Partial Public Class Form1
 
             End If
 
-            ResForm1.Close()
-            ResForm1.Dispose()
-            ResForm1 = Nothing
+            Entry.Close()
+            Entry.Dispose()
+            Entry = Nothing
 
         Catch ex As Exception
-            If ResForm1 IsNot Nothing Then ResForm1.Dispose()
+            If Entry IsNot Nothing Then Entry.Dispose()
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
@@ -958,8 +955,6 @@ Partial Public Class Form1
         End If
 
         ResetProgressBar()
-
-        ProgramMonitoring.WriteStatus(CompletionCode.Idle)
 
         ProgramMonitoring.WriteStatus(CompletionCode.Idle)
     End Sub

@@ -121,14 +121,14 @@ Public Class Signal
     ''' </summary>
     Private Function GetLength(ByVal PathName As String) As Double
 
-        Dim ffr As New WaveFileReader
-        Dim len As Double
+        Dim Reader As New WaveFileReader
+        Dim Length As Double
 
-        ffr.OpenFile(PathName)
-        len = ffr.Length
-        ffr.CloseFile()
+        Reader.OpenFile(PathName)
+        Length = Reader.Length
+        Reader.CloseFile()
 
-        Return len
+        Return Length
 
     End Function
 
@@ -137,11 +137,7 @@ Public Class Signal
     ''' </summary>
     Private Function FolderPath(ByVal TotalPath As String) As String
 
-        Dim Folder As String
-
-        Folder = Path.GetDirectoryName(TotalPath)
-
-        Return Folder
+        Return Path.GetDirectoryName(TotalPath)
 
     End Function
 
@@ -150,11 +146,7 @@ Public Class Signal
     ''' </summary>
     Private Function FileName(ByVal TotalPath As String) As String
 
-        Dim NameOnly As String
-
-        NameOnly = Path.GetFileNameWithoutExtension(TotalPath)
-
-        Return NameOnly
+        Return Path.GetFileNameWithoutExtension(TotalPath)
 
     End Function
 
@@ -216,8 +208,6 @@ Public Class Signal
 
     Private Sub BrowseButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
 
-        Dim calcheck As Boolean = True
-
         With OpenFileDialog1
 
             .InitialDirectory = _SignalFolder
@@ -225,15 +215,13 @@ Public Class Signal
             .Filter = "Wave Files (*.wav)|*.wav"
 
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
-                If calcheck Then
-                    NameTextBox.Text = FileName(.FileName)
-                    FolderPathTextBox.Text = FolderPath(.FileName)
-                    ' Keeps the chosen folder so the next Browse starts there.
-                    _SignalFolder = FolderPathTextBox.Text
-                    ' Shown with a unit and a "." decimal mark, e.g. 2.5 becomes "2.500 s"; Save
-                    ' reads it back with Val, which stops at the unit.
-                    LengthTextBox.Text = GetLength(.FileName).ToString("0.000 s", CultureInfo.InvariantCulture)
-                End If
+                NameTextBox.Text = FileName(.FileName)
+                FolderPathTextBox.Text = FolderPath(.FileName)
+                ' Keeps the chosen folder so the next Browse starts there.
+                _SignalFolder = FolderPathTextBox.Text
+                ' Shown with a unit and a "." decimal mark, e.g. 2.5 becomes "2.500 s"; Save
+                ' reads it back with Val, which stops at the unit.
+                LengthTextBox.Text = GetLength(.FileName).ToString("0.000 s", CultureInfo.InvariantCulture)
             End If
 
         End With
@@ -263,14 +251,14 @@ Public Class Signal
             End If
 
             If LengthTextBox.Text <> String.Empty Then
-                _SignalDataRow("Length") = CType(Val(LengthTextBox.Text), Double)
+                _SignalDataRow("Length") = Val(LengthTextBox.Text)
             Else
                 MessageBox.Show("Signal length not specified.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
 
             _SignalDataRow("No") = _ItemNo
-            _SignalDataRow("Select") = CType(True, Boolean)
+            _SignalDataRow("Select") = True
             _SignalDataRow("Level") = LevelNumericUpDown.Value
 
 
