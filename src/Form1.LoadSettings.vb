@@ -37,7 +37,7 @@ Partial Public Class Form1
         Dim n, c As Integer
         Dim inputtext As String
         Dim index As Integer
-        Dim Div As Integer
+        Dim CMWConnection As Integer
 
         Try
             ' If the file is missing, all settings keep their current values and no error is
@@ -217,7 +217,7 @@ Partial Public Class Form1
                     ' The connection choice comes before the device lists in the file. It is
                     ' applied only after all three lists are filled and their radio buttons
                     ' enabled.
-                    Div = Val(inputtext)
+                    CMWConnection = Val(inputtext)
                     'GPIB devices
                     CMWGPIBComboBox.Items.Clear()
                     inputtext = LineInput(1)
@@ -270,7 +270,7 @@ Partial Public Class Form1
                     End If
                     ' A value outside 0 to 3 selects no connection radio button and keeps the
                     ' current one.
-                    Select Case Div
+                    Select Case CMWConnection
                         Case 0
                             CMWOffRadioButton.Checked = True
                         Case 1
